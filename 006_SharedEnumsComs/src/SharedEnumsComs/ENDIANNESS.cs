@@ -1,0 +1,7 @@
+namespace SharedEnumsComs;
+
+public enum ENDIANNESS : int
+{
+	LITTLE,
+	BIG
+}

@@ -1,0 +1,9 @@
+namespace SharedEnumsComs;
+
+public enum SSP_COMMAND_ACCESS : byte
+{
+	PUBLIC,
+	INTERNAL,
+	HIDDEN,
+	DEPRECATED,
+}

@@ -1,0 +1,13 @@
+namespace SharedEnumsComs;
+
+public enum SSP_EXP_DIAGNOSTICS
+{
+	READ_SENSOR = 5,
+	DISABLE_OP = 6,
+	ENABLE_OP = 7,
+	STACKER_CYCLE = 8,
+	OPTO_SLOTS = 9,
+	MOTOR_DIAG = 65,
+	READ_FIXED_SENSOR = 66,
+	BEZEL_SETUP_TEST = 68,
+}

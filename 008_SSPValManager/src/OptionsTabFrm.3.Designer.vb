@@ -1,0 +1,54 @@
+Partial Class OptionsTabFrm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtUserBNVKey2 As System.Windows.Forms.TextBox
+    Friend WithEvents lblDESKey As System.Windows.Forms.Label
+    Friend WithEvents lblHexNoteCCT As System.Windows.Forms.Label
+    Friend WithEvents dgvcolInterface As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents dgvcolInterfaceName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents dgvcolOptionName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents dgvcolOptionValue As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn4 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents tlpBezelColor As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents btnTestBezel As System.Windows.Forms.Button
+    Friend WithEvents tbarGreenAmount As System.Windows.Forms.TrackBar
+    Friend WithEvents tbarRedAmount As System.Windows.Forms.TrackBar
+    Friend WithEvents lblGreen As System.Windows.Forms.Label
+    Friend WithEvents lblRed As System.Windows.Forms.Label
+    Friend WithEvents lblBlue As System.Windows.Forms.Label
+    Friend WithEvents nudRedValue As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudGreenValue As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudBlueValue As System.Windows.Forms.NumericUpDown
+    Friend WithEvents pnlBzlColourPreview As System.Windows.Forms.Panel
+    Friend WithEvents tbarBlueAmount As System.Windows.Forms.TrackBar
+    Friend WithEvents btn_Current As System.Windows.Forms.Button
+    Friend WithEvents grpBezelType As System.Windows.Forms.GroupBox
+    Friend WithEvents rdoBezelDisabled As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoBezelEnabled As System.Windows.Forms.RadioButton
+    Friend WithEvents grpColourValues As System.Windows.Forms.GroupBox
+    Friend WithEvents lblMaxRGB As System.Windows.Forms.Label
+    Friend WithEvents lblMidRGB As System.Windows.Forms.Label
+    Friend WithEvents lblZeroRGB As System.Windows.Forms.Label
+    Friend WithEvents btn_setColour As System.Windows.Forms.Button
+    Friend WithEvents lblBezel As System.Windows.Forms.Label
+    Friend WithEvents grpBezelMode As System.Windows.Forms.GroupBox
+    Friend WithEvents chkRestoreRainbow As System.Windows.Forms.RadioButton
+    Friend WithEvents chkRestoreDefault As System.Windows.Forms.RadioButton
+    Friend WithEvents chkFlashMode As System.Windows.Forms.RadioButton
+    Friend WithEvents txtESSPKey7 As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents pcxLoading As System.Windows.Forms.PictureBox
+    Friend WithEvents lblHexNoteSSP As System.Windows.Forms.Label
+    Friend WithEvents lblUserBNVKey As System.Windows.Forms.Label
+    Friend WithEvents lblDefaultBNVKey As System.Windows.Forms.Label
+    Friend WithEvents txtDefaultBNVKey5 As System.Windows.Forms.TextBox
+    Friend WithEvents txtDefaultBNVKey3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtDefaultBNVKey4 As System.Windows.Forms.TextBox
+    Friend WithEvents txtUserBNVKey4 As System.Windows.Forms.TextBox
+    Friend WithEvents txtUserBNVKey3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtUserBNVKey5 As System.Windows.Forms.TextBox
+    Friend WithEvents txtUserBNVKey0 As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,49 @@
+Option Explicit On
+
+Namespace ZALTARO_BLL
+''' <summary>
+''' Created stopped with a 1000 ms default interval.
+''' </summary>
+Public Class DeviceAliveTimer
+
+  Private WithEvents _internalTimer As Timers.Timer
+  Private _enabled As Boolean
+
+  Public Event DeviceAliveTimerElapsed(sender As Timers.Timer, e As Timers.ElapsedEventArgs)
+
+
+  Public Sub New()
+
+    _internalTimer = New Timers.Timer
+    _internalTimer.Interval = 1000
+    _internalTimer.AutoReset = True
+
+    StopTimer()
+  End Sub
+
+  Public Sub SetInterval(newInterval As Double)
+
+    _internalTimer.Interval = newInterval
+
+  End Sub
+
+  Public Sub StopTimer()
+    _internalTimer.Stop()
+  End Sub
+
+  Public Sub StartTimer()
+    _internalTimer.Start()
+  End Sub
+
+  ''' <summary>
+  ''' Stops while subscribers run, so a slow handler cannot overlap the next tick. Restarting counts
+  ''' a full interval from the handler's end.
+  ''' </summary>
+  Private Sub InternalTimerElapsed(sender As Timers.Timer, e As Timers.ElapsedEventArgs) Handles _internalTimer.Elapsed
+    StopTimer()
+    RaiseEvent DeviceAliveTimerElapsed(sender, e)
+    StartTimer()
+  End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,4 @@
+Namespace ZALTARO_BLL
+Public Class UserControlSettings
+End Class
+End Namespace
