@@ -9,35 +9,6 @@ Public Class Utils
     Public Const DD_VALUE As Short = 611
     Public Const DD_CCTchnls As Short = 106
 
-#Region "GetBooleanFromString"
-    ''' <summary>
-    ''' Get a boolean value from string.
-    ''' </summary>
-    ''' <param name="string">
-    ''' Use: true, 1, on, yes, off, no, false, 0
-    ''' </param>
-    ''' <returns>Boolean value</returns>
-    Public Shared Function GetBooleanFromString(ByVal [string] As [String]) As Boolean
-        ' A Nothing input throws on ToLower and lands in the catch, which returns False.
-        Try
-            Dim comparableString = [string].ToLower
-            If [String].IsNullOrEmpty(comparableString) Then
-                Return False
-            End If
-            Select Case comparableString
-                Case "true", "1", VMConstants.ON.ToLower, VMConstants.YES.ToLower
-                    Return True
-                ' These values return the same False as unrecognised text.
-                Case "false", "0", VMConstants.OFF.ToLower, VMConstants.NO.ToLower
-            End Select
-
-            Return False
-        Catch ex As Exception
-            Return False
-        End Try
-    End Function
-#End Region
-
 
     ''' <summary>
     ''' Start is 611 unless 563 + 3 × highesChannel is larger. highesChannel 20 gives 623, and 16
@@ -126,20 +97,6 @@ Public Class Utils
         End If
 
         Return deviceString
-    End Function
-
-    ''' <summary>
-    ''' Returns the name defined for enumIndex in the given enum type. Returns Nothing when the
-    ''' value has no name or the lookup throws.
-    ''' </summary>
-    Public Shared Function GetEnumDescription(ByVal enumIndex As UInteger, ByVal [enum] As System.Type) As String
-        Try
-            Dim enumType As System.Type = System.Enum.GetUnderlyingType(GetType(PRODUCT_OPTION_CODE))
-            Dim eIndexreturn As String = System.Enum.GetName([enum], enumIndex)
-            Return eIndexreturn
-        Catch ex As Exception
-            Return Nothing
-        End Try
     End Function
 
     ''' <summary>
