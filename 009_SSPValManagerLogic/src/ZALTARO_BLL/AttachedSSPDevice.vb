@@ -12,7 +12,7 @@ Public Class AttachedSSPDevice
   ''' <summary>
   ''' Device.
   ''' </summary>
-  Private _device As SSPDevice
+  Private _device As DLLDevice.SSPDevice
 
   ''' <summary>
   ''' Indicates if this device has passed encryption.
@@ -51,7 +51,7 @@ Public Class AttachedSSPDevice
   ''' <summary>
   ''' Set up device class and link it to a SSPDevice
   ''' </summary>
-  Public Sub New(device As SSPDevice)
+  Public Sub New(device As DLLDevice.SSPDevice)
     _device = device
 
     _hasPartialDataLoaded = False
@@ -107,7 +107,7 @@ Public Class AttachedSSPDevice
   ''' <summary>
   ''' Device that has been created for the attached device.
   ''' </summary>
-  Public ReadOnly Property Device() As SSPDevice
+  Public ReadOnly Property Device() As DLLDevice.SSPDevice
     Get
       Return _device
     End Get
@@ -214,7 +214,7 @@ Public Class AttachedSSPDevice
   ''' Sets the device link
   ''' </summary>
   ''' <param name="device">New SSPDevice</param>
-  Public Sub SetSSPDevice(device As SSPDevice)
+  Public Sub SetSSPDevice(device As DLLDevice.SSPDevice)
     _device = device
   End Sub
 
@@ -311,7 +311,7 @@ Public Class AttachedSSPDevice
       ' null dereference.
       Dim serialResponse = If(loadResult1, New KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte())())
       ' If the command is not OK, realSer stays 0 and the comparison below decides the result.
-      If serialResponse.Key = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK Then
+      If serialResponse.Key = SSP_COMMAND_RESPONSE.OK Then
         'serial value is big endian
         For i As Integer = 0 To 4 - 1
           ' Value(0) is the most significant byte, so at least four bytes are read. Example: 00 00
@@ -322,10 +322,10 @@ Public Class AttachedSSPDevice
         'device has failed on us
       End If
 
-      Dim loadResult2 = .SendEXPANSIONCommand(SSP_EXP_COMMAND.GET_DEVICE_CODE)
+      Dim loadResult2 = .SendEXPANSIONCommand(SSP_EXP_COMMAND.GET_SENSOR_TYPE)
       Dim productResponse = If(loadResult2, New KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte())())
 
-      If productResponse.Key = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK Then
+      If productResponse.Key = SSP_COMMAND_RESPONSE.OK Then
         ' Only the first response byte is taken as the device code.
         realProdCode = productResponse.Value(0)
       Else
@@ -353,7 +353,7 @@ Public Class AttachedSSPDevice
   ''' <summary>
   ''' Returns an empty list when the device or its options are Nothing.
   ''' </summary>
-  Public Shared Function GetInterfaces(device As SSPDevice) As List(Of SSPDevInterface)
+  Public Shared Function GetInterfaces(device As DLLDevice.SSPDevice) As List(Of SSPDevInterface)
     Dim myList As New List(Of SSPDevInterface)
 
     If Not IsNothing(device) AndAlso Not IsNothing(device.InterfaceOptions) Then

@@ -31,7 +31,7 @@ Public Enum COIN_OPTIONS As Byte
     Unknown_CoinRoute = 6
     Report_ValueAdded_Payin = 7
     Reject_Event = 8
-    Reject_EventFULL = 9
+    Reject_Event_Full = 9
     SmartEmpty_Route = 10
     Full_2Cashbox = 11
     Report_CoinAdded_Payout = 12

@@ -1,6 +1,6 @@
 Imports DLLDevice
 Imports SharedUtils.[Shared]
-Imports SSPDevice.SharedEnums
+Imports SharedEnums
 Imports System.IO
 Imports System.Text
 Imports VMShared.VMSharedEnums
@@ -55,13 +55,13 @@ Namespace ZALTARO_BLL
             ' Any port type other than USB, TTL or serial is reported as "Unknown".
             Select Case device.ComPortType
 
-                Case COM_PORT_TYPE.USB
+                Case COM_PORT_TYPE.MELMELIN_USB
                     Return "USB"
 
                 Case COM_PORT_TYPE.TTL
                     Return "TTL"
 
-                Case COM_PORT_TYPE.SERIAL
+                Case COM_PORT_TYPE.SERIAL_COMS
                     Return "Serial"
 
                 Case Else
@@ -131,7 +131,7 @@ Namespace ZALTARO_BLL
         Public Shared Function GetDownloadStatusMessage(ByVal status As DOWNLOAD_STATUS_ENUM) As String
             Select Case status
 
-                Case DOWNLOAD_STATUS_ENUM.PERG_SUCCESS
+                Case DOWNLOAD_STATUS_ENUM.COMPLETE
                     Return "The update process has completed successfully"
 
 
@@ -151,11 +151,11 @@ Namespace ZALTARO_BLL
                     "continues contact VTX Support at mailto:support@vtx.example?subject=Validator Manager Error, HEADER_FAIL"
 
 
-                Case DOWNLOAD_STATUS_ENUM.IDLE
+                Case DOWNLOAD_STATUS_ENUM.IDLE_STATUS
                     Return "Idle"
 
 
-                Case DOWNLOAD_STATUS_ENUM.LOADFILE_FAIL
+                Case DOWNLOAD_STATUS_ENUM.NOT_MELMELIN_FILE
                     ' This text describes the 128-byte header check. Keep it in line with the
                     ' loader's checks if those change.
                     Return "Failed checks to verify that the file likely comes from VTX\n" & _
@@ -164,7 +164,7 @@ Namespace ZALTARO_BLL
                     "- The header is not 128 bytes long"
 
 
-                Case DOWNLOAD_STATUS_ENUM.PROGRAMMING_MODE_FAIL
+                Case DOWNLOAD_STATUS_ENUM.PROGRAM_COMMAND_FAIL
                     Return "The Validator failed to enter Programing mode. Check the bezel to see if an error code is being reported, " & _
                     "check the relevant product manual for information on Error Codes."
 
@@ -175,26 +175,25 @@ Namespace ZALTARO_BLL
                     "Re-Download the Dataset/Firmware File from http://www.vtx.example/index.php/support/secure-download/currency-download-secure\n" & _
                     "If this issue continues contact VTX Support at mailto:support@vtx.example?subject=Validator Manager Error, RAM_CHECKSUM_FAIL"
 
-                ' Both RAM failures share one recovery message.
-                Case DOWNLOAD_STATUS_ENUM.RAM_ERROR_GENERAL, DOWNLOAD_STATUS_ENUM.RAM_TIMEOUT
+                Case DOWNLOAD_STATUS_ENUM.RAM_CHECKSUM_TIMEOUT
                     Dim errorDetails As String = "Please reset the device and attempt to re-load into programming mode. Should this error persist please contact VTX for support."
                     Return errorDetails
 
 
-                Case DOWNLOAD_STATUS_ENUM.RUNNING_UPDATE
+                Case DOWNLOAD_STATUS_ENUM.RAM_FILE_UPDATE
                     Return "Download In Progress, Do Not Disconnect"
 
 
-                Case DOWNLOAD_STATUS_ENUM.READY_PROGRAM
+                Case DOWNLOAD_STATUS_ENUM.READY_FOR_DOWNLOAD
                     Return "File has been prepared for programming"
 
 
-                Case DOWNLOAD_STATUS_ENUM.SSP_COMMAND_ACK_TIMEOUT
+                Case DOWNLOAD_STATUS_ENUM.UPDATE_CODE_RETURN_FAIL
                     Return "Device did not send an acknowledge byte after receiving the start programming code. " & _
                            "Please reset the device and attempt to re-load into programming mode. Should this error persist please contact VTX for support."
 
 
-                Case DOWNLOAD_STATUS_ENUM.SSP_COMMAND_TIMEOUT
+                Case DOWNLOAD_STATUS_ENUM.UPDATE_CODE_TIMEOUT
 
                     Dim errorDetails As String = "Device took too long to respond to the start programming code. " & _
                     "Please reset the device and attempt to re-load into programming mode. Should this error persist please contact VTX for support."
@@ -206,7 +205,7 @@ Namespace ZALTARO_BLL
                     Return "Update Header Fail"
 
 
-                Case DOWNLOAD_STATUS_ENUM.UPDATE_PARTNO_FAIL
+                Case DOWNLOAD_STATUS_ENUM.UPDATE_HEADER_TIMEOUT
 
                     Dim errorDetails As String = "Device took too long to respond to the header data (software gives 1 second - unless something is wrong, " & _
                     "this should be almost instant). \n" & _
@@ -232,7 +231,7 @@ Namespace ZALTARO_BLL
                     Return "Device is currently updating.."
 
 
-                Case DOWNLOAD_STATUS_ENUM.WAITING_RESET
+                Case DOWNLOAD_STATUS_ENUM.WAIT_FOR_RAM_START
                     Return "Software is waiting for the device to switch to RAM mode.."
 
                 Case Else
@@ -330,7 +329,7 @@ Namespace ZALTARO_BLL
         ''' </summary>
         ''' <returns>True or False</returns>
         Public Shared Function IsBV20(ByVal deviceCode As DEVICE_CODE) As Boolean
-            Return UtilsDLL.Is_Device(deviceCode, ISDEVICE.BV20)
+            Return UtilsDLL.Is_Device(deviceCode, SharedEnums.ISDEVICE.BV20)
         End Function
 
         ''' <summary>
@@ -338,7 +337,7 @@ Namespace ZALTARO_BLL
         ''' </summary>
         ''' <returns>True or False</returns>
         Public Shared Function IsBV50(ByVal deviceCode As DEVICE_CODE) As Boolean
-            Return UtilsDLL.Is_Device(deviceCode, ISDEVICE.BV50)
+            Return UtilsDLL.Is_Device(deviceCode, SharedEnums.ISDEVICE.BV50)
         End Function
 
         ''' <summary>
@@ -346,7 +345,7 @@ Namespace ZALTARO_BLL
         ''' </summary>
         ''' <returns>True or False</returns>
         Public Shared Function IsBV100(ByVal deviceCode As DEVICE_CODE) As Boolean
-            Return UtilsDLL.Is_Device(deviceCode, ISDEVICE.BV100)
+            Return UtilsDLL.Is_Device(deviceCode, SharedEnums.ISDEVICE.BV100)
         End Function
 
         ''' <summary>
@@ -362,7 +361,7 @@ Namespace ZALTARO_BLL
         ''' </summary>
         ''' <returns>True or False</returns>
         Public Shared Function IsNV9(ByVal deviceCode As DEVICE_CODE) As Boolean
-            Return UtilsDLL.Is_Device(deviceCode, ISDEVICE.NV9)
+            Return UtilsDLL.Is_Device(deviceCode, SharedEnums.ISDEVICE.NV9)
         End Function
 
         ''' <summary>
@@ -370,7 +369,7 @@ Namespace ZALTARO_BLL
         ''' </summary>
         ''' <returns>True or False</returns>
         Public Shared Function IsNV10(ByVal deviceCode As DEVICE_CODE) As Boolean
-            Return UtilsDLL.Is_Device(deviceCode, ISDEVICE.NV10)
+            Return UtilsDLL.Is_Device(deviceCode, SharedEnums.ISDEVICE.NV10)
         End Function
 
         ''' <summary>
@@ -378,7 +377,7 @@ Namespace ZALTARO_BLL
         ''' </summary>
         ''' <returns>True or False</returns>
         Public Shared Function IsNV11(ByVal deviceCode As DEVICE_CODE) As Boolean
-            Return UtilsDLL.Is_Device(deviceCode, ISDEVICE.NV11)
+            Return UtilsDLL.Is_Device(deviceCode, SharedEnums.ISDEVICE.NV11)
         End Function
 
         ''' <summary>
@@ -386,7 +385,7 @@ Namespace ZALTARO_BLL
         ''' </summary>
         ''' <returns>True or False</returns>
         Public Shared Function IsNV12(ByVal deviceCode As DEVICE_CODE) As Boolean
-            Return UtilsDLL.Is_Device(deviceCode, ISDEVICE.NV12)
+            Return UtilsDLL.Is_Device(deviceCode, SharedEnums.ISDEVICE.NV12)
         End Function
 
         ''' <summary>
@@ -394,7 +393,7 @@ Namespace ZALTARO_BLL
         ''' </summary>
         ''' <returns>True or False</returns>
         Public Shared Function IsNV22(ByVal deviceCode As DEVICE_CODE) As Boolean
-            Return UtilsDLL.Is_Device(deviceCode, ISDEVICE.NV22)
+            Return UtilsDLL.Is_Device(deviceCode, SharedEnums.ISDEVICE.NV22)
         End Function
 
         ''' <summary>
@@ -402,7 +401,7 @@ Namespace ZALTARO_BLL
         ''' </summary>
         ''' <returns>True or False</returns>
         Public Shared Function IsNV200(ByVal deviceCode As DEVICE_CODE) As Boolean
-            Return UtilsDLL.Is_Device(deviceCode, ISDEVICE.NV200)
+            Return UtilsDLL.Is_Device(deviceCode, SharedEnums.ISDEVICE.NV200)
         End Function
 
         ''' <summary>
@@ -465,7 +464,7 @@ Namespace ZALTARO_BLL
         ''' </summary>
         ''' <returns>True or False</returns>
         Public Shared Function IsTEBS(ByVal deviceCode As DEVICE_CODE) As Boolean
-            Return UtilsDLL.Is_Device(deviceCode, ISDEVICE.TEBS)
+            Return UtilsDLL.Is_Device(deviceCode, SharedEnums.ISDEVICE.TEBS)
         End Function
 
         ''' <summary>
@@ -473,7 +472,7 @@ Namespace ZALTARO_BLL
         ''' </summary>
         ''' <returns>True or False</returns>
         Public Shared Function IsNV4000(ByVal deviceCode As DEVICE_CODE) As Boolean
-            Return UtilsDLL.Is_Device(deviceCode, ISDEVICE.NV4000)
+            Return UtilsDLL.Is_Device(deviceCode, SharedEnums.ISDEVICE.NV4000)
         End Function
 
         ''' <summary>
@@ -491,7 +490,7 @@ Namespace ZALTARO_BLL
         ''' </summary>
         ''' <returns>True or False</returns>
         Public Shared Function IsPayout(ByVal deviceCode As DEVICE_CODE) As Boolean
-            Return UtilsDLL.Is_Device(deviceCode, ISDEVICE.IsPayout)
+            Return UtilsDLL.Is_Device(deviceCode, SharedEnums.ISDEVICE.PAYOUT)
         End Function
 
         ''' <summary>
@@ -513,7 +512,7 @@ Namespace ZALTARO_BLL
         ''' Determines if the device is a printer
         ''' </summary>
         ''' <returns>True or False</returns>
-        Public Shared Function IsPrinter(ByVal deviceCode As DEVICE_CODE, Optional ByVal printer2L8k As ISPRINTER = ISPRINTER.NONE) As Boolean
+        Public Shared Function IsPrinter(ByVal deviceCode As DEVICE_CODE, Optional ByVal printer2L8k As ISPRINTER? = Nothing) As Boolean
             Return UtilsDLL.Is_Printer(deviceCode, printer2L8k)
         End Function
 

@@ -76,7 +76,7 @@ Public Class SSPDevInterface
     Return rv.ToString
   End Function
 
-  Public Shared Function ToStringInterfaces(device As SSPDevice) As String
+  Public Shared Function ToStringInterfaces(device As DLLDevice.SSPDevice) As String
     Dim rv As New StringBuilder
     ' Every InterfaceOptions item must be an SSPDevInterface, or the cast in this loop throws
     ' InvalidCastException.

@@ -96,11 +96,11 @@ Public Class SSPDeviceSystem
 
     ' Tests GetDeviceInfo command with encrypt
     Public Shared Function TestWithEncryption(ByVal device As DLLDevice.SSPDevice, Optional ByRef isTimedOut As Boolean = False) As Boolean
-        Dim encryptResponse As KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()) = device.SendSSPCommand_ENCRYPT(SSP_COMMAND.SSP_CMD_GET_DEVICE_VERSION)
+        Dim encryptResponse As KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()) = device.SendSSPCommand_ENCRYPT(SSP_COMMAND.GET_FIRMWARE_VERSION)
         Dim encryptRes As SSP_COMMAND_RESPONSE = encryptResponse.Key
-        Dim testConnectionSuccess As Boolean = (encryptRes = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK)
+        Dim testConnectionSuccess As Boolean = (encryptRes = SSP_COMMAND_RESPONSE.OK)
         ' The out flag separates a timeout from other failures; both still return False.
-        isTimedOut = (encryptRes = SSP_COMMAND_RESPONSE.SSP_RESPONSE_COMMAND_TIMEOUT)
+        isTimedOut = (encryptRes = SSP_COMMAND_RESPONSE.TIME_OUT)
         Return testConnectionSuccess
     End Function
 
@@ -138,9 +138,9 @@ Public Class SSPDeviceSystem
 
     'Check GetDeviceInfo command works
     Private Function GetDeviceInfo(ByVal device As DLLDevice.SSPDevice) As Boolean
-        Dim encryptRes As SSP_COMMAND_RESPONSE = SSP_COMMAND_RESPONSE.SSP_RESPONSE_CMD_NOT_KNOWN
+        Dim encryptRes As SSP_COMMAND_RESPONSE = SSP_COMMAND_RESPONSE.COMMAND_NOT_KNOWN
         encryptRes = device.GetDeviceInfo()
-        Dim testConnectionSuccess As Boolean = (encryptRes = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK)
+        Dim testConnectionSuccess As Boolean = (encryptRes = SSP_COMMAND_RESPONSE.OK)
         Return testConnectionSuccess
     End Function
 
@@ -225,14 +225,14 @@ Public Class SSPDeviceSystem
             Me.SetupDeviceLog(sspDevice)
 
             If Not sspDevice.OpenPort(portName) Then
-                returnEnum = DEVICECONNECT_FAILREASON.FAILEDOPENPORT
+                returnEnum = DEVICECONNECT_FAILREASON.UNABLETO_OPENPORT
                 RaiseEvent Inform_CouldNotOpenPort(Me, New ScanDeviceEventArgs(sspDevice))
             End If
 
-            ' This runs even after a port failure, and a failure here replaces FAILEDOPENPORT with
-            ' FAILEDBASICTEST.
+            ' This runs even after a port failure, and a failure here replaces UNABLETO_OPENPORT with
+            ' TEST_FAILED.
             If Not sspDevice.TestConnection() Then
-                returnEnum = DEVICECONNECT_FAILREASON.FAILEDBASICTEST
+                returnEnum = DEVICECONNECT_FAILREASON.TEST_FAILED
                 RaiseEvent Inform_TestConnectionFail(Me, New ScanDeviceEventArgs(sspDevice))
             End If
 
@@ -254,15 +254,15 @@ Public Class SSPDeviceSystem
                     End If
 
                     ' A bad-value reply counts as a supported device, the same as OK.
-                    If encryptRes = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK OrElse encryptRes = SSP_COMMAND_RESPONSE.SSP_RESPONSE_CMD_RECODEPOS_BADVALUE Then
+                    If encryptRes = SSP_COMMAND_RESPONSE.OK OrElse encryptRes = SSP_COMMAND_RESPONSE.PARAMETER_OUT_OF_RANGE Then
                         If encryptSupport Then
-                            returnEnum = DEVICECONNECT_FAILREASON.NONE
+                            returnEnum = DEVICECONNECT_FAILREASON.SUCCESS
                         Else
-                            returnEnum = DEVICECONNECT_FAILREASON.FAILEDENCRYPTTEST
+                            returnEnum = DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION
                         End If
                     Else
                         Console.WriteLine("Reason for unsupported Device Error message: " + encryptRes.ToString)
-                        returnEnum = DEVICECONNECT_FAILREASON.UNSUPPORTEDDEVICE
+                        returnEnum = DEVICECONNECT_FAILREASON.UNSUPPORTED_DEVICE
 
                         RaiseEvent Inform_UnsupportedDevice(Me, New ScanDeviceEventArgs(sspDevice))
                         unsupported = True
@@ -281,26 +281,26 @@ Public Class SSPDeviceSystem
                         ' file name.
                         SetupDeviceLog(sspDevice, True)
                     Else
-                        returnEnum = DEVICECONNECT_FAILREASON.EXTERNALASK
+                        returnEnum = DEVICECONNECT_FAILREASON.USER_CANCELLED
                     End If
                 End If
             Catch ex As Exception
                 ' Any exception while querying is treated like a cancel, so the port is closed
                 ' below.
-                returnEnum = DEVICECONNECT_FAILREASON.EXTERNALASK
+                returnEnum = DEVICECONNECT_FAILREASON.USER_CANCELLED
             End Try
 
             ' Only these two results close the port. Port-open failures, encryption failures and
             ' unsupported devices leave it as it is.
-            If returnEnum = DEVICECONNECT_FAILREASON.FAILEDBASICTEST OrElse returnEnum = DEVICECONNECT_FAILREASON.EXTERNALASK Then
+            If returnEnum = DEVICECONNECT_FAILREASON.TEST_FAILED OrElse returnEnum = DEVICECONNECT_FAILREASON.USER_CANCELLED Then
                 sspDevice.CloseCom()
                 _newDevicePortName = ""
             End If
 
             Return returnEnum
         Catch ex As Exception
-            ' An outer exception returns FAILEDBASICTEST without closing the port.
-            Return DEVICECONNECT_FAILREASON.FAILEDBASICTEST
+            ' An outer exception returns TEST_FAILED without closing the port.
+            Return DEVICECONNECT_FAILREASON.TEST_FAILED
         End Try
     End Function
 
@@ -309,27 +309,27 @@ Public Class SSPDeviceSystem
     End Function
 
     Public Function SetSpectralBuildRevision(ByVal device As DLLDevice.SSPDevice, ByVal buildRevision As UInt16)
-        Return device.SetSpectralBuildRevision(buildRevision) = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK
+        Return device.SetSpectralBuildRevision(buildRevision) = SSP_COMMAND_RESPONSE.OK
     End Function
 
     Public Function SetSCSBuildRevision(ByVal device As DLLDevice.SSPDevice, ByVal buildRevision As UInt16, ByVal deviceByte As Byte)
-        Return device.SetSCSBuildRevision(buildRevision, deviceByte) = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK
+        Return device.SetSCSBuildRevision(buildRevision, deviceByte) = SSP_COMMAND_RESPONSE.OK
     End Function
 
     Public Function SetSpectralPayoutBuildRevision(ByVal device As DLLDevice.SSPDevice, ByVal buildRevision As UInt16)
-        Return device.SetSpectralPayoutBuildRevision(buildRevision) = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK
+        Return device.SetSpectralPayoutBuildRevision(buildRevision) = SSP_COMMAND_RESPONSE.OK
     End Function
 
     Public Function SetNV22SpectralBuildRevision(ByVal device As DLLDevice.SSPDevice, ByVal buildRevision As UInt16)
-        Return device.SetNV22SpectralBuildRevision(buildRevision) = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK
+        Return device.SetNV22SpectralBuildRevision(buildRevision) = SSP_COMMAND_RESPONSE.OK
     End Function
 
     Public Function SetNV11SpectralBuildRevision(ByVal device As DLLDevice.SSPDevice, ByVal buildRevision As Byte)
-        Return device.SetNV11SpectralBuildRevision(buildRevision) = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK
+        Return device.SetNV11SpectralBuildRevision(buildRevision) = SSP_COMMAND_RESPONSE.OK
     End Function
 
     Public Function SetNV400BuildRevision(ByVal device As DLLDevice.SSPDevice, ByVal buildRevision As UInt16, ByVal module_number As Byte, Optional ByVal RCorDock As String = "")
-        Return device.SetNV400BuildRevision(buildRevision, module_number, RCorDock) = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK
+        Return device.SetNV400BuildRevision(buildRevision, module_number, RCorDock) = SSP_COMMAND_RESPONSE.OK
     End Function
 
     Private Sub OnDeviceReconnectedSuccessfully(ByVal device As AttachedSSPDevice)
@@ -348,7 +348,7 @@ Public Class SSPDeviceSystem
             If _attachedDevice IsNot Nothing Then
                 With _attachedDevice
                     ' A device in the reset state is never marked disconnected by this check.
-                    If Not .Device.TestConnection() AndAlso .Device.State <> DEVICE_STATE.DeviceStateReset Then
+                    If Not .Device.TestConnection() AndAlso .Device.State <> DEVICE_STATE.INITIALISING Then
                         ' IsDisconnected is not checked first, so every failing tick raises both
                         ' events again.
                         _attachedDevice.IsDisconnected = True
@@ -496,7 +496,7 @@ Public Class SSPDeviceSystem
             _newDevicePortName = ""
 
             ' ConnectToDevice checks this flag before attaching the device and returns
-            ' EXTERNALASK.
+            ' USER_CANCELLED.
             _cancelAddDevice = True
         End If
     End Sub
