@@ -4,10 +4,11 @@ using System.IO.Ports;
 using System.Runtime.InteropServices;
 using HidLibrary;
 using SharedUtils;
-using SharedEnumsComs;
 
 namespace DLLComs
 {
+	using SharedEnumsComs;
+
 	public class SSP : IDisposable
 	{
 		public delegate void SSPCommsUpdated();
@@ -81,6 +82,8 @@ namespace DLLComs
 		private bool mLogsEnabled;
 
 		private SSPCommandStucture mCommandStructure;
+
+		private SSPCommand mCommand;
 
 		public event SSPCommsUpdated SSPCommsUpdatedEvent;
 
@@ -199,6 +202,7 @@ namespace DLLComs
 			[return: MarshalAs(UnmanagedType.U1)]
 			get
 			{
+				this.ReadPort();
 				return this.mNewResponse;
 			}
 			[param: MarshalAs(UnmanagedType.U1)]
@@ -383,7 +387,7 @@ namespace DLLComs
 			byte[] crcBuffer = new byte[256];
 			if (this.mChecksumLevel != CHECKSUM_LEVEL.chk_16_bit_CRC)
 			{
-				if (this.mChecksumLevel == CHECKSUM_LEVEL.chk_8_bit_simple)
+				if (this.mChecksumLevel == CHECKSUM_LEVEL.chk_8_bit_SUM)
 				{
 					ushort sum = 0;
 					byte length = this.mTransmitDataLength;
@@ -458,7 +462,7 @@ namespace DLLComs
 					{
 						elapsed = Module1.clock() - startTime;
 					}
-					while (!this.mNewResponse && elapsed * 1000 / 1000 < 5000);
+					while (!this.NewResponse && elapsed * 1000 / 1000 < 5000);
 					this.mDataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
 					if (!this.mNewResponse)
 					{
@@ -981,7 +985,7 @@ namespace DLLComs
 			byte[] crcBuffer = new byte[256];
 			if (this.mChecksumLevel != CHECKSUM_LEVEL.chk_16_bit_CRC)
 			{
-				if (this.mChecksumLevel == CHECKSUM_LEVEL.chk_8_bit_simple)
+				if (this.mChecksumLevel == CHECKSUM_LEVEL.chk_8_bit_SUM)
 				{
 					ushort sum = 0;
 					for (int i = 0; i < this.mReceivedPacketLength; i++)
@@ -1132,6 +1136,93 @@ namespace DLLComs
 		}
 
 		/// <summary>
+		/// Takes the command that SendSSPPacket sends next, with its timeout and retry level, and
+		/// for an encrypted command its key.
+		/// </summary>
+		public void Command(SSPCommand spc)
+		{
+			this.mCommand = spc;
+			this.mTimeOut = (ushort)spc.TimeOut;
+			this.mRetry = spc.Retry;
+			if (spc.ESSPCommand)
+			{
+				this.com_ESSPKey = spc.Command_SSPKey;
+			}
+		}
+
+		/// <summary>
+		/// Sends the command given to Command and waits up to its timeout for a reply with a good
+		/// CRC, which ProcessResponse puts in GenericResponse and ResponseDataBuffer. SYNC sets the
+		/// sequence bit, and each reply toggles it. Without a reply the packet goes again with the
+		/// same sequence bit and count, up to the retry level. False when no reply came.
+		/// </summary>
+		[return: MarshalAs(UnmanagedType.U1)]
+		public bool SendSSPPacket()
+		{
+			SSPCommand spc = this.mCommand;
+			byte[] data = new byte[spc.ParameterLength + 1];
+			data[0] = spc.CommandHeader;
+			Array.Copy(spc.ParameterData, 0, data, 1, spc.ParameterLength);
+			if (spc.CommandHeader == 0x11)
+			{
+				this.mSequenceBit = 128;
+			}
+			this.mLastCommandEncrypted = spc.ESSPCommand;
+			int attempt = 0;
+			do
+			{
+				byte address = (byte)(this.mAddress | this.mSequenceBit);
+				byte[] plain = SSPPacket.Frame(address, data);
+				byte[] packet = plain;
+				if (this.mLastCommandEncrypted)
+				{
+					packet = SSPPacket.Frame(address, SSPPacket.Encrypt(data, this.com_ESSPKey, this.mPacketCount));
+					this.mPacketCount++;
+				}
+				this.mSequenceBit = (byte)(this.mSequenceBit ^ 128);
+				this.mSspLog.RecordNumber++;
+				this.mSspLog.CommandName = spc.CommandName;
+				this.mSspLog.Address = this.mAddress;
+				this.mSspLog.TxPacketPlain = SSPPacket.Hex(plain);
+				this.mSspLog.TxPacketEncrypted = SSPPacket.Hex(packet);
+				this.mSspLog.TxDateTime = DateTime.Now;
+				this.mSspLog.TxTimeStamp = DateTime.Now.ToString("HH:mm:ss.fff");
+				this.mTransmitDataBuffer = SSPPacket.Stuff(packet);
+				this.mNewResponse = false;
+				this.mReceivedDataLength = 0;
+				this.CheckPacketStuffed = false;
+				try
+				{
+					this.serialPort.Write(this.mTransmitDataBuffer, 0, this.mTransmitDataBuffer.Length);
+				}
+				catch (Exception)
+				{
+					this.SetForRetry();
+					return false;
+				}
+				int start = Environment.TickCount;
+				while (!this.NewResponse && Environment.TickCount - start < this.mTimeOut)
+				{
+					System.Threading.Thread.Sleep(1);
+				}
+				if (this.mNewResponse)
+				{
+					this.mSspLog.RxDateTime = DateTime.Now;
+					this.mSspLog.RxTimeStamp = DateTime.Now.ToString("HH:mm:ss.fff");
+					this.mSspLog.ReplyTime = (Environment.TickCount - start).ToString();
+					if (this.mLogsEnabled)
+					{
+						this.UpdateSessionLog();
+					}
+					return true;
+				}
+				this.SetForRetry();
+			}
+			while (++attempt < this.mRetry);
+			return false;
+		}
+
+		/// <summary>
 		/// Prepares a command for resending. It flips the sequence bit between 0 and 128. If the
 		/// last command was encrypted, it also steps the packet count back so the resend reuses its
 		/// count. The subtraction wraps from 0 to uint.MaxValue.
@@ -1226,7 +1317,23 @@ namespace DLLComs
 		{
 			if (e.EventType != SerialData.Eof)
 			{
-				SerialPort sp = (SerialPort)sender;
+				this.ReadPort();
+			}
+		}
+
+		/// <summary>
+		/// Handles the bytes waiting in the port. Under Mono DataReceived never fires, so the waits
+		/// for a reply call this through NewResponse; the lock keeps the two from interleaving.
+		/// </summary>
+		private void ReadPort()
+		{
+			lock (this.serialPort)
+			{
+				if (!this.serialPort.IsOpen || this.serialPort.BytesToRead == 0)
+				{
+					return;
+				}
+				SerialPort sp = this.serialPort;
 				if (this.mDataModeSSP == SERIAL_DATA_MODE.SSP_PACKET)
 				{
 					byte[] received = new byte[sp.BytesToRead];

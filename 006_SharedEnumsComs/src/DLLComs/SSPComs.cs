@@ -15,6 +15,16 @@ public class SSPComs
       ssp = new SSP();
    }
 
+   /// <summary>
+   /// Opens the named serial port, or the HID device when the name is "MELMELIN_HID".
+   /// </summary>
+   [return: MarshalAs(UnmanagedType.U1)]
+   public bool OpenPort(string portName)
+   {
+      ssp.SetComName(portName);
+      return ssp.OpenCom();
+   }
+
    [return: MarshalAs(UnmanagedType.U1)]
    public bool ClosePort()
    {

@@ -4,6 +4,8 @@ using System.Linq;
 
 namespace SSPCommandFormat
 {
+    using SSPCommandData = DLLComs.SSPCommandData;
+
     public class SSPCommandStucture
     {
         private int numberOfCommands;
@@ -38,51 +40,51 @@ namespace SSPCommandFormat
             }
         }
 
-        private SSP_COMMAND_GROUP GetCommandGroup(string commandGroup)
+        private SharedEnumsComs.SSP_COMMAND_GROUP GetCommandGroup(string commandGroup)
         {
             // Matching here is exact and case-sensitive, and the caller upper-cases the type
             // first. Unknown names give UNKNOWN, and the defaults below are not taken for them.
-            SSP_COMMAND_GROUP commandGroups = SSP_COMMAND_GROUP.UNKNOWN;
+            SharedEnumsComs.SSP_COMMAND_GROUP commandGroups = SharedEnumsComs.SSP_COMMAND_GROUP.UNKNOWN;
 
             if (commandGroup == "GENERIC")
             {
-                commandGroups = SSP_COMMAND_GROUP.GENERIC;
+                commandGroups = SharedEnumsComs.SSP_COMMAND_GROUP.GENERIC;
             }
             else if ((commandGroup == "BNV") || (commandGroup == "NOTE"))
             {
-                commandGroups = SSP_COMMAND_GROUP.BNV;
+                commandGroups = SharedEnumsComs.SSP_COMMAND_GROUP.BNV;
             }
             else if (commandGroup == "PAYOUT")
             {
-                commandGroups = SSP_COMMAND_GROUP.PAYOUT;
+                commandGroups = SharedEnumsComs.SSP_COMMAND_GROUP.PAYOUT;
             }
             else if ((commandGroup == "KEY") || (commandGroup == "ESSP"))
             {
-                commandGroups = SSP_COMMAND_GROUP.ESSP_KEY;
+                commandGroups = SharedEnumsComs.SSP_COMMAND_GROUP.ESSP_KEY;
             }
             else if (commandGroup == "COIN")
             {
-                commandGroups = SSP_COMMAND_GROUP.COIN;
+                commandGroups = SharedEnumsComs.SSP_COMMAND_GROUP.COIN;
             }
             else if (commandGroup == "BARCODE")
             {
-                commandGroups = SSP_COMMAND_GROUP.BARCODE;
+                commandGroups = SharedEnumsComs.SSP_COMMAND_GROUP.BARCODE;
             }
             else if ((commandGroup == "COMMUNICATION") || (commandGroup == "COMS"))
             {
-                commandGroups = SSP_COMMAND_GROUP.COMMUNICATION;
+                commandGroups = SharedEnumsComs.SSP_COMMAND_GROUP.COMMUNICATION;
             }
             else if (commandGroup == "TEBS")
             {
-                commandGroups = SSP_COMMAND_GROUP.TEBS;
+                commandGroups = SharedEnumsComs.SSP_COMMAND_GROUP.TEBS;
             }
             else if (commandGroup == "TITO")
             {
-                commandGroups = SSP_COMMAND_GROUP.TITO;
+                commandGroups = SharedEnumsComs.SSP_COMMAND_GROUP.TITO;
             }
             else if (commandGroup == "CLOCK")
             {
-                commandGroups = SSP_COMMAND_GROUP.CLOCK;
+                commandGroups = SharedEnumsComs.SSP_COMMAND_GROUP.CLOCK;
             }
 
             return commandGroups;
@@ -159,27 +161,27 @@ namespace SSPCommandFormat
             return supportedDevicesArr;
         }
 
-        private SSP_COMMAND_ACCESS GetSSPCommandAccess(string commandAccess)
+        private SharedEnumsComs.SSP_COMMAND_ACCESS GetSSPCommandAccess(string commandAccess)
         {
             // An unknown or empty access text maps to PUBLIC. Matching ignores case, so "hidden"
             // works.
-            SSP_COMMAND_ACCESS commandAccessLevel = SSP_COMMAND_ACCESS.PUBLIC;
+            SharedEnumsComs.SSP_COMMAND_ACCESS commandAccessLevel = SharedEnumsComs.SSP_COMMAND_ACCESS.PUBLIC;
 
             if (commandAccess.ToUpper() == "PUBLIC")
             {
-                commandAccessLevel = SSP_COMMAND_ACCESS.PUBLIC;
+                commandAccessLevel = SharedEnumsComs.SSP_COMMAND_ACCESS.PUBLIC;
             }
             else if (commandAccess.ToUpper() == "INTERNAL")
             {
-                commandAccessLevel = SSP_COMMAND_ACCESS.INTERNAL;
+                commandAccessLevel = SharedEnumsComs.SSP_COMMAND_ACCESS.INTERNAL;
             }
             else if (commandAccess.ToUpper() == "HIDDEN")
             {
-                commandAccessLevel = SSP_COMMAND_ACCESS.HIDDEN;
+                commandAccessLevel = SharedEnumsComs.SSP_COMMAND_ACCESS.HIDDEN;
             }
             else if (commandAccess.ToUpper() == "DEPRECATED")
             {
-                commandAccessLevel = SSP_COMMAND_ACCESS.DEPRECATED;
+                commandAccessLevel = SharedEnumsComs.SSP_COMMAND_ACCESS.DEPRECATED;
             }
 
             return commandAccessLevel;
@@ -319,7 +321,7 @@ namespace SSPCommandFormat
                                 }
                                 else if ((line).Contains("<BigEndian>") == true)
                                 {
-                                    msspCommandData[numberOfCommands].Endian = ENDIANNESS.BIG;
+                                    msspCommandData[numberOfCommands].Endian = SharedEnumsComs.ENDIANNESS.BIG;
                                 }
                                 else if ((line).Contains("<EncryptionRequired>") == true)
                                 {
@@ -368,7 +370,7 @@ namespace SSPCommandFormat
                                     // A DEPRECATED or HIDDEN access level also sets Hidden. Hidden
                                     // is never cleared here, so only the default of SSPCommandData
                                     // applies otherwise.
-                                    if ((msspCommandData[numberOfCommands].Access == SSP_COMMAND_ACCESS.DEPRECATED) || (msspCommandData[numberOfCommands].Access == SSP_COMMAND_ACCESS.HIDDEN))
+                                    if ((msspCommandData[numberOfCommands].Access == SharedEnumsComs.SSP_COMMAND_ACCESS.DEPRECATED) || (msspCommandData[numberOfCommands].Access == SharedEnumsComs.SSP_COMMAND_ACCESS.HIDDEN))
                                     {
                                         msspCommandData[numberOfCommands].Hidden = true;
                                     }

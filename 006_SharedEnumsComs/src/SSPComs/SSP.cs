@@ -2,10 +2,12 @@ using System;
 using System.IO;
 using System.IO.Ports;
 using HidLibrary;
-using MELMELINEnc;
+using DLLComs;
 
 namespace SSPComs
 {
+    using SharedEnumsComs;
+
     public class SSP : IDisposable
     {
         private byte[] mTBuffer;
@@ -43,6 +45,7 @@ namespace SSPComs
         private HidDevice mHid;
         private bool mUseHid;
         private bool mCCpacketlengthdivide;
+        private DLLComs.SSPCommand mCommand;
 
         private bool OpenhidPort()
         {
@@ -88,40 +91,56 @@ namespace SSPComs
             {
                 return;
             }
-            SerialPort port = (SerialPort)sender;
-            if (mDataModeSSP == SERIAL_DATA_MODE.SSP_PACKET)
+            ReadPort();
+        }
+
+        /// <summary>
+        /// Handles the bytes waiting in the port. Under Mono DataReceived never fires, so the waits
+        /// for a reply call this through NewResponse; the lock keeps the two from interleaving.
+        /// </summary>
+        private void ReadPort()
+        {
+            lock (serialPort)
             {
-                byte[] data = new byte[port.BytesToRead];
-                port.Read(data, 0, data.Length);
-                if (!ProcessResponse(data))
+                if (!serialPort.IsOpen || serialPort.BytesToRead == 0)
                 {
                     return;
                 }
-            }
-            if (mDataModeSSP == SERIAL_DATA_MODE.BULK_DATA)
-            {
-                byte count = (byte)port.BytesToRead;
-                mResponseDataLength = count;
-                port.Read(mResponseDataBuffer, 0, count);
-                mNewResponse = true;
-            }
-            if (mDataModeSSP == SERIAL_DATA_MODE.DUMP_RX)
-            {
-                int count = port.BytesToRead;
-                if ((uint)((int)mDumpBytesRecieved + count) <= mNumberOfDumpBytes)
+                SerialPort port = serialPort;
+                if (mDataModeSSP == SERIAL_DATA_MODE.SSP_PACKET)
                 {
-                    port.Read(mDumpDataBuffer, (int)mDumpBytesRecieved, count);
+                    byte[] data = new byte[port.BytesToRead];
+                    port.Read(data, 0, data.Length);
+                    if (!ProcessResponse(data))
+                    {
+                        return;
+                    }
                 }
-                else
+                if (mDataModeSSP == SERIAL_DATA_MODE.BULK_DATA)
                 {
-                    port.DiscardInBuffer();
-                }
-                mDumpBytesRecieved = (uint)count + mDumpBytesRecieved;
-                if (mDumpBytesRecieved >= mNumberOfDumpBytes)
-                {
-                    serialPort.BaudRate = 9600;
-                    mDataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
+                    byte count = (byte)port.BytesToRead;
+                    mResponseDataLength = count;
+                    port.Read(mResponseDataBuffer, 0, count);
                     mNewResponse = true;
+                }
+                if (mDataModeSSP == SERIAL_DATA_MODE.DUMP_RX)
+                {
+                    int count = port.BytesToRead;
+                    if ((uint)((int)mDumpBytesRecieved + count) <= mNumberOfDumpBytes)
+                    {
+                        port.Read(mDumpDataBuffer, (int)mDumpBytesRecieved, count);
+                    }
+                    else
+                    {
+                        port.DiscardInBuffer();
+                    }
+                    mDumpBytesRecieved = (uint)count + mDumpBytesRecieved;
+                    if (mDumpBytesRecieved >= mNumberOfDumpBytes)
+                    {
+                        serialPort.BaudRate = 9600;
+                        mDataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
+                        mNewResponse = true;
+                    }
                 }
             }
         }
@@ -565,7 +584,11 @@ namespace SSPComs
 
         public bool NewResponse
         {
-            get { return mNewResponse; }
+            get
+            {
+                ReadPort();
+                return mNewResponse;
+            }
             set { mNewResponse = value; }
         }
 
@@ -685,7 +708,7 @@ namespace SSPComs
                 do
                 {
                     elapsed = Environment.TickCount - start;
-                } while (!mNewResponse && elapsed < 5000);
+                } while (!NewResponse && elapsed < 5000);
                 mDataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                 if (mNewResponse)
                 {
@@ -734,6 +757,29 @@ namespace SSPComs
         public void SetComName(string comName)
         {
             serialPort.PortName = comName;
+        }
+
+        public bool OpenCom()
+        {
+            try
+            {
+                // The port name "MELMELIN_HID" selects the HID device named by HidPortName.
+                if (serialPort.PortName == "MELMELIN_HID")
+                {
+                    mUseHid = OpenhidPort();
+                    return mUseHid;
+                }
+                if (!serialPort.IsOpen)
+                {
+                    serialPort.Open();
+                }
+                mUseHid = false;
+                return true;
+            }
+            catch (Exception)
+            {
+                return false;
+            }
         }
 
         public bool CloseCom()
@@ -856,6 +902,91 @@ namespace SSPComs
                 mDataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
             }
             return true;
+        }
+
+        /// <summary>
+        /// Takes the command that SendSSPPacket sends next, with its timeout and retry level, and
+        /// for an encrypted command its key.
+        /// </summary>
+        public void Command(DLLComs.SSPCommand spc)
+        {
+            mCommand = spc;
+            mTimeOut = (ushort)spc.TimeOut;
+            mRetry = spc.Retry;
+            if (spc.ESSPCommand)
+            {
+                mESSPKey = spc.Command_SSPKey;
+            }
+        }
+
+        /// <summary>
+        /// Sends the command given to Command and waits up to its timeout for a reply with a good
+        /// CRC, which ProcessResponse puts in GenericResponse and ResponseDataBuffer. SYNC sets the
+        /// sequence bit, and each reply toggles it. Without a reply the packet goes again with the
+        /// same sequence bit and count, up to the retry level. False when no reply came.
+        /// </summary>
+        public bool SendSSPPacket()
+        {
+            byte[] data = new byte[mCommand.ParameterLength + 1];
+            data[0] = mCommand.CommandHeader;
+            Array.Copy(mCommand.ParameterData, 0, data, 1, mCommand.ParameterLength);
+            if (mCommand.CommandHeader == 0x11)
+            {
+                mSequenceBit = 128;
+            }
+            mLastCommandEncrypted = mCommand.ESSPCommand;
+            int attempt = 0;
+            do
+            {
+                byte address = (byte)(mAddress | mSequenceBit);
+                byte[] plain = SSPPacket.Frame(address, data);
+                byte[] packet = plain;
+                if (mLastCommandEncrypted)
+                {
+                    packet = SSPPacket.Frame(address, SSPPacket.Encrypt(data, mESSPKey, mPacketCount));
+                    mPacketCount++;
+                }
+                mSequenceBit = (byte)(mSequenceBit ^ 128);
+                mSspLog.RecordNumber++;
+                mSspLog.CommandName = mCommand.CommandName;
+                mSspLog.Address = mAddress;
+                mSspLog.TxPacketPlain = SSPPacket.Hex(plain);
+                mSspLog.TxPacketEncrypted = SSPPacket.Hex(packet);
+                mSspLog.TxDateTime = DateTime.Now;
+                mSspLog.TxTimeStamp = DateTime.Now.ToString("HH:mm:ss.fff");
+                mTransmitDataBuffer = SSPPacket.Stuff(packet);
+                mNewResponse = false;
+                mReceivedDataLength = 0;
+                CheckPacketStuffed = false;
+                try
+                {
+                    serialPort.Write(mTransmitDataBuffer, 0, mTransmitDataBuffer.Length);
+                }
+                catch (Exception)
+                {
+                    SetForRetry();
+                    return false;
+                }
+                int start = Environment.TickCount;
+                while (!NewResponse && Environment.TickCount - start < mTimeOut)
+                {
+                    System.Threading.Thread.Sleep(1);
+                }
+                if (mNewResponse)
+                {
+                    mSspLog.RxDateTime = DateTime.Now;
+                    mSspLog.RxTimeStamp = DateTime.Now.ToString("HH:mm:ss.fff");
+                    mSspLog.ReplyTime = (Environment.TickCount - start).ToString();
+                    if (mEnableLogs)
+                    {
+                        UpdateSessionLog();
+                    }
+                    return true;
+                }
+                SetForRetry();
+            }
+            while (++attempt < mRetry);
+            return false;
         }
 
         public void SetForRetry()

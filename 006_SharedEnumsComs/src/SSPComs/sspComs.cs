@@ -6,6 +6,8 @@ using System.Runtime.InteropServices;
 
 namespace SSPComs
 {
+    using SharedEnumsComs;
+
     /// <summary>
     /// Wraps one SSP instance; SendCommand copies its reply into the caller's SSPCommand and then
     /// raises NewCommandSentEvent.
@@ -18,6 +20,16 @@ namespace SSPComs
         public sspComs()
         {
             ssp = new SSP();
+        }
+
+        /// <summary>
+        /// Opens the named serial port, or the HID device when the name is "MELMELIN_HID".
+        /// </summary>
+        [return: MarshalAs(UnmanagedType.U1)]
+        public bool OpenPort(string portName)
+        {
+            ssp.SetComName(portName);
+            return ssp.OpenCom();
         }
 
         [return: MarshalAs(UnmanagedType.U1)]
