@@ -154,7 +154,7 @@ Public Class AddDeviceFrm
                         Dim resp As SSP_COMMAND_RESPONSE = connectedDevice.GetDeviceInfo()
                         ' Any reply other than CMD_OK marks the device as partial, but it is still
                         ' added.
-                        partialDevice = (resp <> SSP_COMMAND_RESPONSE.CMD_OK)
+                        partialDevice = (resp <> SSP_COMMAND_RESPONSE.OK)
 
                         If (encryptedPassed = False) Then
                             ZALTARO_Interface.Utilities.ChangeForecolor(lblStatus, Color.Red)

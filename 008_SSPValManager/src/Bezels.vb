@@ -1,5 +1,7 @@
 Imports SSPComs
 
+Namespace ZALTARO_Interface
+
 ''' <summary>
 ''' Enabled is index 0 and Disabled index 1; GetBezelsFromDevice reads them by position, so this
 ''' order must stay.
@@ -67,7 +69,7 @@ Public Class Bezels
             device.SspCommand.ParameterData(3) = &H1F
 
             If gDeviceSystem.AttachedDevice.SendCommand(device.SspCommand) Then
-                If device.SspCommand.GenericResponse = SSPResponses.CMD_OK Then
+                If device.SspCommand.GenericResponse = SSP_COMMAND_RESPONSE.OK Then
                     ''=== [ENABLED COLOUR]
                     rcvEnabledBezelColour = New BezelColour(device.SspCommand.ResponseData(tempEnabledBezel.RedOffset), device.SspCommand.ResponseData(tempEnabledBezel.GreenOffset), device.SspCommand.ResponseData(tempEnabledBezel.BlueOffset))
                     ''=== [ENABLED COLOUR]
@@ -189,3 +191,5 @@ Public Class Bezels
     End Sub
 
 End Class
+
+End Namespace

@@ -385,7 +385,7 @@ Public Class CC1VirtualHopperOptions
       Dim result As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())
       result = If(response Is Nothing, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()), CType(response, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())))
       ' The cached route text on the device object changes only when the device answers CMD_OK.
-      If result.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.CMD_OK Then
+      If result.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
          device.Route(channelIndex) = If(routeNewValue = 0, "Payout", "Cashbox")
       End If
       device = Nothing
@@ -571,7 +571,7 @@ Public Class CC1VirtualHopperOptions
       Dim response = device.ReadDataEXP(SharedEnumsComs.SSP_EXP_COMMAND.READ_EE, 23)
       Dim readCc1QR As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())
       readCc1QR = If(response Is Nothing, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()), CType(response, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())))
-      If readCc1QR.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.CMD_OK Then
+      If readCc1QR.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
          Array.Resize(data, device.SSPCommand.ResponseDataLength)
          Array.Copy(device.SSPCommand.ResponseData, data, device.SSPCommand.ResponseDataLength)
       End If

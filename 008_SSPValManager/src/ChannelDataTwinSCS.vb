@@ -784,7 +784,7 @@ Public Class ChannelDataTwinSCS
 
             Dim commandAndResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = result
 
-            If commandAndResponse.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.CMD_OK Then
+            If commandAndResponse.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
                 ' Only the first reply byte is used. UpdateDisplay maps 0 to Master and 1 to
                 ' Slave.
                 GetPayInRoute = commandAndResponse.Value(0)
@@ -846,7 +846,7 @@ Public Class ChannelDataTwinSCS
 
             Dim commandAndResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = result
 
-            If commandAndResponse.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.CMD_OK Then
+            If commandAndResponse.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
 
                 Dim cmdRespData() As Byte = commandAndResponse.Value
                 Console.WriteLine("cmdRespData(0) " & cmdRespData(0).ToString)

@@ -541,7 +541,7 @@ Partial Public Class CommandsTabReForm
     commandToSend.ESSPCommand = selectedCommand.EncryptionRequired Or chkForceEncryption.Checked
     commandToSend.ParameterData = parameters.ToArray
 
-    Dim deviceComs As SSPComs = CType(VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SSPComs
+    Dim deviceComs As DLLComs.SSPComs = CType(VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SSPComs
     Dim paramLength As Integer = parameters.Count
     Dim parameterBytes As New List(Of String)
 
@@ -574,7 +574,7 @@ Partial Public Class CommandsTabReForm
                                                                        SendCommand(commandToSend)
                                                                        CType(VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SSPComs.SetAddress(CByte(My.Settings.lastConnectedAddress))
                                                                        Dim response As SharedEnumsComs.SSP_COMMAND_RESPONSE = commandToSend.GenericResponse
-                                                                       If commandToSend.GenericResponse = SharedEnumsComs.SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK Then
+                                                                       If commandToSend.GenericResponse = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
                                                                          Dim commandEnum As SharedEnumsComs.SSP_COMMAND = commandToSend.CommandHeader
                                                                          If Convert.ToInt32(headerCode) = 89 OrElse Convert.ToInt32(headerCode) = 82 Then 'Reset Counters Or Set Denominiation Level
                                                                            VMGlobals.gDeviceSystem.AttachedDevice.Device.SH4_coins2Box = 0
@@ -633,7 +633,7 @@ Partial Public Class CommandsTabReForm
   ''' <param name="sentCommand"></param>
   ''' <param name="deviceComs"></param>
   ''' <remarks></remarks>
-  Private Sub UpdateLog(selectedCommand As SSPCommandData, sentCommand As SSPCommand, deviceComs As SSPComs)
+  Private Sub UpdateLog(selectedCommand As SSPCommandData, sentCommand As SSPCommand, deviceComs As DLLComs.SSPComs)
     If (Me.InvokeRequired = True) Then
       Me.Invoke(New method(Sub() UpdateLog(selectedCommand, sentCommand, deviceComs)))
       Return
@@ -918,3 +918,8 @@ Partial Public Class CommandsTabReForm
   End Sub
 
 End Class
+
+''' <summary>
+''' A method with no arguments, run on the UI thread through Invoke.
+''' </summary>
+Public Delegate Sub method()

@@ -2,6 +2,8 @@ Imports SSPComs
 Imports ISOCurrency
 Imports SSPValManagerLogic
 
+Namespace ZALTARO_Interface
+
 Public Class CommonUtilities
 
     Public Shared Function GetDenominationValue(channelIndex As Integer) As Integer
@@ -186,3 +188,5 @@ Public Class CommonUtilities
     End Sub
 
 End Class
+
+End Namespace

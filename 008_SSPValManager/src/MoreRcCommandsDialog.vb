@@ -15,7 +15,7 @@ Public Class MoreRcCommandsDialog
         ' wait.
         resetResult = CType(attachedDevice.SendSSPCommand(SSP_COMMAND.RESET), KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte())).Key
         Select Case resetResult
-            Case SSP_COMMAND_RESPONSE.COMMAND_OK
+            Case SSP_COMMAND_RESPONSE.OK
             Case Else
                 MessageBox.Show(resetResult.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
@@ -31,7 +31,7 @@ Public Class MoreRcCommandsDialog
             Dim serialNumberKnownGood As UInt32 = attachedDevice.SerialNumber
             Dim deviceTypeKnownGood As String = attachedDevice.DeviceType
             Dim deviceCodeKnownGood As SharedEnums.DEVICE_CODE = attachedDevice.DeviceCode
-            If attachedDevice.GetDeviceInfo = SSP_COMMAND_RESPONSE.COMMAND_OK Then
+            If attachedDevice.GetDeviceInfo = SSP_COMMAND_RESPONSE.OK Then
                 If IsSameDeviceAttached(serialNumberKnownGood, deviceTypeKnownGood, deviceCodeKnownGood) Then
                     MessageBox.Show("Replenishment Cassette Mode set to Replenish", "SUCCESS", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Else

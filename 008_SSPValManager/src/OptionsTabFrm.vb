@@ -94,9 +94,9 @@ Partial Public Class OptionsTabFrm
     ''' RaiseEvent on an event with no handlers does nothing, so the form works even when no
     ''' subscriber is attached.
     ''' </summary>
-    Public Event e_DisconnectEvent As e_DisconnectEventEventHandler
+    Public Event e_DisconnectEvent As ZALTARO_Interface.OptionsTabFunctions.e_DisconnectEventEventHandler
 
-    Public Event e_OptionSetSuccess As e_OptionSetSuccessEventHandler
+    Public Event e_OptionSetSuccess As ZALTARO_Interface.OptionsTabFunctions.e_OptionSetSuccessEventHandler
 
 #End Region
 

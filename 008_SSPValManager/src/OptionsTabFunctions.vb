@@ -68,7 +68,7 @@ Public Class OptionsTabFunctions
 
         gDeviceSystem.AttachedDevice.SSPDevice.GetDeviceInfo()
         ' Only the setup reply decides the outcome; the GetDeviceInfo result is not checked.
-        If (gDeviceSystem.AttachedDevice.SSPDevice.GetDeviceSetup() = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK) Then
+        If (gDeviceSystem.AttachedDevice.SSPDevice.GetDeviceSetup() = SSP_COMMAND_RESPONSE.OK) Then
             ReloadOptions()
         Else
             OnDeviceIncorrectReply(gDeviceSystem.AttachedDevice.SSPDevice.SspCommand.GenericResponse)
@@ -96,7 +96,7 @@ Public Class OptionsTabFunctions
             ' This runs after the optional SetLastInterface, which coin hoppers never receive.
             AttachedSSPDevice.GetInterfaces(gDeviceSystem.AttachedDevice.SSPDevice)
 
-            If .SetOptionChanges(.InterfaceOptions) = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK Then
+            If .SetOptionChanges(.InterfaceOptions) = SSP_COMMAND_RESPONSE.OK Then
                 If doInterfaceChange Then
                     ' ChangeInterface reports its own failures. The reset and reconnect below run
                     ' whatever happens inside it.
@@ -134,7 +134,7 @@ Public Class OptionsTabFunctions
 
             AttachedSSPDevice.GetInterfaces(gDeviceSystem.AttachedDevice.SSPDevice)
 
-            If .SetOptionChanges(.InterfaceOptions) = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK Then
+            If .SetOptionChanges(.InterfaceOptions) = SSP_COMMAND_RESPONSE.OK Then
                 If doInterfaceChange Then
                     ChangeInterface()
                     System.Threading.Thread.Sleep(1000)
@@ -172,7 +172,7 @@ Public Class OptionsTabFunctions
         Dim interFaceOK As SSP_COMMAND_RESPONSE
         With gDeviceSystem.AttachedDevice.SSPDevice
 
-            interFaceOK = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK
+            interFaceOK = SSP_COMMAND_RESPONSE.OK
 
             ' For these three device codes no change-on-restart request is sent, and
             ' SetLastInterface success is judged against response value 1 instead of
@@ -183,7 +183,7 @@ Public Class OptionsTabFunctions
                 ' The reply to &HAA is not checked; only the &H55 request can abort the change.
                 .SetInterfaceChangeOnRestart(&HAA) 'use the device limits on device protocol
 
-                If .SetInterfaceChangeOnRestart(&H55) <> SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK Then 'Set the interface change request with no requested channels
+                If .SetInterfaceChangeOnRestart(&H55) <> SSP_COMMAND_RESPONSE.OK Then 'Set the interface change request with no requested channels
                     OnDeviceIncorrectReply(gDeviceSystem.AttachedDevice.SSPDevice.SspCommand.GenericResponse)
                     Exit Sub
                 End If
@@ -204,7 +204,7 @@ Public Class OptionsTabFunctions
 
     Public Sub SendCardPin(ByVal cardPin As String)
 
-        If gDeviceSystem.AttachedDevice.SSPDevice.SetCardPinKey(cardPin) = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK Then
+        If gDeviceSystem.AttachedDevice.SSPDevice.SetCardPinKey(cardPin) = SSP_COMMAND_RESPONSE.OK Then
             OnCardPinSetSuccess()
         Else
             OnDeviceIncorrectReply(gDeviceSystem.AttachedDevice.SSPDevice.SspCommand.GenericResponse)

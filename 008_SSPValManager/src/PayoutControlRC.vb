@@ -87,7 +87,7 @@ Public Class PayoutControlRC
                 Exit Function
             End If
 
-            If respIn.Key = SSP_COMMAND_RESPONSE.CMD_OK Then
+            If respIn.Key = SSP_COMMAND_RESPONSE.OK Then
                 Return True
             End If
 

@@ -97,7 +97,7 @@ Public Class PayoutControlStandard
             End If
 
             ' Do standard payout
-            If (_result.Key = SSP_COMMAND_RESPONSE.CMD_OK) Then Return True
+            If (_result.Key = SSP_COMMAND_RESPONSE.OK) Then Return True
 
             ' The reason is the description of the first response byte read as a PAYOUT_RESPONSE,
             ' with underscores shown as spaces.

@@ -49,7 +49,7 @@ Public Class ReplenishControlRC
 
         Select Case response.Key
 
-            Case SSP_COMMAND_RESPONSE.CMD_OK
+            Case SSP_COMMAND_RESPONSE.OK
 
                 ' Only the first open form named "RunTabFrmNew" is told about the replenish.
                 For Each frm As RunTabFrmNew In Application.OpenForms.OfType(Of RunTabFrmNew)()

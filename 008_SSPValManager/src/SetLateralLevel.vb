@@ -74,7 +74,7 @@ Public Class SetLateralLevel
          Dim cmdResp As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SendSSPCommand(SharedEnumsComs.SSP_COMMAND.GET_DENOMINATION_LEVEL, cmdData)
 
          ' if command successful
-         If (cmdResp.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK) Then
+         If (cmdResp.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK) Then
             Dim respData() As Byte = cmdResp.Value
             Console.WriteLine("cmdRespData(0) " & respData(0).ToString)
             Console.WriteLine("cmdRespData(1) " & respData(1).ToString)

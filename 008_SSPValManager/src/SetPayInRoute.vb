@@ -42,7 +42,7 @@ Public Class SetPayInRoute
                             New KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()),
                             CType(tResponse, KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte())))
 
-      If tResponseKvp.Key = SSP_COMMAND_RESPONSE.RESPONSE_OK Then
+      If tResponseKvp.Key = SSP_COMMAND_RESPONSE.OK Then
         ' The first response byte is the route (0 Master, 1 Slave); -1 remains when the call
         ' fails.
         tReturnRoute = CInt(tResponseKvp.Value(0))

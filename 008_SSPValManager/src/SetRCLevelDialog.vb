@@ -41,7 +41,7 @@ Public Class SetRCLevelDialog
             comData(1) = lvlBytes(1)
             Dim response As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = DeviceLib.SendSSPCommand_ENCRYPT(sspCommand, comData)
             Dim commandResponse = response.Key
-            If commandResponse <> SharedEnumsComs.SSP_COMMAND_RESPONSE.RESP_OK Then
+            If commandResponse <> SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
                 MessageBox.Show(commandResponse.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If

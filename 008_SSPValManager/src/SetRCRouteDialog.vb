@@ -56,7 +56,7 @@ Public Class SetRCRouteDialog
 
             ' A refused command leaves the dialog open and skips the counter refresh, so the user
             ' can pick again.
-            If Not setRouteResponse = SharedEnumsComs.SSP_COMMAND_RESPONSE.CMD_OK Then
+            If Not setRouteResponse = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
                 MessageBox.Show(setRouteResponse.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If

@@ -29,7 +29,7 @@ Public Class SetTwinMode
             response = mycmnd.SendSSPCommand(SSP_COMMAND.SSP_CMD_MELMELIN_SSP_COMMAND, outBuf)
 
             '   Check device received command OK
-            If (response.Key = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK) Then
+            If (response.Key = SSP_COMMAND_RESPONSE.OK) Then
                 System.Console.WriteLine("Get Twin Mode Successful")
             Else
                 System.Console.WriteLine("Could not Get Twin Mode " & "")
@@ -133,7 +133,7 @@ Public Class SetTwinMode
             response = mycmnd.SendSSPCommand(SSP_COMMAND.SSP_CMD_MELMELIN_SSP_COMMAND, outBuf)
 
             '   Check device received command OK
-            If (response.Key = SSP_COMMAND_RESPONSE.SSP_RESPONSE_OK) Then
+            If (response.Key = SSP_COMMAND_RESPONSE.OK) Then
 
                 System.Console.WriteLine("Twin Mode Set Successfully")
                 ' Only a successful set reports OK to the caller; failures keep the form open.

@@ -118,7 +118,7 @@ Public Class TEBSTabFrm
         ' The device read runs off the UI thread so the modal notice can be shown while it runs.
         Dim noteThread As New Threading.Thread(Sub()
 
-                                                   If ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.GetTEBSTransactionData = SSP_RESPONSE.SSP_RESPONSE_OK Then
+                                                   If ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.GetTEBSTransactionData = SSP_COMMAND_RESPONSE.OK Then
                                                        ' The old records are cleared only on an OK
                                                        ' response, so a failed read keeps what was shown.
                                                        _transactionData.Clear()

@@ -1,5 +1,7 @@
 Imports System.Drawing.Drawing2D
 
+Namespace ZALTARO_Interface
+
 Public Class TabPadding
     Inherits NativeWindow
     Private Const WM_PAINT As Integer = 15
@@ -55,3 +57,5 @@ Public Class TabPadding
     End Sub
 
 End Class
+
+End Namespace

@@ -63,8 +63,7 @@ Public Class OptionsTabFunctions
     Public Sub ReloadOptionsFromDevice()
         Dim gioRsp As SharedEnumsComs.SSP_COMMAND_RESPONSE
         gioRsp = VMGlobals.gDeviceSystem.AttachedDevice.Device.GetDeviceInfo()
-        ' A response carrying warning info still counts as a successful read.
-        If gioRsp = eSSPCommandResponse.CMD_OK OrElse gioRsp = eSSPCommandResponse.SSP_RESPONSE_WITH_WARNING_INFO Then
+        If gioRsp = SSP_COMMAND_RESPONSE.OK Then
             ReloadOptions()
         Else
             OnDeviceIncorrectReply(VMGlobals.gDeviceSystem.AttachedDevice.Device.SSPCommand.GenericResponse)
@@ -95,7 +94,7 @@ Public Class OptionsTabFunctions
         ' This pause and the one after success block the calling thread, for up to 4 s in total.
         System.Threading.Thread.Sleep(2000)
 
-        If device.SetESSPKey(UI_ESSPKey) = eSSPCommandResponse.CMD_OK Then
+        If device.SetESSPKey(UI_ESSPKey) = SSP_COMMAND_RESPONSE.OK Then
             ' The stored key is updated only after the device accepts the new key.
             device.NewKeys.SetSSPDeviceKey(UI_ESSPKey)
             eSSPKeySetSuccess = True
@@ -113,7 +112,7 @@ Public Class OptionsTabFunctions
 
             giorsp = device.SetOptionChanges(device.InterfaceOptions)
 
-            If giorsp = eSSPCommandResponse.CMD_OK Then
+            If giorsp = SSP_COMMAND_RESPONSE.OK Then
                 sendOptionsSuccessful = True
             Else
                 OnDeviceIncorrectReply(device.SSPCommand.GenericResponse)
@@ -197,7 +196,7 @@ Public Class OptionsTabFunctions
         Dim generr As SharedEnumsComs.SSP_COMMAND_RESPONSE
         generr = VMGlobals.gDeviceSystem.AttachedDevice.Device.SetInterface(interfaceName2chg2)
 
-        If generr = eSSPCommandResponse.CMD_OK Then
+        If generr = SSP_COMMAND_RESPONSE.OK Then
             ' IsInSSP is cleared only when the device accepted a switch away from SSP.
             If interfaceName2chg2 <> "SSP" Then
                 MessageBox.Show(String.Format("Options set successfully and validator interface changed. Device will restart in {0}.", interfaceName2chg2), _
@@ -215,7 +214,7 @@ Public Class OptionsTabFunctions
     End Sub
 
     Public Sub SendCardPin(ByVal cardPin As String)
-        If VMGlobals.gDeviceSystem.AttachedDevice.Device.SetCardPinKey(cardPin) = eSSPCommandResponse.CMD_OK Then
+        If VMGlobals.gDeviceSystem.AttachedDevice.Device.SetCardPinKey(cardPin) = SSP_COMMAND_RESPONSE.OK Then
             OnCardPinSetSuccess()
         Else
             OnDeviceIncorrectReply(VMGlobals.gDeviceSystem.AttachedDevice.Device.SSPCommand.GenericResponse)

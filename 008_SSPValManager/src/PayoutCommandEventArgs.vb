@@ -1,0 +1,18 @@
+''' <summary>
+''' Carries the payout request that a payout control raises for the run tab to send.
+''' </summary>
+Public Class PayoutCommandEventArgs
+    Inherits EventArgs
+
+    Private _request As DLLDevice.NewSystemRequest
+
+    Public ReadOnly Property Request As DLLDevice.NewSystemRequest
+        Get
+            Return _request
+        End Get
+    End Property
+
+    Public Sub New(ByVal pRequest As DLLDevice.NewSystemRequest)
+        _request = pRequest
+    End Sub
+End Class
