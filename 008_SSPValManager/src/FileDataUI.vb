@@ -63,6 +63,24 @@ Public Class FileDataUI
         RefreshUIData()
     End Sub
 
+    ''' <summary>
+    ''' Shows the library item's file details in the value labels.
+    ''' </summary>
+    Private Sub RefreshUIData()
+        If _firmwareLibraryItem Is Nothing Then Return
+        With _firmwareLibraryItem
+            lblSupportValidatorText.Text = .ValidatorName
+            lblFilenameText.Text = .FileNameShort
+            wlblFileLocation.Text = .FileLocation
+            lblFirmwareVersionValue.Text = .FirmwareVersion
+            lblIssueNumberValue.Text = .FirmwareIssue
+            lblDatasetFullText.Text = .DatasetFull
+            lblCurrenciesList.Text = .Currencies
+            lblInterfacesList.Text = .Interfaces
+            lblUserModifiedText.Text = .UserModified
+        End With
+    End Sub
+
     Public Function GetFirmwareVersion()
         ' Requires an item to be set; after ClearItem this throws.
         Return LibraryItem.FirmwareVersion

@@ -581,4 +581,80 @@ Partial Public Class OptionsTabFrm
 
 #End Region
 
+#Region " Members the other parts call "
+
+    ''' <summary>
+    ''' The option shown in a row of dgvOptions. The row's Tag holds the option's position in the
+    ''' selected interface's Options (rows are sorted by name); rows without one give Nothing.
+    ''' </summary>
+    Private Function GetProductOption(rowIndex As Integer) As DLLDevice.ProductOption
+        If rowIndex < 0 OrElse rowIndex >= dgvOptions.Rows.Count OrElse dgvOptions.Rows(rowIndex).Tag Is Nothing OrElse dgvInterfaces.SelectedRows.Count = 0 Then Return Nothing
+        Dim interfaceName As String = dgvInterfaces.SelectedRows(0).Cells(0).Value
+        Return VMGlobals.gDeviceSystem.AttachedDevice.Device.InterfaceOption(interfaceName).Options(CInt(dgvOptions.Rows(rowIndex).Tag))
+    End Function
+
+    ''' <summary>
+    ''' False while an option cell failed validation or still shows an "Invalid" value.
+    ''' </summary>
+    Private Function CanApplyChanges() As Boolean
+        If _invalidState Then Return False
+        For Each row As DataGridViewRow In dgvOptions.Rows
+            If row.Cells.Count > 1 AndAlso CStr(row.Cells(1).Value) IsNot Nothing AndAlso CStr(row.Cells(1).Value).StartsWith("Invalid") Then Return False
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' A row for one option: its name, with the description as tooltip, and the value cell that
+    ''' OptionsTabGridFactory makes for the option's type.
+    ''' </summary>
+    Private Function CreateOption(po As DLLDevice.ProductOption, interfaceName As String) As DataGridViewRow
+        Dim row As New DataGridViewRow()
+        row.Cells.Add(New DataGridViewTextBoxCell() With {.Value = po.Name, .ToolTipText = po.Description})
+        row.Cells.Add(New OptionsTabGridFactory().GetOptionCell(po, interfaceName))
+        Return row
+    End Function
+
+    ''' <summary>
+    ''' The CC1 virtual hopper settings exist on the NV9 and NV200 families.
+    ''' </summary>
+    Private Function IsSupportedCC1Device() As Boolean
+        Dim code = VMGlobals.gDeviceSystem.AttachedDevice.DeviceCode
+        Return CommonMethods.IsNV200FTree(code) OrElse CommonMethods.IsNV9FTree(code)
+    End Function
+
+    ''' <summary>
+    ''' Shows a bezel colour in the preview panel and, with updateControls, in the sliders and
+    ''' number boxes too.
+    ''' </summary>
+    Private Sub SetBezelColourOnUI(colour As ZALTARO_Interface.BezelColour, Optional mode As BezelMode = BezelMode.Solid, Optional type As BezelType = BezelType.Enabled, Optional updateControls As Boolean = False)
+        If InvokeRequired Then
+            Invoke(Sub() SetBezelColourOnUI(colour, mode, type, updateControls))
+            Return
+        End If
+        pnlBzlColourPreview.BackColor = Color.FromArgb(colour.Red, colour.Green, colour.Blue)
+        If updateControls Then
+            tbarRedAmount.Value = colour.Red
+            tbarGreenAmount.Value = colour.Green
+            tbarBlueAmount.Value = colour.Blue
+            nudRedValue.Value = colour.Red
+            nudGreenValue.Value = colour.Green
+            nudBlueValue.Value = colour.Blue
+            chkFlashMode.Checked = (mode = BezelMode.Flashing)
+            rdoBezelDisabled.Checked = (type = BezelType.Disabled)
+            rdoBezelEnabled.Checked = (type = BezelType.Enabled)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Reads the bezel colours from a device that has a bezel and shows the selected one.
+    ''' </summary>
+    Private Sub btnGetColour_Click(sender As Object, e As EventArgs) Handles btn_Current.Click
+        If Not CommonMethods.HasBezel(VMGlobals.gDeviceSystem.AttachedDevice.DeviceCode) Then Return
+        Dim selected As BezelType = If(rdoBezelDisabled.Checked, BezelType.Disabled, BezelType.Enabled)
+        VMGlobals.gDeviceSystem.AddNewSystemRequest("OptionsTab", Sub() ShowDeviceBezel(_currentBezels, selected))
+    End Sub
+
+#End Region
+
 End Class

@@ -29,4 +29,25 @@ Public Class VersionParse
         Return version
     End Function
 
+    ''' <summary>
+    ''' Asks the update server at My.Settings.downloadLinkLocation for the latest version. When it
+    ''' is newer than this program, offers to download it into My Documents, showing the progress,
+    ''' and returns True; False when no newer version was found.
+    ''' </summary>
+    Public Shared Function Check4IntUpdate(ByVal owner As Form) As Boolean
+        If String.IsNullOrEmpty(My.Settings.downloadLinkLocation) Then Return False
+        Dim updater As New PrileLia With {.CurrentVersion = fileVersion}
+        updater.CheckForUpdates(My.Settings.downloadLinkLocation)
+        If Not updater.IsUpdateAvailable Then Return False
+
+        If MessageBox.Show(owner, String.Format("Version {0} is available. Download it now?", updater.ServerVersion), "Validator Manager Update", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
+            Dim progress As New DownloadProgress(updater.GetUpdateFileName(My.Settings.downloadLinkLocation))
+            AddHandler updater.DownloadProgressChanged, Sub(sender, e) progress.UpdateDownloadProgress(CInt(e.BytesReceived), CInt(e.TotalBytesToReceive), e.ProgressPercentage)
+            AddHandler progress.ButtonPressed, Sub(sender, e) progress.Close()
+            updater.DoDownload(My.Settings.downloadLinkLocation, Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments))
+            progress.ShowDialog(owner)
+        End If
+        Return True
+    End Function
+
 End Class

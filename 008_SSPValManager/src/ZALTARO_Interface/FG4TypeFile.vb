@@ -71,6 +71,14 @@ Public Class FG4TypeFile
             End If
         End Get
     End Property
+    ''' <summary>
+    ''' fg4(i) reads FirmwareFiles(i).
+    ''' </summary>
+    Default Public ReadOnly Property Item(index As Integer) As FirmwareLibraryItem
+        Get
+            Return FirmwareFiles(index)
+        End Get
+    End Property
 
     'Public Functions
     Public Function ExtractFileData() As Boolean

@@ -190,6 +190,18 @@ Public Class OptionsTabFunctions
 
     End Function
 
+    ''' <summary>
+    ''' For the interface ticked on the options tab: with restart, the device is switched to it,
+    ''' reset and, for SSP, reconnected (SendOptions3); without, it stays in SSP as it is.
+    ''' </summary>
+    Public Sub ChangeSelectedInterfaceAttemptReset(ByVal interfaceName As String, ByVal restart As Boolean)
+        If restart Then
+            SendOptions3(Nothing, interfaceName, True, False)
+        Else
+            OnOptionsSetSuccess()
+        End If
+    End Sub
+
     Private _lastInterfaceName As String
     Public Sub ChangeInterface(ByVal interfaceName2chg2 As String)
 
