@@ -69,7 +69,7 @@ Public Class AddDeviceFrm
 
         DisableAllControls()
 
-        Dim connectedDevice As New SSPDevice(ZALTARO_Interface.VMGlobals.APP_LOCATION)
+        Dim connectedDevice As New DLLDevice.SSPDevice(ZALTARO_Interface.VMGlobals.APP_LOCATION)
 
         connectedDevice.BaudRate = CInt(cmbBaudRates.SelectedItem.ToString)
 

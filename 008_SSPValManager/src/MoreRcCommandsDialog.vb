@@ -8,7 +8,7 @@ Public Class MoreRcCommandsDialog
     Private Sub btnSetRCMode_Replenish_Click(sender As Object, e As EventArgs) Handles btnSetRCMode_Replenish.Click
         ' This message box is modal, so the reset is sent only after the user dismisses it.
         MessageBox.Show("Please wait for your device to restart", "RESETTING VALIDATOR", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
-        Dim attachedDevice As SSPDevice = CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, SSPDevice)
+        Dim attachedDevice As DLLDevice.SSPDevice = CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.SSPDevice)
 
         Dim resetResult As SSP_COMMAND_RESPONSE = Nothing
         ' Any response other than COMMAND_OK stops here, shows the response name and skips the
@@ -72,7 +72,7 @@ Public Class MoreRcCommandsDialog
     ''' </summary>
     Private Function IsSameDeviceAttached(knownSerial As UInt32, knownType As String, knownCode As SharedEnums.DEVICE_CODE) As Boolean
         Dim result As Boolean = True
-        Dim dev As SSPDevice = CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, SSPDevice)
+        Dim dev As DLLDevice.SSPDevice = CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.SSPDevice)
 
         If knownSerial = dev.SerialNumber And
            knownType = dev.DeviceType And

@@ -345,7 +345,7 @@ Partial Public Class OptionsTabFrm
         ToggleButtons(False)
 
 
-        Dim device As DLLDevice = VMGlobals.gDeviceSystem.AttachedDevice.Device
+        Dim device As DLLDevice.SSPDevice = VMGlobals.gDeviceSystem.AttachedDevice.Device
 
 
         Dim interfaceSelected As Boolean = False

@@ -214,7 +214,7 @@ Partial Public Class OptionsTabFrm
                                       ChangeSelectedInterface(interfaceName)
                                   End Sub)
             Else
-                Dim device As SSPDevice = VMGlobals.gDeviceSystem.AttachedDevice.Device
+                Dim device As DLLDevice.SSPDevice = VMGlobals.gDeviceSystem.AttachedDevice.Device
                 Utilities.ChangeText(grpOptions, interfaceName & " Options")
                 dgvOptions.Rows.Clear()
                 Dim prodOptions As ProductOptions = device.InterfaceOption(interfaceName)
@@ -277,7 +277,7 @@ Partial Public Class OptionsTabFrm
                                      ReloadInterface()
                                  End Sub)
         Else
-            Dim device As SSPDevice = VMGlobals.gDeviceSystem.AttachedDevice.Device
+            Dim device As DLLDevice.SSPDevice = VMGlobals.gDeviceSystem.AttachedDevice.Device
             ' Only name and description are filled; the Selected cell of each new row starts with
             ' no value.
             dgvInterfaces.Rows.Clear()
@@ -300,7 +300,7 @@ Partial Public Class OptionsTabFrm
     End Sub
 
     Private Sub SelectLastInterfaceRow()
-        Dim device As SSPDevice = VMGlobals.gDeviceSystem.AttachedDevice.Device
+        Dim device As DLLDevice.SSPDevice = VMGlobals.gDeviceSystem.AttachedDevice.Device
         If device.NumberOfInterfaceOptions > 0 Then
             Dim selected As Boolean = False
             For Each row As DataGridViewRow In dgvInterfaces.Rows

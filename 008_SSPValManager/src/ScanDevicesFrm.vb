@@ -158,7 +158,7 @@ Public Class ScanDevicesFrm
                     If VMGlobals.gDeviceSystem.CancelAddDevice Then Exit For
 
                     Select Case connectResult
-                        Case SharedEnums.DEVICECONNECT_FAILREASON.DeviceConnectOK_OK, SharedEnums.DEVICECONNECT_FAILREASON.DeviceConnectOK_NoEncrypt
+                        Case SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION
                             UpdateLog(String.Format("Device found: {0}", VMGlobals.gDeviceSystem.AttachedDevice.DeviceName))
                             My.Settings.lastConnectedPort = p
                             My.Settings.lastConnectedAddress = a
@@ -166,10 +166,10 @@ Public Class ScanDevicesFrm
 
                             Exit For
 
-                        Case SharedEnums.DEVICECONNECT_FAILREASON.DeviceConnect_UnsupportedDevice
+                        Case SharedEnums.DEVICECONNECT_FAILREASON.UNSUPPORTED_DEVICE
                             ' An unsupported device is reported to the caller as NoEncrypt so the
                             ' success checks below also stop the address and port loops.
-                            connectResult = SharedEnums.DEVICECONNECT_FAILREASON.DeviceConnectOK_NoEncrypt
+                            connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION
                             UpdateLog(String.Format("Limited device found: {0}", VMGlobals.gDeviceSystem.AttachedDevice.DeviceName))
                             My.Settings.lastConnectedPort = p
                             My.Settings.lastConnectedAddress = a
@@ -177,7 +177,7 @@ Public Class ScanDevicesFrm
 
                             Exit For
 
-                        Case SharedEnums.DEVICECONNECT_FAILREASON.DeviceConnect_TestConnectFail, SharedEnums.DEVICECONNECT_FAILREASON.DeviceConnect_CouldNotOpenPort, SharedEnums.DEVICECONNECT_FAILREASON.DeviceConnect_ErrorDuringConnect
+                        Case SharedEnums.DEVICECONNECT_FAILREASON.TEST_FAILED, SharedEnums.DEVICECONNECT_FAILREASON.UNABLETO_OPENPORT
                             UpdateLog(String.Format("No Device found on port {0}", p))
 
                     End Select
@@ -188,7 +188,7 @@ Public Class ScanDevicesFrm
 
                 ' Exit For in the baud loop leaves only that loop, so this check carries a success
                 ' out of the address loop.
-                If connectResult = SharedEnums.DEVICECONNECT_FAILREASON.DeviceConnectOK_OK Or connectResult = SharedEnums.DEVICECONNECT_FAILREASON.DeviceConnectOK_NoEncrypt Then
+                If connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS Or connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION Then
                     Exit For
 
                 End If
@@ -196,7 +196,7 @@ Public Class ScanDevicesFrm
             Next
 
             ' Same check for the port loop; without it scanning would continue on the next port.
-            If connectResult = SharedEnums.DEVICECONNECT_FAILREASON.DeviceConnectOK_OK Or connectResult = SharedEnums.DEVICECONNECT_FAILREASON.DeviceConnectOK_NoEncrypt Then
+            If connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS Or connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION Then
                 Exit For
 
             End If
@@ -205,7 +205,7 @@ Public Class ScanDevicesFrm
 
         ' If there are no ports, addresses or bauds, nothing is tried and connectResult keeps the
         ' enum's zero value.
-        If connectResult <> SharedEnums.DEVICECONNECT_FAILREASON.DeviceConnectOK_OK AndAlso connectResult <> SharedEnums.DEVICECONNECT_FAILREASON.DeviceConnectOK_NoEncrypt Then
+        If connectResult <> SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS AndAlso connectResult <> SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION Then
             UpdateLog("No devices were found.")
 
         End If

@@ -26,7 +26,7 @@ Public Class SetHopperOption
         Dim mybits As Byte() = GetInterfaceOptions()
 
         Dim sMsg As String
-        Dim mdevice As SSPDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
+        Dim mdevice As DLLDevice.SSPDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
 
         Dim result As Boolean =
                 ZALTARO_BLL.CoinValidators.SetOptions(mdevice, mybits)
@@ -302,7 +302,7 @@ Public Class SetHopperOption
         Dim myBits As Byte()
         Dim myOption As Integer
 
-        Dim mdevice As SSPDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
+        Dim mdevice As DLLDevice.SSPDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
 
         myBits = ZALTARO_BLL.CoinValidators.GetOptions(mdevice, False, False)
 

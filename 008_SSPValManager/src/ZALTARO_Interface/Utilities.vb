@@ -450,7 +450,7 @@ x:
 
     Public Function GetDatasetCurrencies(attachedDevice As AttachedSSPDevice) As String
 
-        Dim device As SSPDevice = attachedDevice.Device
+        Dim device As DLLDevice.SSPDevice = attachedDevice.Device
         Dim purgedValues As New List(Of String)
         Dim sValue As String = ""
 
@@ -477,7 +477,7 @@ x:
         Dim protocols As String() = New String(1) {}
         Dim firstSb = New Text.StringBuilder()
         Dim secondSb = New Text.StringBuilder()
-        Dim device As SSPDevice = attachedDevice.Device
+        Dim device As DLLDevice.SSPDevice = attachedDevice.Device
 
         ' Element 0 holds at most the first four interface names, and element 1 holds the rest.
         ' With six options, four go in [0] and two in [1]. With four or fewer, element 1 stays
