@@ -1297,9 +1297,9 @@ namespace DLLComs
 			this.serialPort.Handshake = Handshake.None;
 			this.serialPort.ReadTimeout = 3000;
 			this.serialPort.WriteTimeout = 500;
-			this.serialPort.ReceivedBytesThreshold = 1;
-			// Serial input arrives only through this handler on a thread-pool thread. Fields such
-			// as mNewResponse are therefore written there and polled by the caller's thread.
+			// ReceivedBytesThreshold keeps its default of 1; Mono's SerialPort throws when it is set.
+			// Serial input arrives through this handler on a thread-pool thread, or, where it never
+			// fires (Mono), through ReadPort when the caller's thread polls NewResponse.
 			this.serialPort.DataReceived += this.InstanceMethod_DataReceived;
 			GC.KeepAlive(this);
 		}

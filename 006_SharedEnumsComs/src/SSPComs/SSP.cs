@@ -508,7 +508,7 @@ namespace SSPComs
             serialPort.Handshake = Handshake.None;
             serialPort.ReadTimeout = 3000;
             serialPort.WriteTimeout = 500;
-            serialPort.ReceivedBytesThreshold = 1;
+            // ReceivedBytesThreshold keeps its default of 1; Mono's SerialPort throws when it is set.
             serialPort.DataReceived += new SerialDataReceivedEventHandler(InstanceMethod_DataReceived);
         }
 
