@@ -120,6 +120,7 @@ namespace SSPDeviceStandIn
             lastFrame = f; lastReply = raw.ToArray();
             Write(lastReply);
             if (resetPending) { resetPending = false; Reboot(); }  // RESET is answered first
+            if (mode == Mode.Ram && ramLength == 0) { Write(new byte[] { 0 }); mode = Mode.Code; }  // no RAM stage: its checksum at once
         }
 
         public static ushort Crc(byte[] d, int at, int len)
@@ -226,7 +227,6 @@ namespace SSPDeviceStandIn
             {
                 programArmed = false; header = c; ramLength = BE(c, 7); xor = 0; chunk.Clear();
                 mode = Mode.Ram; lastByte = DateTime.UtcNow;
-                if (ramLength == 0) { mode = Mode.Code; Write(new byte[] { 0 }); }
                 Log("download header accepted, RAM " + ramLength + " bytes");
                 return Ok;
             }
@@ -472,6 +472,8 @@ namespace SSPDeviceStandIn
                     fixedKey = BitConverter.ToUInt64(p, 3); Log("fixed key set"); return Ok;
                 case 0x81 when sub == 0x0D && p.Length >= 6:                            // hopper interface name
                     Array.Copy(p, 3, Page("68:"), 9, 3); return Ok;
+                case 0x85 when p.Length >= 3:                                           // MDB note float channel option
+                    Page("85:")[0] = sub; return Ok;
             }
             // Pages: option table 1 (72), program card (68), EEPROM (06 page), SH4 EEPROM (49 hi lo), hopper options (81 08 page).
             int addr = t == 0x72 || t == 0x68 ? 0 : t == 0x06 || t == 0x81 ? 1 : t == 0x49 ? 2 : -1;
