@@ -97,7 +97,7 @@ namespace DLLDevice
                     // The default "255" equals OffValue here, so a new option starts OFF. ON is
                     // stored as 0.
                     productOption = new ProductOption("Use BNV Encryption Custom Key",
-                                                      PRODUCT_OPTION_TYPE.FLAG, "255");
+                                                      PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description =
                         "When ON, uses the custom BNV Key. When OFF, the device's default key will be used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -128,7 +128,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.STRIM_FUNCTION_ENABLE:
                     productOption = new ProductOption("Strim Detect Function",
-                                                      PRODUCT_OPTION_TYPE.FLAG, "255");
+                                                      PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description = "When ON, the strim sensors will be enabled.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "255";
@@ -141,7 +141,7 @@ namespace DLLDevice
                 // three read and write the same byte. The constructor never adds CASHBOX_FLAG or
                 // CASHBOX_TYPE, so only the NV9S entry reaches a list.
                 case PRODUCT_OPTION_CODE.CASHBOX_FLAG:
-                    productOption = new ProductOption("Cashbox Flag", PRODUCT_OPTION_TYPE.FLAG, "238");
+                    productOption = new ProductOption("Cashbox Flag", PRODUCT_OPTION_TYPE.BOOLEAN, "238");
                     productOption.Description = "When ON, the cashbox flag sensor is enabled.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OptionTable = (short)1;
@@ -169,7 +169,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.PSU_MONITOR:
-                    productOption = new ProductOption("PSU Monitor", PRODUCT_OPTION_TYPE.FLAG, "255");
+                    productOption = new ProductOption("PSU Monitor", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description =
                         "When ON, the device will go out of service if the PSU voltage is outside of acceptable limits.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -189,7 +189,7 @@ namespace DLLDevice
 
                 // ON is stored as 0 and OFF as 1, so the default "0" starts ON.
                 case PRODUCT_OPTION_CODE.BV_REVERSE_TEST:
-                    productOption = new ProductOption("Reverse Roller Test", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("Reverse Roller Test", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Description =
                         "When ON, the reverse roller test on note exit function is enabled.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -201,7 +201,7 @@ namespace DLLDevice
 
                 // The default "0" equals OffValue. ON is the raw byte 114, not 1 or 255.
                 case PRODUCT_OPTION_CODE.ESSP_MANDATORY:
-                    productOption = new ProductOption("eSSP Mandatory", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("eSSP Mandatory", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Description =
                         "When ON, encryption must be set up before the device will accept commands. When OFF, commands can be send without encryption (unless encryption is required).";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -236,7 +236,7 @@ namespace DLLDevice
                 // A FLAG whose two states are 255 and 254 rather than 0 and nonzero. A write of 0
                 // would match neither state.
                 case PRODUCT_OPTION_CODE.SH3_MOTOR_SPEED:
-                    productOption = new ProductOption("Motor Speed", PRODUCT_OPTION_TYPE.FLAG, "255");
+                    productOption = new ProductOption("Motor Speed", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description =
                         "Set the speed of the motors controlling the coin belt.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -257,7 +257,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH3_LEVEL_CHECK:
-                    productOption = new ProductOption("Level Check", PRODUCT_OPTION_TYPE.FLAG, "255");
+                    productOption = new ProductOption("Level Check", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description =
                         "When ON, internal levels remaining in the hopper are checked before a payout.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -270,7 +270,7 @@ namespace DLLDevice
                 // This one is inverted: 254 is ON and 255 is OFF, the reverse of SH3_LEVEL_CHECK
                 // just above.
                 case PRODUCT_OPTION_CODE.SH3_HIGH_SPEED_SPLIT:
-                    productOption = new ProductOption("High Speed Split", PRODUCT_OPTION_TYPE.FLAG, "255");
+                    productOption = new ProductOption("High Speed Split", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description = "Sets the Default value for High Speed Split";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OptionTable = (short)2;
@@ -319,7 +319,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH4_CCT_CHECKSUM_TYPE:
-                    productOption = new ProductOption("Checksum Type", PRODUCT_OPTION_TYPE.FLAG, "255");
+                    productOption = new ProductOption("Checksum Type", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description =
                         "Set the type of checksum used when sending data packets.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -332,7 +332,7 @@ namespace DLLDevice
                 // The default "85" equals OnValue, so this option starts ON. The similar key
                 // options just below default to "255" and start OFF.
                 case PRODUCT_OPTION_CODE.SH4_CCT_USE_DES_KEY:
-                    productOption = new ProductOption("Use DES Custom Key", PRODUCT_OPTION_TYPE.FLAG, "85");
+                    productOption = new ProductOption("Use DES Custom Key", PRODUCT_OPTION_TYPE.BOOLEAN, "85");
                     productOption.Description =
                         "When ON, uses the custom DES Key set. When OFF, the device's default key will be used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -346,7 +346,7 @@ namespace DLLDevice
                 // SH4_FRAUD_FLAP_ENABLE. The two must not both appear in one list unless that byte
                 // sharing is meant.
                 case PRODUCT_OPTION_CODE.SH3_CCT_USE_DES_KEY:
-                    productOption = new ProductOption("Use SH3 Custom DES Key", PRODUCT_OPTION_TYPE.FLAG, "255");
+                    productOption = new ProductOption("Use SH3 Custom DES Key", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description = "When ON, uses the Custom DES Key.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OptionTable = (short)5;
@@ -356,7 +356,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH3_CCT_USE_BNV_CUSTOM_KEY:
-                    productOption = new ProductOption("Use BNV Custom Key", PRODUCT_OPTION_TYPE.FLAG, "255");
+                    productOption = new ProductOption("Use BNV Custom Key", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description =
                         "When ON, uses the custom BNV Key. When OFF, the device's default key will be used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -380,7 +380,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH4_CCT_USE_BNV_CUSTOM_KEY:
-                    productOption = new ProductOption("Use BNV Custom Key", PRODUCT_OPTION_TYPE.FLAG, "255");
+                    productOption = new ProductOption("Use BNV Custom Key", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description =
                         "When ON, uses the custom BNV Key. When OFF, the device's default key will be used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -391,7 +391,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH4_CCT_ENABLE_BNV_ENCRYPTION:
-                    productOption = new ProductOption("Use BNV Encryption", PRODUCT_OPTION_TYPE.FLAG, "255");
+                    productOption = new ProductOption("Use BNV Encryption", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description =
                         "When ON, BNV encryption will used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -419,7 +419,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH4_LEVEL_CHECK:
-                    productOption = new ProductOption("Level Check", PRODUCT_OPTION_TYPE.FLAG, "255");
+                    productOption = new ProductOption("Level Check", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description =
                         "When ON, internal levels remaining in the hopper are checked before a payout.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -430,7 +430,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH4_USB_MODE:
-                    productOption = new ProductOption("Hopper HID USB Mode", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("Hopper HID USB Mode", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Description =
                         "Set the USB communication protocol to be used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -441,7 +441,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH4_RTC_TYPE:
-                    productOption = new ProductOption("Real Time Clock Type", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("Real Time Clock Type", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Description =
                         "Set which real time clock type to use.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -462,7 +462,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.SH4_USE_SSP_CUSTOM_KEY:
                     productOption = new ProductOption("Use SSP Custom Key",
-                                                      PRODUCT_OPTION_TYPE.FLAG, "255");
+                                                      PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description =
                         "When ON, uses the custom SSP Key. When OFF, the device's default is used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -482,7 +482,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH4_FRAUD_EXIT_ENABLE:
-                    productOption = new ProductOption("Hopper Fraud Exit", PRODUCT_OPTION_TYPE.FLAG, "255");
+                    productOption = new ProductOption("Hopper Fraud Exit", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description =
                         "Enable and disable payout exit fraud checking during payout.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.INTERNAL;
@@ -493,7 +493,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH4_FRAUD_FLAP_ENABLE:
-                    productOption = new ProductOption("Hopper Fraud Flap", PRODUCT_OPTION_TYPE.FLAG, "255");
+                    productOption = new ProductOption("Hopper Fraud Flap", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description =
                         "Enable and disable payout flap fraud checking during payout.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.INTERNAL;
@@ -521,7 +521,7 @@ namespace DLLDevice
 
                 // ON is stored as 1 and OFF as 255. The default "255" starts OFF.
                 case PRODUCT_OPTION_CODE.SH4_FULL_REJECT:
-                    productOption = new ProductOption("Hopper Full Reject", PRODUCT_OPTION_TYPE.FLAG, "255");
+                    productOption = new ProductOption("Hopper Full Reject", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description =
                         "When set rejects coins from the feeder if the hopper is full.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -553,7 +553,7 @@ namespace DLLDevice
                 // abort escrow, DES), bit 6 here and bit 7 for the bezel. A writer must change
                 // only its own bit.
                 case PRODUCT_OPTION_CODE.STRIM_SENSITIVIY:
-                    productOption = new ProductOption("Strim Sensitivity", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Strim Sensitivity", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "Add further sensitivty to the STRIM Sensor.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
@@ -566,7 +566,7 @@ namespace DLLDevice
                 // ON is stored as bit value 0, so the default "0" starts with the bezel disabled.
                 // NV9S_INTERNAL_BEZEL uses the same bit with the opposite polarity.
                 case PRODUCT_OPTION_CODE.INTERNAL_BEZEL:
-                    productOption = new ProductOption("Disable internal bezel", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Disable internal bezel", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "Bezel will be disabled, to be used in applications where customer has it's own lit up bezel.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -580,7 +580,7 @@ namespace DLLDevice
                 // Shares table 4, offset 62 with NVS9_LEGACY_FIRMWSTRG (bit 0) and with the
                 // whole-byte CBA9_BEZEL_RETRY.
                 case PRODUCT_OPTION_CODE.NF_EMULATION:
-                    productOption = new ProductOption("NoteFloat Emulation", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("NoteFloat Emulation", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "Multinotefloat emulates notefloat (NV11) behaviour";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
@@ -605,7 +605,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.PROGRAM_CARD_FUNCTION:
-                    productOption = new ProductOption("Program Card Function", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("Program Card Function", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Description = "When ON, the device will accept MELMELIN programming cards.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
@@ -643,7 +643,7 @@ namespace DLLDevice
                 // likely layout. The name is on the IgnoreString list, so it never takes a name
                 // from the database.
                 case PRODUCT_OPTION_CODE.CHANNEL_INHIBITS:
-                    productOption = new ProductOption("Channel Inhibits", PRODUCT_OPTION_TYPE.CHANNEL, "0");
+                    productOption = new ProductOption("Channel Inhibits", PRODUCT_OPTION_TYPE.INHIBITS, "0");
                     productOption.Description =
                         "Set the channels which are disabled (inhibited) and will not accept a note.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -654,7 +654,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.HIGH_SPEED_BAUD:
                     // ON is stored as 1. The description gives the baud rates for each state.
-                    productOption = new ProductOption("High Speed Baud", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("High Speed Baud", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Description =
                         "When ON, 9600 baud for comms is used. When OFF, the default 300 baud will be used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -667,7 +667,7 @@ namespace DLLDevice
                 // ON is stored as 0 and OFF as 255. The default "0" starts ON, meaning enabled at
                 // start-up.
                 case PRODUCT_OPTION_CODE.SIO_START_STATE:
-                    productOption = new ProductOption("Start State", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("Start State", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Description =
                         "When ON, at start up while on SIO interface the device will be enabled. When OFF, When ON, at start up while on SIO interface the device will be disabled.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -678,7 +678,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SIO_USE_BNV_ENCRYPTION:
-                    productOption = new ProductOption("Use BNV Encryption", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("Use BNV Encryption", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Description =
                         "When ON, BNV encryption will used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -689,7 +689,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SIO_USE_CHKSUM16:
-                    productOption = new ProductOption("Use 16-Bit Checksum", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("Use 16-Bit Checksum", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Description =
                         "When ON, 16 bit checksum is used when sending data packets. When OFF, 8 bit checksum is used instead.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -700,7 +700,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.LOW_POWER_MODE:
-                    productOption = new ProductOption("Low Power Mode", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("Low Power Mode", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Description =
                         "When ON, the device will sleep if low power is detected.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -711,7 +711,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.PAR_BINARY_PATTERN:
-                    productOption = new ProductOption("Binary Pattern", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("Binary Pattern", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Description =
                         "When ON, the binary output signal pattern is enabled.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -722,7 +722,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.PULSE_CREDIT_HOLD:
-                    productOption = new ProductOption("Credit Hold", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("Credit Hold", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Description =
                         "When ON, the credit signal is held until the escrow pin is toggled. When OFF, the credit signal will given immediately.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -733,7 +733,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.ESCROW_TIMEOUT:
-                    productOption = new ProductOption("Escrow Timeout", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("Escrow Timeout", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Description =
                         "When ON, a note will be rejected from escrow after a time.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -744,7 +744,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.CC4_USE_MANUFACTURER_DATA:
-                    productOption = new ProductOption("Use Manufacturer Data", PRODUCT_OPTION_TYPE.FLAG, "0");
+                    productOption = new ProductOption("Use Manufacturer Data", PRODUCT_OPTION_TYPE.BOOLEAN, "0");
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
@@ -764,7 +764,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.GIVE_CREDIT_AFTER_FRAUD:
                     productOption = new ProductOption("Give Credit After Fraud",
-                                                      PRODUCT_OPTION_TYPE.BIT, "0");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "When ON, credit signals are given after a fraud is detected.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -777,7 +777,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.GIVE_CREDIT_AFTER_SAFE_JAM:
                     productOption = new ProductOption("Give Credit After Safe Jam",
-                                                      PRODUCT_OPTION_TYPE.BIT, "0");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "When ON, credit signals are given after a safe jam is detected.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -790,7 +790,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.ESCROW_REJECT_FOR_SECOND_NOTE:
                     productOption = new ProductOption("Escrow Reject on Second Note Detect",
-                                                      PRODUCT_OPTION_TYPE.BIT, "0");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "When ON, a note in escrow will be rejected if a second note is then detected.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -803,7 +803,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.SIO_SERIAL_OUTPUT_ONLY:
                     productOption = new ProductOption("Serial Output Only",
-                                                      PRODUCT_OPTION_TYPE.BIT, "0");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "When ON, serial output only is enabled.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
@@ -815,7 +815,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.SIO_DISABLE_AFTER_ABORT_ESCROW:
                     productOption = new ProductOption("Disable Device After Abort Escrow",
-                                                      PRODUCT_OPTION_TYPE.BIT, "0");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "When ON, the device will remain disabled after 45 seconds of an abort escrow event. When OFF, the device will re-enable after 45 seconds of an abort escrow event.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -827,7 +827,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.USE_DES:
-                    productOption = new ProductOption("Use DES Encryption", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Use DES Encryption", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "When ON, DES encryption is used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
@@ -838,7 +838,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.NVS9_LEGACY_FIRMWSTRG:
-                    productOption = new ProductOption("NV9S Legacy firmware string", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("NV9S Legacy firmware string", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "When ON, sets the NV9S version prefix to copy the NV9.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
@@ -850,7 +850,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.BEZEL_FLICKER:
                     productOption = new ProductOption("Note in bezel flicker",
-                                                      PRODUCT_OPTION_TYPE.BIT, "0");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "The bezel will flicker in the enabled colour if a note is left in the bezel.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -862,7 +862,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.BEZEL_ON_WHEN_FULL:
-                    productOption = new ProductOption("Bezel on when full", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Bezel on when full", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "The bezel will be turned red when the cashbox becomes full!";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -879,7 +879,7 @@ namespace DLLDevice
                 // full-red off gives 0x80 = 128 rather than 0xFF.
                 case PRODUCT_OPTION_CODE.UNUSED_BEZEL_BITS_0:
                     productOption = new ProductOption("Unused Bezel Options Bit 0 is Set to 0",
-                                                      PRODUCT_OPTION_TYPE.BIT, "0");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "Unused Bezel Options Bits are to be Set to 0 to avoid the byte being read as 0xFF in which the flags \"Red When Full / Flicker on Note in Bezel\" will be ignored. ";
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
@@ -892,7 +892,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.UNUSED_BEZEL_BITS_1:
                     productOption = new ProductOption("Unused Bezel Options Bit 1 is Set to 0",
-                                                      PRODUCT_OPTION_TYPE.BIT, "0");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "Unused Bezel Options Bits are to be Set to 0 to avoid the byte being read as 0xFF in which the flags \"Red When Full / Flicker on Note in Bezel\" will be ignored. ";
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
@@ -905,7 +905,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.UNUSED_BEZEL_BITS_2:
                     productOption = new ProductOption("Unused Bezel Options Bit 2 is Set to 0",
-                                                      PRODUCT_OPTION_TYPE.BIT, "0");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "Unused Bezel Options Bits are to be Set to 0 to avoid the byte being read as 0xFF in which the flags \"Red When Full / Flicker on Note in Bezel\" will be ignored. ";
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
@@ -918,7 +918,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.UNUSED_BEZEL_BITS_3:
                     productOption = new ProductOption("Unused Bezel Options Bit 3 is Set to 0",
-                                                      PRODUCT_OPTION_TYPE.BIT, "0");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "Unused Bezel Options Bits are to be Set to 0 to avoid the byte being read as 0xFF in which the flags \"Red When Full / Flicker on Note in Bezel\" will be ignored. ";
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
@@ -931,7 +931,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.UNUSED_BEZEL_BITS_4:
                     productOption = new ProductOption("Unused Bezel Options Bit 4 is Set to 0",
-                                                      PRODUCT_OPTION_TYPE.BIT, "0");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "Unused Bezel Options Bits are to be Set to 0 to avoid the byte being read as 0xFF in which the flags \"Red When Full / Flicker on Note in Bezel\" will be ignored. ";
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
@@ -944,7 +944,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.UNUSED_BEZEL_BITS_5:
                     productOption = new ProductOption("Unused Bezel Options Bit 5 is Set to 0",
-                                                      PRODUCT_OPTION_TYPE.BIT, "0");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "Unused Bezel Options Bits are to be Set to 0 to avoid the byte being read as 0xFF in which the flags \"Red When Full / Flicker on Note in Bezel\" will be ignored. ";
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
@@ -966,7 +966,7 @@ namespace DLLDevice
                 // and checksum options. The hidden ones still go into the CC2 list beside the
                 // public ones.
                 case PRODUCT_OPTION_CODE.SH3_CCT_LEVEL1_ENCRYPTION:
-                    productOption = new ProductOption("Use cc2 serial Encryption", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Use cc2 serial Encryption", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "SERIAL";
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
@@ -977,7 +977,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH3_CCT_CMF11_ENCRYPTION:
-                    productOption = new ProductOption("Use CMF11 Encryption", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Use CMF11 Encryption", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "CMF11";
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
@@ -988,7 +988,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH3_CCT_BNV_ENCRYPTION:
-                    productOption = new ProductOption("BNV Encryption", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("BNV Encryption", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "When ON, BNV encryption is enabled for the hopper device.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
@@ -999,7 +999,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH3_CCT_DES_ENCRYPTION:
-                    productOption = new ProductOption("Use DES Encryption", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Use DES Encryption", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "When ON, DES encryption is used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
@@ -1010,7 +1010,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH3_CCT_CMF12_ENCRYPTION:
-                    productOption = new ProductOption("Use CMF12 Encryption", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Use CMF12 Encryption", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "When ON, CMF12 encryption is used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
@@ -1021,7 +1021,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH3_CCT_CMF13_ENCRYPTION:
-                    productOption = new ProductOption("Use CMF13 Encryption", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Use CMF13 Encryption", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "When ON, CMF13 encryption is used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
@@ -1032,7 +1032,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH3_CCT_CHKSUM_ENCRYPTION:
-                    productOption = new ProductOption("16-Bit Checksum", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("16-Bit Checksum", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "When ON, 16 bit checksum is used when sending data packets. When OFF, 8 bit checksum is used instead.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -1044,7 +1044,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH3_CCT_CMF21_ENCRYPTION:
-                    productOption = new ProductOption("Use CMF21 Encryption", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Use CMF21 Encryption", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "When ON, CMF21 encryption is used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
@@ -1058,7 +1058,7 @@ namespace DLLDevice
                 // the same byte with the same polarity.
                 case PRODUCT_OPTION_CODE.INVERT_INHIBITS:
                     productOption = new ProductOption("Invert Inhibits",
-                                                      PRODUCT_OPTION_TYPE.BIT, "1");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "1");
                     productOption.Description = "Inverts logical value of all Inhibit lines";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
@@ -1069,7 +1069,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.INVERT_VENDS:
-                    productOption = new ProductOption("Invert Vends", PRODUCT_OPTION_TYPE.BIT, "1");
+                    productOption = new ProductOption("Invert Vends", PRODUCT_OPTION_TYPE.REGISTER, "1");
                     productOption.Description = "Inverts logical value of all Inhibit lines";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
@@ -1122,7 +1122,7 @@ namespace DLLDevice
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
                     productOption.OptionTable = (short)7;
-                    productOption.OptionOffset = routeChannel - 1;
+                    productOption.OptionOffset = (uint)(routeChannel - 1);
                     break;
 
                 // ON is the raw byte 165 and OFF is 255. The default starts OFF.
@@ -1142,7 +1142,7 @@ namespace DLLDevice
                 // and nothing here defines bit 3. Their polarities differ: ESCROW_MODE and
                 // POLL_TIMEOUT store ON as 0.
                 case PRODUCT_OPTION_CODE.MDB_NO_ESCROW_TIMEOUT:
-                    productOption = new ProductOption("Escrow Reject After Timeout", PRODUCT_OPTION_TYPE.BIT,
+                    productOption = new ProductOption("Escrow Reject After Timeout", PRODUCT_OPTION_TYPE.REGISTER,
                                                       "1");
                     productOption.Description =
                         "When ON, a note will be rejected after 30 seconds. When OFF, a note will remain in escrow indefinitely.";
@@ -1155,7 +1155,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.MDB_ESCROW_MODE:
-                    productOption = new ProductOption("Escrow Function", PRODUCT_OPTION_TYPE.BIT, "1");
+                    productOption = new ProductOption("Escrow Function", PRODUCT_OPTION_TYPE.REGISTER, "1");
                     productOption.Description =
                         "When ON, notes will be held in escrow until an accept or reject command is received. When OFF, a note will be automatically accepted or rejected.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -1167,7 +1167,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.MDB_POLL_TIMEOUT:
-                    productOption = new ProductOption("Escrow Poll Timeout", PRODUCT_OPTION_TYPE.BIT, "1");
+                    productOption = new ProductOption("Escrow Poll Timeout", PRODUCT_OPTION_TYPE.REGISTER, "1");
                     productOption.Description =
                         "When ON, any note in escrow will be held and the device will disable if no command received within 5 seconds. When OFF, this function is disabled.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -1179,7 +1179,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.MDB_DELAY_COMMUNICATIONS:
-                    productOption = new ProductOption("MDB Delay Communications", PRODUCT_OPTION_TYPE.BIT,
+                    productOption = new ProductOption("MDB Delay Communications", PRODUCT_OPTION_TYPE.REGISTER,
                                                       "0");
                     productOption.Description = "";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -1192,7 +1192,7 @@ namespace DLLDevice
 
                 case PRODUCT_OPTION_CODE.MDB_DISABLED_WHEN_NOTE_IN_ESCROW:
                     productOption = new ProductOption("Disabled When Note In Escrow",
-                                                      PRODUCT_OPTION_TYPE.BIT, "1");
+                                                      PRODUCT_OPTION_TYPE.REGISTER, "1");
                     productOption.Description =
                         "The device is disabled until the note has been stacked after entering escrow.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -1204,7 +1204,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.MDB_DISABLE_FRAUD_EVENT:
-                    productOption = new ProductOption("Fraud Event", PRODUCT_OPTION_TYPE.BIT, "1");
+                    productOption = new ProductOption("Fraud Event", PRODUCT_OPTION_TYPE.REGISTER, "1");
                     productOption.Description = "Disables the fraud event.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
@@ -1215,7 +1215,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.MDB_EARLY_CREDIT:
-                    productOption = new ProductOption("Early Credit", PRODUCT_OPTION_TYPE.BIT, "1");
+                    productOption = new ProductOption("Early Credit", PRODUCT_OPTION_TYPE.REGISTER, "1");
                     productOption.Description = "Give early credit.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
@@ -1226,7 +1226,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.MDB_LEVEL_1:
-                    productOption = new ProductOption("Set Level 1", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Set Level 1", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "Forces the level setting to 1.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
@@ -1247,7 +1247,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.CREDIT_CARD_REJECT:
-                    productOption = new ProductOption("Credit Card Reject", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Credit Card Reject", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "When ON, the device will reject credit cards inserted into the device.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -1259,7 +1259,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.HOLD_NOTE_AFTER_REJECT:
-                    productOption = new ProductOption("Hold Note After Reject", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Hold Note After Reject", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                         "When ON, note will be hold on bezel afer a reject or unjam.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -1271,7 +1271,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.SH3_ST_SOLLEVO_LS1:
-                    productOption = new ProductOption("Sollevo Low Speed", PRODUCT_OPTION_TYPE.BIT, "1");
+                    productOption = new ProductOption("Sollevo Low Speed", PRODUCT_OPTION_TYPE.REGISTER, "1");
                     productOption.Description = "Sets SH3ST Low Speed to Off (Default Motor Speed)";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
@@ -1296,7 +1296,7 @@ namespace DLLDevice
                 // Same table, offset and bit as INTERNAL_BEZEL, but ON is stored as 1, the
                 // opposite polarity. The constructor adds only one of the two for a device.
                 case PRODUCT_OPTION_CODE.NV9S_INTERNAL_BEZEL:
-                    productOption = new ProductOption("NV9S internal bezel", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("NV9S internal bezel", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description =
                     "Bezel will be disabled, to be used in applications where customer has its own lit up bezel.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
@@ -1318,7 +1318,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.LIVE_COLLECT_SUPPORT:
-                    productOption = new ProductOption("Live Collect Support", PRODUCT_OPTION_TYPE.BIT, "0");
+                    productOption = new ProductOption("Live Collect Support", PRODUCT_OPTION_TYPE.REGISTER, "0");
                     productOption.Description = "When ON, Supports MELMELIN Live Collect System.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
@@ -1329,7 +1329,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.DATA_LOGGING:
-                    productOption = new ProductOption("Enable Data Monitor", PRODUCT_OPTION_TYPE.BIT, "1");
+                    productOption = new ProductOption("Enable Data Monitor", PRODUCT_OPTION_TYPE.REGISTER, "1");
                     productOption.Description = "When ON, data will be sent along the vend 2 pin.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
@@ -1340,7 +1340,7 @@ namespace DLLDevice
                     break;
 
                 case PRODUCT_OPTION_CODE.CC4_DECREMENT_REMAINING_NOTES:
-                    productOption = new ProductOption("CC4 Note dispensed", PRODUCT_OPTION_TYPE.BIT, "1");
+                    productOption = new ProductOption("CC4 Note dispensed", PRODUCT_OPTION_TYPE.REGISTER, "1");
                     productOption.Description = "CC4 decrement remaining notes when in bezel hold.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
@@ -1386,7 +1386,7 @@ namespace DLLDevice
                         Dictionary<Int16, string> toReceive =
                             UtilsDLL.GetDBDefault((UInt32)productOption.OptionTable,
                                                (UInt32)productOption.OptionOffset,
-                                               productOption.RegisterBit,
+                                               (int)productOption.RegisterBit,
                                                optionCode);
 
                         // A null result keeps the built-in name and description.

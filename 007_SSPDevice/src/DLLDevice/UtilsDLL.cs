@@ -60,7 +60,7 @@ namespace DLLDevice
 		[return: MarshalAs(UnmanagedType.U1)]
 		public static bool Is_Device_NV200FTree(DEVICE_CODE deviceCode)
 		{
-			if ((Is_Device(deviceCode, ISDEVICE.NV200) || Is_Device(deviceCode, ISDEVICE.NV150) || Is_Device(deviceCode, ISDEVICE.PAYOUT) || Is_Device(deviceCode, ISDEVICE.TEBS) || deviceCode == DEVICE_CODE.SMART_TICKET_PRINTER))
+			if ((Is_Device(deviceCode, ISDEVICE.NV200) || Is_Device(deviceCode, ISDEVICE.NV150) || Is_Device(deviceCode, ISDEVICE.PAYOUT) || Is_Device(deviceCode, ISDEVICE.TEBS) || deviceCode == DEVICE_CODE.SMART_TICKET))
 				return true;
 			else
 				return false;
@@ -221,11 +221,11 @@ namespace DLLDevice
 			{
 				switch (devCode)
 				{
-				case DEVICE_CODE.SMART_HOPPER_SH3_2_3_SSP:
-				case DEVICE_CODE.SMART_HOPPER_SH4_2_3_SSP:
+				case DEVICE_CODE.SH3:
+				case DEVICE_CODE.SH3_ST:
 					returnStrg = "SMART Hopper" + devModel;
 					break;
-				case DEVICE_CODE.SMART_HOPPER_SH4_BV20_2_3_SSP:
+				case DEVICE_CODE.SH4:
 					switch (requestCode)
 					{
 					case REQUEST_CODE.SMART_HOPPER:
@@ -239,7 +239,7 @@ namespace DLLDevice
 						break;
 					}
 					break;
-				case DEVICE_CODE.BULK_COIN_VALIDATOR:
+				case DEVICE_CODE.BULK_COIN:
 					returnStrg = "BULK COIN Validator";
 					break;
 				default:
@@ -289,7 +289,7 @@ namespace DLLDevice
 				{
 				case REQUEST_CODE.ADDON_PRINTER:
 					returnStrg += " SMART Ticket";
-					retCode = DEVICE_CODE.SMART_TICKET_PRINTER;
+					retCode = DEVICE_CODE.SMART_TICKET;
 					break;
 				case REQUEST_CODE.TEBS:
 					returnStrg = "TEBS" + devModel;
@@ -312,7 +312,7 @@ namespace DLLDevice
 			{
 				devCode = retCode;
 				if (devName == "Unknown Device")
-					devCode = DEVICE_CODE.UNKNOWN_DEVICE;
+					devCode = DEVICE_CODE.UNKNOWN;
 			}
 
 			return returnStrg;
@@ -529,7 +529,7 @@ namespace DLLDevice
 		{
 			try
 			{
-				ProductOptions validOptions = new ProductOptions("N/A", DEVICE_CODE.UNKNOWN_DEVICE, REQUEST_CODE.NO_REQUEST_CODE);
+				ProductOptions validOptions = new ProductOptions("N/A", DEVICE_CODE.UNKNOWN, REQUEST_CODE.NO_REQUEST_CODE);
 
 
 				foreach (PRODUCT_OPTION_CODE opCode in Enum.GetValues(typeof(PRODUCT_OPTION_CODE))) {
@@ -593,5 +593,34 @@ namespace DLLDevice
 		}
 
 
+	}
+
+	/// <summary>
+	/// The EEPROM option tables: each value is one above the product option table number that
+	/// ProductOption.OptionTable holds.
+	/// </summary>
+	public enum OPTIONS_EEPROM_ADDRESS_TABLE
+	{
+		EEP_SET_PRODUCT_OPTIONS = 2,
+		EEP_CI_BASIC,
+		EEP_CI_1_BASIC,
+		EEPROM_CoinRouterShared_Options,
+		EEPROM_CoinRouterShared1_Options,
+		EEP_NV200_TEBS_OPTIONS,
+		EEP_TITO_DLL_OPTIONS
+	}
+
+	/// <summary>
+	/// The page of each option table in the flag settings file (set_page).
+	/// </summary>
+	public enum DB_OPTIONS_ADDRESS
+	{
+		DB_SET_PRODUCT_OPTIONS_ADDRESS = 1,
+		DB_CI_BASIC_ADDRESS,
+		DB_CI_1_BASIC_ADDRESS,
+		DB_CI_ROUTER_OPTIONS_SHARED_ADDRESS,
+		DB_CI_ROUTER_OPTIONS_SHARED1_ADDRESS,
+		DB_OPTIONS_ADDRESS,
+		DB_TITO_OPTIONS_ADDRESS
 	}
 }

@@ -1,3 +1,5 @@
+using SharedEnums;
+
 namespace ObteDor
 {
     using System;
@@ -148,6 +150,14 @@ namespace ObteDor
             {
                 return this.mFileData;
             }
+        }
+
+        /// <summary>
+        /// Each channel's value, by channel index from 0.
+        /// </summary>
+        public int[] ChannelValues
+        {
+            get { return this.mChannelValues; }
         }
 
         public int get_ChannelValues(int index)
@@ -400,7 +410,7 @@ namespace ObteDor
             int ramLength;
             int dataLength;
             byte[] checksumTemplate;
-            MELMELINEnc.MelmelinEnc enc;
+            DLLComs.MelmelinEnc enc;
             byte[] header;
             byte[] ram;
             byte[] info;
@@ -417,7 +427,7 @@ namespace ObteDor
             };
             reader = new BinaryReader(File.Open(szDatasetlocation, FileMode.Open));
             fileLength = (int)reader.BaseStream.Length;
-            enc = new MELMELINEnc.MelmelinEnc();
+            enc = new DLLComs.MelmelinEnc();
             try
             {
                 header = reader.ReadBytes(0x80);

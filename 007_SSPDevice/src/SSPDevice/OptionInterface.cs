@@ -1,4 +1,5 @@
 using System;
+using SharedEnums;
 using System.Linq;
 using System.Text;
 using System.Threading.Tasks;

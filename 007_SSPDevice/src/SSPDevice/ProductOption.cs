@@ -1,6 +1,7 @@
-namespace SSPDevice
+namespace DLLDevice
 {
     using System;
+    using SharedEnums;
 
     public class ProductOption : IDisposable
     {
@@ -32,7 +33,7 @@ namespace SSPDevice
         /// <summary>
         /// This is used by inhibits as the product option table location.
         /// </summary>
-        private uint mOptionTable;
+        private short mOptionTable;
 
         /// <summary>
         /// Location along the serial line, measured in bytes, where if applicable this option is to be found.
@@ -64,7 +65,7 @@ namespace SSPDevice
         /// <summary>
         /// Internal use only
         /// </summary>
-        internal uint OptionTable
+        internal short OptionTable
         {
             get
             {
@@ -186,6 +187,14 @@ namespace SSPDevice
         }
 
         /// <summary>
+        /// An option known only by its code, named after it, until a product option table gives it its place.
+        /// </summary>
+        public ProductOption(PRODUCT_OPTION_CODE optionCode) : this(optionCode.ToString(), PRODUCT_OPTION_TYPE.BYTE, "0")
+        {
+            mOptionCode = optionCode;
+        }
+
+        /// <summary>
         /// Finalise this instance.
         /// </summary>
         /// <seealso cref="Dispose()"/>
@@ -290,6 +299,15 @@ namespace SSPDevice
             {
                 this.mName = value;
             }
+        }
+
+        /// <summary>
+        /// The option's name as the option tables and the flag database give it: the same value as Name.
+        /// </summary>
+        public string ProdOption_Name
+        {
+            get { return this.mName; }
+            internal set { this.mName = value; }
         }
 
         /// <summary>

@@ -65,6 +65,11 @@ namespace SSPDevice
         BOOLEAN, BYTE, SHORT, STRING, BINARY, HEX, EIGHT_BYTE_KEY, INHIBIT_REG, SIX_BYTE_BNV_KEY
     }
 
+}
+
+// The product option enums and DEVICE_CODE are the SharedEnums ones that both device generations use.
+namespace SharedEnums
+{
     public enum PRODUCT_OPTION_TYPE
     {
         BYTE,
@@ -77,7 +82,11 @@ namespace SSPDevice
         LEGACY_BOOLEAN,
         LEGACY_REGISTER,
         LEGACY_SSPOPTION,
-        LEGACY_MDBOPTION
+        LEGACY_MDBOPTION,
+        /// <summary>
+        /// Several bytes, each a channel number, written as a hex list.
+        /// </summary>
+        CHANNEL_LIST
     }
 
     /// <summary>
@@ -196,6 +205,78 @@ namespace SSPDevice
         LEGACY_CCT_ENCRYPTION = 99003,
         LEGACY_DISABLE_ESCROW_REJECT_DETECT = 99004,
         LEGACY_CCT_16BIT_CHECKSUM = 99005,
+
+        /// <summary>
+        /// Options of the newer product option tables. They have no number of their own: they follow
+        /// on from 100000, in this order; CHANNEL_COIN_ROUTE_CHANNEL_1 to _16 must stay consecutive.
+        /// </summary>
+        BEZEL_FLICKER = 100000,
+        BEZEL_ON_WHEN_FULL,
+        BEZEL_RETRY,
+        CASHBOX_FLAG,
+        CASHBOX_TYPE,
+        CBA9_BEZEL_RETRY,
+        CHANNEL_COIN_ROUTE_CHANNEL_1,
+        CHANNEL_COIN_ROUTE_CHANNEL_2,
+        CHANNEL_COIN_ROUTE_CHANNEL_3,
+        CHANNEL_COIN_ROUTE_CHANNEL_4,
+        CHANNEL_COIN_ROUTE_CHANNEL_5,
+        CHANNEL_COIN_ROUTE_CHANNEL_6,
+        CHANNEL_COIN_ROUTE_CHANNEL_7,
+        CHANNEL_COIN_ROUTE_CHANNEL_8,
+        CHANNEL_COIN_ROUTE_CHANNEL_9,
+        CHANNEL_COIN_ROUTE_CHANNEL_10,
+        CHANNEL_COIN_ROUTE_CHANNEL_11,
+        CHANNEL_COIN_ROUTE_CHANNEL_12,
+        CHANNEL_COIN_ROUTE_CHANNEL_13,
+        CHANNEL_COIN_ROUTE_CHANNEL_14,
+        CHANNEL_COIN_ROUTE_CHANNEL_15,
+        CHANNEL_COIN_ROUTE_CHANNEL_16,
+        CREDIT_CARD_REJECT,
+        ENABLE_TWIN_SCS_MODE,
+        GPT_EXCLUSIVITY,
+        HOLD_NOTE_AFTER_REJECT,
+        IF003_CUSTM_STRING,
+        INTERNAL_BEZEL,
+        INVERT_INHIBITS,
+        INVERT_VENDS,
+        LIVE_COLLECT_SUPPORT,
+        MDB_DELAY_COMMUNICATIONS,
+        NF_EMULATION,
+        NOTES_CC2_PAYOUT_SECURITY,
+        NV9S_CASHBOX_DETECT,
+        NV9S_INTERNAL_BEZEL,
+        NVS9_LEGACY_FIRMWSTRG,
+        SH3_CC2_ADDRESS,
+        SH3_CCT_CHKSUM_ENCRYPTION,
+        SH3_CCT_CMF11_ENCRYPTION,
+        SH3_CCT_CMF12_ENCRYPTION,
+        SH3_CCT_CMF13_ENCRYPTION,
+        SH3_CCT_CMF21_ENCRYPTION,
+        SH3_CCT_DES_ENCRYPTION,
+        SH3_CCT_LEVEL1_ENCRYPTION,
+        SH3_CCT_USE_BNV_CUSTOM_KEY,
+        SH3_CCT_USE_DES_KEY,
+        SH3_COMPATIBILITY_MODE,
+        SH3_HIGH_SPEED_SPLIT,
+        SH3_ST_SOLLEVO_LS1,
+        SH4_CCT_USE_DES_KEY,
+        SH4_CMECH_PORT_FUNCTION,
+        SH4_FRAUD_EXIT_ENABLE,
+        SH4_FRAUD_FLAP_ENABLE,
+        SH4_FULL_REJECT,
+        SH4_USE_SSP_CUSTOM_KEY,
+        SIO_USE_BNV_ENCRYPTION,
+        SIO_USE_CHKSUM16,
+        SSP_USE_CUSTOM_KEY,
+        STRIM_SENSITIVIY,
+        UNUSED_BEZEL_BITS_0,
+        UNUSED_BEZEL_BITS_1,
+        UNUSED_BEZEL_BITS_2,
+        UNUSED_BEZEL_BITS_3,
+        UNUSED_BEZEL_BITS_4,
+        UNUSED_BEZEL_BITS_5,
+        USE_DES,
     };
 
     public enum PRODUCT_OPTION_ACCESS
@@ -206,6 +287,10 @@ namespace SSPDevice
         PUBLIC
     }
 
+}
+
+namespace SSPDevice
+{
     /// <summary>
     /// Numbering has gaps (no 5, 11 or 12), so values cannot be treated as a dense index.
     /// </summary>
@@ -255,6 +340,8 @@ public enum DEVICE_SETUP_STATUS
 }
 public enum COLLECT_TYPE { MAC, AT}
 
+namespace SharedEnums
+{
 /// <summary>
 /// The decimal comments repeat each hex value. SH3 (0x20) is listed after lower codes, so the list
 /// is not in numeric order.
@@ -364,6 +451,17 @@ public enum DEVICE_CODE
     SMART_CURRENCY = 0x0D,         // 13
     DA3 = 0x42,                    // 66
     IF000 = 0x0F,                  // 15
+    /// <summary>
+    /// NV10 USB+: no code of its own is listed.
+    /// </summary>
+    NV10_PLUS = 0x2E,
+    /// <summary>
+    /// The host names these from the base code and the unit type; a device never sends them.
+    /// </summary>
+    NV22 = 0x100,
+    NV4000 = 0x101,
+}
+
 }
 
 public enum CURRENCY_TYPE

@@ -15,9 +15,16 @@ using ObteDor;
 using SSPComs;
 using SSPDeviceState;
 using SSPDeviceEvent;
+using SharedEnums;
+using ProductOption = DLLDevice.ProductOption;
+using ProductOptions = DLLDevice.ProductOptions;
+using eSSP = DLLComs.eSSP;
 
 namespace SSPDevice
 {
+    using SharedEnumsComs;
+    using SERIAL_DATA_MODE = SSPComs.SERIAL_DATA_MODE;
+
     public partial class sspDevice
     {
         public delegate void NewDataEventHandler(object source);
@@ -893,7 +900,7 @@ namespace SSPDevice
             string result = null, s1 = "";
             uint testValue;
             int numBit, i;
-            uint optionTable = option.OptionTable, offset = option.OptionOffset;
+            uint optionTable = (uint)option.OptionTable, offset = option.OptionOffset;
             byte[] xByte, y;
 
             xByte = GetCorrectOptionTable(optionTable);
@@ -1029,14 +1036,14 @@ namespace SSPDevice
 
             switch ((int)option.Type)
             {
-                case (int)PRODUCT_OPTION_TYPE.LEGACY01ZEROKEYS://6:
-                case (int)PRODUCT_OPTION_TYPE.LEGACY01ZEROONE://7:
+                case (int)PRODUCT_OPTION_TYPE.LEGACY_BYTE://6:
+                case (int)PRODUCT_OPTION_TYPE.LEGACY_BOOLEAN://7:
 
                     result = string.Format("{0}", optionArray[option.OptionOffset]);
                     break;
 
 
-                case (int)PRODUCT_OPTION_TYPE.LEGACY01ZEROTWO://8:
+                case (int)PRODUCT_OPTION_TYPE.LEGACY_REGISTER://8:
 
                     byte test1 = optionArray[option.OptionOffset];
                     if ((int)(1 << (int)option.RegisterBit & (int)test1) != 0)
@@ -1045,7 +1052,7 @@ namespace SSPDevice
                         result = "0";
                     break;
 
-                case (int)PRODUCT_OPTION_TYPE.LEGACY2BYTE3NIBBLE://9:
+                case (int)PRODUCT_OPTION_TYPE.LEGACY_SSPOPTION://9:
                     int testValue;
                     // This legacy type takes its bit from the separate sspOption byte, not from
                     // the array.
@@ -1584,12 +1591,12 @@ namespace SSPDevice
             this.mSystemMode = mode;
             switch (mode)
             {
-                case SSP_SYSTEM_MODE.DUMB:
+                case SSP_SYSTEM_MODE.DATA_COLLECT:
                     // DUMB mode starts with this fixed inhibit mask.
                     this.mChannelInhibits = 0x1000;
                     break;
 
-                case SSP_SYSTEM_MODE.AUTHENTICATE:
+                case SSP_SYSTEM_MODE.RUN:
                     break;
 
                 case SSP_SYSTEM_MODE.STOPPED:
@@ -1628,7 +1635,7 @@ namespace SSPDevice
                     return sSP_COMMAND_RESPONSE;
                 }
                 this.mAutoEnable = true;
-                if (mode == SSP_SYSTEM_MODE.DUMB)
+                if (mode == SSP_SYSTEM_MODE.DATA_COLLECT)
                 {
                     // AT-collect devices must be put into collect mode after enabling, or no note
                     // data is gathered.
@@ -2063,12 +2070,12 @@ namespace SSPDevice
                     break;
 
                 case DEVICE_CODE.SH3:
-                case DEVICE_CODE.SMART_HOPPER:
+                case DEVICE_CODE.SH3_ST:
                     this.mDeviceName = "SMART Hopper";
                     break;
 
 
-                case DEVICE_CODE.NV9USB:
+                case DEVICE_CODE.NV9_USB:
                     if (this.mSeperatePayoutDevice)
                     {
                         this.mDeviceName = "NV11";
@@ -2085,12 +2092,12 @@ namespace SSPDevice
                     }
                     break;
 
-                case DEVICE_CODE.NV10USB:
+                case DEVICE_CODE.NV10_USB:
                     this.mDeviceName = "NV10USB";
                     break;
 
 
-                case DEVICE_CODE.NV9USB_PLUS:
+                case DEVICE_CODE.NV9_PLUS:
                     if (this.mSeperatePayoutDevice)
                     {
                         this.mDeviceName = "NV11";
@@ -2150,7 +2157,7 @@ namespace SSPDevice
                     }
                     break;
 
-                case DEVICE_CODE.NV9USB_ST:
+                case DEVICE_CODE.NV9_ST:
                     if (this.mSeperatePayoutDevice)
                     {
                         this.mDeviceName = "NV11";
@@ -2197,7 +2204,7 @@ namespace SSPDevice
                     }
                     break;
 
-                case DEVICE_CODE.NV10USB_PLUS:
+                case DEVICE_CODE.NV10_PLUS:
                     mDeviceName = "NV10USB +";
                     break;
 
@@ -2492,7 +2499,7 @@ namespace SSPDevice
             this.mNumberOfInterfaceOptions = 1;
             this.mProductOptions = new ProductOptions[1];
             // NV12 and NVR280 get a single SSP interface entry and no device option read.
-            this.mProductOptions[0] = new ProductOptions("SSP", this.mDeviceCode, mRequestCode);
+            this.mProductOptions[0] = new ProductOptions("SSP", this.mDeviceCode, (SharedEnums.REQUEST_CODE)mRequestCode);
             return SSP_COMMAND_RESPONSE.OK;
         }
 
@@ -2612,7 +2619,7 @@ namespace SSPDevice
                             this.mNewKeys.SetSSPInterKey(this.meSSP.CreateSSPHostEncryptionKey());
                             this.msspComms.ResetPacketCount();
                             this.mNewKeys.SlaveKey = BitConverter.GetBytes(this.mKeys[6]);
-                            this.msspCommand.eSSPKey = this.mNewKeys.GetESSPKey();
+                            this.msspCommand.Command_SSPKey = this.mNewKeys.GetESSPKey();
 
                             
                             this.msspCommand.ESSPCommand = eSSPState;
@@ -3088,7 +3095,7 @@ namespace SSPDevice
             // The port speed changes only after the header has been accepted. This keeps the
             // header exchange at the normal speed.
             this.msspComms.GetSSP().GetSerialPort().BaudRate = (int)num4;
-            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_BINARY;
+            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.BULK_DATA;
             this.msspComms.GetSSP().NewResponse = false;
             this.msspComms.GetSSP().GetSerialPort().DiscardInBuffer();
             Thread.Sleep(50);
@@ -3131,7 +3138,7 @@ namespace SSPDevice
                 // understood.
                 if (((Module1.clock() - fileLength) / 0x3e8) > 10)
                 {
-                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                     this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                     this.mdownStat.Status = DOWNLOAD_STATUS.RAM_CHECKSUM_TIMEOUT;
                     return;
@@ -3139,7 +3146,7 @@ namespace SSPDevice
             }
             if (this.msspComms.GetSSP().ResponseDataBuffer[0] != num2)
             {
-                this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                 this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                 this.mdownStat.Status = DOWNLOAD_STATUS.RAM_CHECKSUM_FAIL;
                 return;
@@ -3156,7 +3163,7 @@ namespace SSPDevice
                 // If the port does not reopen, this is reported as a code timeout.
                 if (!this.msspComms.GetSSP().OpenCom())
                 {
-                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                     this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                     this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_CODE_TIMEOUT;
                     return;
@@ -3171,7 +3178,7 @@ namespace SSPDevice
                     Thread.Sleep(0);
                     if (((Module1.clock() - fileLength) / 0x3e8) > 1)
                     {
-                        this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                        this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                         this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                         this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_CODE_TIMEOUT;
                         return;
@@ -3180,7 +3187,7 @@ namespace SSPDevice
                 // The RAM code must reply with this byte. Any other reply stops the update.
                 if (this.msspComms.GetSSP().ResponseDataBuffer[0] != 50)
                 {
-                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                     this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                     this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_CODE_RETURN_FAIL;
                     return;
@@ -3194,7 +3201,7 @@ namespace SSPDevice
                     Thread.Sleep(0);
                     if (((Module1.clock() - fileLength) / 0x3e8) > 1)
                     {
-                        this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                        this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                         this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                         this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_HEADER_TIMEOUT;
                         return;
@@ -3202,7 +3209,7 @@ namespace SSPDevice
                 }
                 if (this.msspComms.GetSSP().ResponseDataBuffer[0] != 50)
                 {
-                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                     this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                     this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_HEADER_FAIL;
                     return;
@@ -3241,7 +3248,7 @@ namespace SSPDevice
                         Thread.Sleep(0);
                         if (((Module1.clock() - fileLength) / 0x3e8) > 2)
                         {
-                            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                             this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                             this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_SECTION_TIMEOUT;
                             return;
@@ -3249,7 +3256,7 @@ namespace SSPDevice
                     }
                     if (this.msspComms.GetSSP().ResponseDataBuffer[0] != num2)
                     {
-                        this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                        this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                         this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                         this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_SECTION_CHECKSUM_FAIL;
                         return;
@@ -3266,7 +3273,7 @@ namespace SSPDevice
             }
             // On success the port returns to ASCII mode at 9600 and is closed. A new connection is
             // needed afterwards.
-            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
             this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
             this.msspComms.ClosePort();
             this.mdownStat.Status = DOWNLOAD_STATUS.COMPLETE;
@@ -3532,7 +3539,7 @@ namespace SSPDevice
             {
                 this.msspComms.GetSSP().GetSerialPort().BaudRate = (int)num3;
             }
-            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_BINARY;
+            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.BULK_DATA;
             this.msspComms.GetSSP().NewResponse = false;
             this.msspComms.GetSSP().GetSerialPort().DiscardInBuffer();
             Thread.Sleep(50);
@@ -3566,7 +3573,7 @@ namespace SSPDevice
             {
                 if (((Module1.clock() - num4) / 0x3e8) > 10)
                 {
-                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                     this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                     this.mdownStat.Status = DOWNLOAD_STATUS.RAM_CHECKSUM_TIMEOUT;
                     return;
@@ -3574,7 +3581,7 @@ namespace SSPDevice
             }
             if (this.msspComms.GetSSP().ResponseDataBuffer[0] != num6)
             {
-                this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                 this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                 this.mdownStat.Status = DOWNLOAD_STATUS.RAM_CHECKSUM_FAIL;
             }
@@ -3582,7 +3589,7 @@ namespace SSPDevice
             {
                 // On success the port is closed before it is reset to ASCII mode at 9600.
                 this.msspComms.GetSSP().CloseCom();
-                this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                 this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                 this.mdownStat.Status = DOWNLOAD_STATUS.COMPLETE;
             }
@@ -3604,7 +3611,7 @@ namespace SSPDevice
             }
             else
             {
-                sSP_COMMAND_RESPONSE = SSP_COMMAND_RESPONSE.UNABLE_TO_PROCESS;
+                sSP_COMMAND_RESPONSE = SSP_COMMAND_RESPONSE.CANNOT_PROCESS_COMMAND;
             }
             return sSP_COMMAND_RESPONSE;
         }
@@ -3619,7 +3626,7 @@ namespace SSPDevice
             }
             else
             {
-                sSP_COMMAND_RESPONSE = SSP_COMMAND_RESPONSE.UNABLE_TO_PROCESS;
+                sSP_COMMAND_RESPONSE = SSP_COMMAND_RESPONSE.CANNOT_PROCESS_COMMAND;
             }
             return sSP_COMMAND_RESPONSE;
         }
@@ -3675,7 +3682,7 @@ namespace SSPDevice
                             // Every option with the same code, in every interface, gets the value.
                             if (option1.OptionCode == option.OptionCode)
                             {
-                                ProductOptions.ChangeOption(option1, value);
+                                ProductOptions.ChangeOption(options1, option1.OptionCode, value);
                             }
                             num2++;
                         }
@@ -3758,7 +3765,7 @@ namespace SSPDevice
                     int num17;
 
                     option = options1.Options[num13];
-                    xByte = this.GetCorrectOptionTable(option.OptionTable);
+                    xByte = this.GetCorrectOptionTable((uint)option.OptionTable);
                     num3 = option.OptionOffset;
 
                     switch (option.Type)
@@ -4169,33 +4176,30 @@ namespace SSPDevice
             return this.SetDeviceKeys();
         }
 
-        public COM_PORT_TYPE GetPortType([In, MarshalAs(UnmanagedType.BStr)] string port)
+        public static COM_PORT_TYPE GetPortType([In, MarshalAs(UnmanagedType.BStr)] string port)
         {
             int num2;
             COM_PORT_TYPE temp = COM_PORT_TYPE.UNKNOWN;
             string[] strArray1;
-            // This registry key lists the serial ports Windows currently knows about, mapped to
-            // their port names.
-            RegistryKey key1 = Registry.LocalMachine.OpenSubKey(@"HARDWARE\DEVICEMAP\SERIALCOMM", false);
-            strArray1 = key1.GetValueNames();
-            // Later name matches win. A value name that contains both "VCP" and "Serial" is
-            // reported as serial.
+            // The serial ports this machine knows about, by device name: ttyACM is a USB device of
+            // its own, ttyUSB a USB serial converter (TTL) and ttyS a serial port.
+            strArray1 = GetPortNames();
             num2 = 0;
             if (0 < strArray1.Length)
             {
                 do
                 {
-                    if (key1.GetValue(strArray1[num2]).ToString() == port)
+                    if (strArray1[num2] == port)
                     {
-                        if (strArray1[num2].Contains("USBSER"))
+                        if (strArray1[num2].Contains("ttyACM"))
                         {
                             temp = COM_PORT_TYPE.MELMELIN_USB;
                         }
-                        if (strArray1[num2].Contains("VCP"))
+                        if (strArray1[num2].Contains("ttyUSB"))
                         {
                             temp = COM_PORT_TYPE.TTL;
                         }
-                        if (strArray1[num2].Contains("Serial"))
+                        if (strArray1[num2].Contains("ttyS"))
                         {
                             temp = COM_PORT_TYPE.SERIAL_COMS;
                         }
@@ -4204,7 +4208,6 @@ namespace SSPDevice
                 }
                 while (num2 < strArray1.Length);
             }
-            key1.Close();
             return temp;
         }
 
@@ -4292,7 +4295,7 @@ namespace SSPDevice
                 this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x9600;
             }
             Thread.Sleep(20);
-            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_BINARY;
+            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.BULK_DATA;
             this.msspComms.GetSSP().NewResponse = false;
             this.msspComms.GetSSP().GetSerialPort().DiscardInBuffer();
             Thread.Sleep(50);
@@ -4329,7 +4332,7 @@ namespace SSPDevice
                 Thread.Sleep(50);
                 if (((Module1.clock() - num5) / 0x3e8) > 10)
                 {
-                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                     this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                     this.mdownStat.Status = DOWNLOAD_STATUS.RAM_CHECKSUM_TIMEOUT;
                     return;
@@ -4339,7 +4342,7 @@ namespace SSPDevice
             // byte read back from the device.
             if (this.mDownloadfileData[0x10] != num2)
             {
-                this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                 this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                 this.mdownStat.Status = DOWNLOAD_STATUS.RAM_CHECKSUM_FAIL;
                 return;
@@ -4356,7 +4359,7 @@ namespace SSPDevice
             {
                 if (!this.msspComms.GetSSP().OpenCom())
                 {
-                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                     this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                     this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_CODE_TIMEOUT;
                     return;
@@ -4373,7 +4376,7 @@ namespace SSPDevice
                     Thread.Sleep(0);
                     if (((Module1.clock() - num5) / 0x3e8) > 1)
                     {
-                        this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                        this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                         this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                         this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_CODE_TIMEOUT;
                         return;
@@ -4381,7 +4384,7 @@ namespace SSPDevice
                 }
                 if (this.msspComms.GetSSP().ResponseDataBuffer[0] != 50)
                 {
-                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                     this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                     this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_CODE_RETURN_FAIL;
                     return;
@@ -4396,7 +4399,7 @@ namespace SSPDevice
                     Thread.Sleep(0);
                     if (((Module1.clock() - num5) / 0x3e8) > 1)
                     {
-                        this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                        this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                         this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                         this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_HEADER_TIMEOUT;
                         return;
@@ -4404,7 +4407,7 @@ namespace SSPDevice
                 }
                 if (this.msspComms.GetSSP().ResponseDataBuffer[0] != 50)
                 {
-                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                    this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                     this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                     this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_HEADER_FAIL;
                     return;
@@ -4447,7 +4450,7 @@ namespace SSPDevice
                         // longer than the 2 seconds used in DownloadThreadProc.
                         if (((Module1.clock() - num5) / 0x3e8) > 10)
                         {
-                            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                             this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                             this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_SECTION_TIMEOUT;
                             return;
@@ -4455,7 +4458,7 @@ namespace SSPDevice
                     }
                     if (this.msspComms.GetSSP().ResponseDataBuffer[0] != num2)
                     {
-                        this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+                        this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
                         this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
                         this.mdownStat.Status = DOWNLOAD_STATUS.UPDATE_SECTION_CHECKSUM_FAIL;
                         return;
@@ -4470,7 +4473,7 @@ namespace SSPDevice
                 this.mdownStat.Status = DOWNLOAD_STATUS.COMS_FAIL;
                 return;
             }
-            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.DM_ASCII;
+            this.msspComms.GetSSP().DataModeSSP = SERIAL_DATA_MODE.SSP_PACKET;
             this.msspComms.GetSSP().GetSerialPort().BaudRate = 0x2580;
             this.msspComms.ClosePort();
             this.mdownStat.Status = DOWNLOAD_STATUS.COMPLETE;
@@ -5402,7 +5405,7 @@ namespace SSPDevice
             {
                 case DEVICE_CODE.SH3:
                 case DEVICE_CODE.SH3_ST:
-                    return SSP_COMMAND_RESPONSE.UNABLE_TO_PROCESS;
+                    return SSP_COMMAND_RESPONSE.CANNOT_PROCESS_COMMAND;
             }
             
 
@@ -5438,7 +5441,7 @@ namespace SSPDevice
             {
                 case DEVICE_CODE.SH3:
                 case DEVICE_CODE.SH3_ST:
-                    return SSP_COMMAND_RESPONSE.UNABLE_TO_PROCESS;
+                    return SSP_COMMAND_RESPONSE.CANNOT_PROCESS_COMMAND;
             }
 
             this.msspCommand.CommandHeader = 0x30;

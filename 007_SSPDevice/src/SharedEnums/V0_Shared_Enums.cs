@@ -102,6 +102,25 @@ namespace SharedEnums
 		SIX_BYTE_BNV_KEY
 	}
 
+	/// <summary>
+	/// Modules that can be attached to a device, each with its own serial and build number.
+	/// </summary>
+	public enum ISATTACHED : byte
+	{
+		BNF,
+		SECONDARY_HOPPER,
+		LIFTER
+	}
+
+	/// <summary>
+	/// The parts of an NV4000 that each have a serial and build number.
+	/// </summary>
+	public enum ISNV400ATTACHED : byte
+	{
+		RECYCLER,
+		DOCK
+	}
+
 	public enum ISDEVICE : byte
 	{
 		NV9,
@@ -225,25 +244,6 @@ namespace SharedEnums
 		NO_INFORMATION
 	}
 
-	public enum PRODUCT_OPTION_ACCESS : sbyte
-	{
-		OBSOLETE = 0,
-		HIDDEN = 1,
-		INTERNAL = 2,
-		PUBLIC = 3
-	}
-
-	public enum PRODUCT_OPTION_TYPE : sbyte
-	{
-		NULL = 0,
-		BYTE = 1,
-		BOOLEAN = 2,
-		STRING = 3,
-		REGISTER = 4,
-		INHIBITS = 5,
-		COMMAND_EXP = 6
-	}
-
 	public enum REQUEST_CODE : byte
 	{
 		BANKNOTE_VALIDATOR = 0x00,
@@ -262,6 +262,10 @@ namespace SharedEnums
 		TEBS_PAYOUT = 0x0E,
 		TEBS_TITO = 0x0F,
 		SPECTRAL_PAYOUT = 0x12,
+		/// <summary>
+		/// NV4000 recycler: no unit type of its own is listed; this one follows SPECTRAL_PAYOUT.
+		/// </summary>
+		NV4000 = 0x13,
 		DA_PROGRAMMING_UNIT = 0xDA,
 		LIVECASH_CONFIGURATOR = 0xDC,
 		NO_REQUEST_CODE = 0XFF
