@@ -5,6 +5,9 @@ using System.Timers;
 using ObteDor;
 using SSPDeviceEvent;
 using SSPDeviceState;
+using SharedEnums;
+using ProductOption = DLLDevice.ProductOption;
+using ProductOptions = DLLDevice.ProductOptions;
 
 namespace SSPDevice
 {
@@ -98,7 +101,73 @@ namespace SSPDevice
             {
                 return result;
             }
-            return ParseDeviceSetup(this.msspCommand.ResponseData, this.msspCommand.ResponseDataLength);
+            result = ParseDeviceSetup(this.msspCommand.ResponseData, this.msspCommand.ResponseDataLength);
+            if (result == SSP_COMMAND_RESPONSE.OK)
+            {
+                ReadDeviceOptions();
+            }
+            return result;
+        }
+
+        /// <summary>
+        /// Reads the option tables the way SetOptionChanges writes them back (READ, 1, in place
+        /// of the write code), takes the interfaces from the program card (SSP, the current one
+        /// at bytes 6 to 8 and the next one at 9 to 11), and gives each interface its product
+        /// options with the values the tables hold. A table the device does not give keeps its
+        /// contents, and an option it does not cover keeps its default.
+        /// </summary>
+        private void ReadDeviceOptions()
+        {
+            bool sh4 = this.mBaseDeviceCode == DEVICE_CODE.SH4;
+            if (sh4)
+            {
+                ReadOptionTable(this.mOptionTable5, 5, 0x49, 1, 0, 0x1f);
+                ReadOptionTable(this.mOptionTable6, 5, 0x49, 1, 0, 0);
+            }
+            else
+            {
+                ReadOptionTable(this.mOptionTable1, 5, 0x72, 1);
+                ReadOptionTable(this.mOptionTable2, 5, 6, 1, 0x17);
+                ReadOptionTable(this.mOptionTable4, 5, 6, 1, 0x1e);
+                ReadOptionTable(this.mOptionTable5, 5, 6, 1, 0x1f);
+            }
+            System.Collections.Generic.List<string> names = new System.Collections.Generic.List<string> { "SSP" };
+            if (ReadOptionTable(this.mOptionTable3, 5, 0x68, 1))
+            {
+                for (int at = 6; at <= 9; at += 3)
+                {
+                    string name = Encoding.ASCII.GetString(this.mOptionTable3, at, 3);
+                    if (name.Trim('\0', ' ').Length == 3 && !names.Contains(name))
+                    {
+                        names.Add(name);
+                    }
+                }
+            }
+            this.mInterfaces = names.ToArray();
+            this.mProductOptions = new ProductOptions[names.Count];
+            for (int i = 0; i < names.Count; i++)
+            {
+                this.mProductOptions[i] = new ProductOptions(names[i], this.mDeviceCode, (SharedEnums.REQUEST_CODE)this.mRequestCode);
+                foreach (ProductOption option in this.mProductOptions[i].Options)
+                {
+                    string value = option.OptionTable >= 1 && option.OptionTable <= 6 ? GetOptionValue(option) : null;
+                    if (value != null)
+                    {
+                        option.Value = value;
+                    }
+                }
+            }
+            this.mNumberOfInterfaceOptions = names.Count;
+        }
+
+        private bool ReadOptionTable(byte[] table, params byte[] read)
+        {
+            if (Send(0x30, "READ DATA", read) != SSP_COMMAND_RESPONSE.OK)
+            {
+                return false;
+            }
+            Array.Copy(this.msspCommand.ResponseData, table, Math.Min(table.Length, (int)this.msspCommand.ResponseDataLength));
+            return true;
         }
 
         internal SSP_COMMAND_RESPONSE ParseDeviceSetup(byte[] d, int length)

@@ -1,0 +1,167 @@
+namespace CSharpTests;
+
+// Inside the namespace, so that SharedEnumsComs wins over 006's global-namespace enums.
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using SharedEnums;
+using SharedEnumsComs;
+using Xunit;
+
+/// <summary>
+/// 007's device without a port: the product option tables, the setup reply and the poll reply.
+/// </summary>
+public class DeviceTests
+{
+    private static byte[] Bytes(params object[] parts)
+    {
+        return parts.SelectMany(p => p is string s ? System.Text.Encoding.ASCII.GetBytes(s) : p is byte[] b ? b : new[] { Convert.ToByte(p) }).ToArray();
+    }
+
+    [Fact]
+    public void ProductOptionsOfAValidatorAndOfACoinSystemSitInTheirOwnTables()
+    {
+        DLLDevice.ProductOptions validator = new DLLDevice.ProductOptions("SSP", DEVICE_CODE.NV200, REQUEST_CODE.BANKNOTE_VALIDATOR);
+        DLLDevice.ProductOption address = DLLDevice.ProductOptions.GetProductOptionForInterface(new[] { validator }, "SSP", PRODUCT_OPTION_CODE.SSP_ADDRESS);
+        Assert.Equal("Secure Serial Protocol", validator.InterfaceDescription);
+        Assert.NotNull(address);
+        Assert.Equal("0", address.Value);
+        Assert.Equal(6u, address.OptionOffset);
+        Assert.Equal(address.Name, address.ProdOption_Name);
+        Assert.DoesNotContain(validator.Options, o => o.OptionCode == PRODUCT_OPTION_CODE.SH4_SSP_ADDRESS);
+
+        DLLDevice.ProductOptions coins = new DLLDevice.ProductOptions("SSP", DEVICE_CODE.SH4, REQUEST_CODE.SMART_COIN_SYSTEM);
+        Assert.Contains(coins.Options, o => o.OptionCode == PRODUCT_OPTION_CODE.SH4_SSP_ADDRESS);
+        Assert.DoesNotContain(coins.Options, o => o.OptionCode == PRODUCT_OPTION_CODE.SSP_ADDRESS);
+        Assert.Equal(coins.Options.Length, coins.Options.Select(o => o.OptionCode).Distinct().Count());
+    }
+
+    [Fact]
+    public void SetupReplyOfAValidatorFromProtocolSixGivesEachChannelItsValueAndCountry()
+    {
+        SSPDevice.sspDevice device = new SSPDevice.sspDevice();
+        byte[] reply = Bytes(0, "0400", "EUR", 0, 0, 1, 3, 5, 10, 20, 2, 2, 2, 0, 0, 100, 7,
+            "EURGBPEUR", BitConverter.GetBytes(5), BitConverter.GetBytes(10), BitConverter.GetBytes(20));
+        Assert.Equal(SSP_COMMAND_RESPONSE.OK, device.ParseDeviceSetup(reply, reply.Length));
+        ObteDor.dataset dataset = device.DeviceDataset;
+        Assert.Equal(3, dataset.HighestChannel);
+        Assert.Equal("EUR", dataset.CountryCode);
+        Assert.Equal(1, dataset.ValueMultiplier);
+        Assert.Equal(new[] { 500, 1000, 2000 }, dataset.ChannelValues.Take(3));
+        Assert.Equal("GBP", dataset[1]);
+    }
+
+    [Fact]
+    public void SetupReplyBeforeProtocolSixTakesTheChannelBytesAndTheDatasetCountry()
+    {
+        SSPDevice.sspDevice device = new SSPDevice.sspDevice();
+        byte[] reply = Bytes(0, "0400", "GBP", 0, 0, 1, 2, 5, 10, 2, 2, 0, 0, 100, 5);
+        Assert.Equal(SSP_COMMAND_RESPONSE.OK, device.ParseDeviceSetup(reply, reply.Length));
+        Assert.Equal(new[] { 500, 1000 }, device.DeviceDataset.ChannelValues.Take(2));
+        Assert.Equal("GBP", device.DeviceDataset[1]);
+    }
+
+    [Fact]
+    public void SetupReplyOfAHopperHasTwoByteValuesAndNoMultiplier()
+    {
+        SSPDevice.sspDevice device = new SSPDevice.sspDevice();
+        byte[] reply = Bytes(3, "0400", "EUR", 6, 2, 50, 0, 0x2C, 1, "EUREUR");
+        Assert.Equal(SSP_COMMAND_RESPONSE.OK, device.ParseDeviceSetup(reply, reply.Length));
+        Assert.Equal(2, device.DeviceDataset.HighestChannel);
+        Assert.Equal(new[] { 50, 300 }, device.DeviceDataset.ChannelValues.Take(2));
+    }
+
+    [Fact]
+    public void ShortOrOverlongSetupRepliesAreRefusedAndLeaveTheDataset()
+    {
+        SSPDevice.sspDevice device = new SSPDevice.sspDevice();
+        byte[] shortReply = Bytes(0, "0400", "EUR", 0, 0, 1, 3, 5);
+        Assert.Equal(SSP_COMMAND_RESPONSE.FAIL, device.ParseDeviceSetup(shortReply, shortReply.Length));
+        byte[] tooManyChannels = Bytes(0, "0400", "EUR", 0, 0, 1, 25, new byte[60]);
+        Assert.Equal(SSP_COMMAND_RESPONSE.FAIL, device.ParseDeviceSetup(tooManyChannels, tooManyChannels.Length));
+        Assert.Equal(0, device.DeviceDataset.HighestChannel);
+    }
+
+    [Fact]
+    public void PollReplyBecomesEventsWithTheirValuesAndTheStateOfTheLast()
+    {
+        SSPDevice.sspDevice device = new SSPDevice.sspDevice { ProtocolVersion = 7 };
+        var events = new System.Collections.Generic.List<SSPDeviceEvent.DeviceEvent>();
+        var states = new System.Collections.Generic.List<global::DEVICE_STATE>();
+        device.NewDeviceEvent += events.Add;
+        device.NewDeviceState += s => states.Add(s.State);
+        byte[] poll = Bytes(0xEF, 3, 0xEE, 3, 0xCC, 0xDA, 1, BitConverter.GetBytes(2000), "EUR", 0xE8);
+        device.ReadPollEvents(poll, poll.Length);
+
+        Assert.Equal(new[] { 0xEF, 0xEE, 0xCC, 0xDA, 0xE8 }, events.Select(e => (int)e.EventType));
+        Assert.Equal(3, events[1].get_EventValue(0));
+        Assert.Equal(2000, events[3].get_EventValue(0));
+        Assert.Equal("EUR", events[3][0]);
+        Assert.Equal(global::DEVICE_STATE.DISABLED, Assert.Single(states));
+        Assert.Equal(global::DEVICE_STATE.DISABLED, device.State);
+    }
+}
+
+/// <summary>
+/// 007's device against the stand-in SSP device of stubs/device, started once for these tests on
+/// its own pty link.
+/// </summary>
+public class DeviceStandInTests : IDisposable
+{
+    private static readonly string Root = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../.."));
+    private readonly string link = Path.Combine(Path.GetTempPath(), "ssp-device-" + Guid.NewGuid().ToString("N"));
+    private DLLDevice.SSPDevice device;
+
+    private void Start(string kind, params string[] options)
+    {
+        string script = Path.Combine(Root, "stubs/device/start-device.sh");
+        ProcessStartInfo start = new ProcessStartInfo("bash", $"{script} {kind} {link} {string.Join(" ", options)}") { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true };
+        start.EnvironmentVariables.Remove("LD_PRELOAD");
+        using Process p = Process.Start(start);
+        string output = p.StandardOutput.ReadToEnd() + p.StandardError.ReadToEnd();
+        p.WaitForExit();
+        Assert.True(p.ExitCode == 0, output);
+        device = new DLLDevice.SSPDevice(AppContext.BaseDirectory) { BaudRate = 9600, SSPAddress = 0 };
+        Assert.True(device.OpenPort(link));
+    }
+
+    public void Dispose()
+    {
+        device?.CloseCom();
+        ProcessStartInfo stop = new ProcessStartInfo("bash", $"{Path.Combine(Root, "stubs/device/stop-device.sh")} {link}") { UseShellExecute = false };
+        stop.EnvironmentVariables.Remove("LD_PRELOAD");
+        Process.Start(stop).WaitForExit();
+    }
+
+    [Fact]
+    public void ConnectReadsFirmwareCodeSetupDatasetAndSerialNumber()
+    {
+        Start("nv200");
+        Assert.Equal(SSP_COMMAND_RESPONSE.OK, device.GetDeviceInfo());
+        Assert.Equal("NV02004141498000", device.FirmwareVersion);
+        Assert.Equal(DEVICE_CODE.NV200, device.DeviceCode);
+        Assert.Equal(REQUEST_CODE.BANKNOTE_VALIDATOR, device.DeviceType);
+        Assert.Equal("EUR01610", device.DeviceDataset.Name);
+        Assert.Equal(7, device.DeviceDataset.HighestChannel);
+        Assert.Equal(new[] { 500, 1000, 2000, 5000, 10000, 20000, 50000 }, device.DeviceDataset.ChannelValues.Take(7));
+        Assert.Equal(12345678u, device.SerialNumber);
+        Assert.Contains("SSP", device.Interfaces);
+        Assert.Equal(device.Interfaces.Length, device.InterfaceOptions.Length);
+    }
+
+    [Fact]
+    public void APayoutReadsItsLevelsAndRoutesAndAnUnknownCommandIsRefused()
+    {
+        Start("payout", "--levels", "0,3", "--routes", "1,0");
+        Assert.Equal(SSP_COMMAND_RESPONSE.OK, device.GetDeviceInfo());
+        Assert.True(device.NotePayoutSupport);
+        Assert.Equal(new[] { 0, 3 }, device.StoredLevel.Take(2));
+        Assert.Equal(new[] { "Cashbox", "Payout" }, device.Route.Take(2));
+
+        var reply = device.SendSSPCommand(SSP_COMMAND.UINT_DATA);
+        Assert.Equal(SSP_COMMAND_RESPONSE.COMMAND_NOT_KNOWN, reply.Key);
+        Assert.Empty(reply.Value);
+    }
+}
