@@ -460,6 +460,7 @@ public enum DEVICE_CODE
     /// </summary>
     NV22 = 0x100,
     NV4000 = 0x101,
+    BRS_SR_100 = 0x102,
 }
 
 }

@@ -144,7 +144,10 @@ namespace SharedEnums
 		BULK,
 		TWIN,
 		DA3,
-		NV4000
+		NV4000,
+		BNV,
+		BRS,
+		icash
 	}
 
 	public enum ISMODEL : byte
@@ -159,7 +162,9 @@ namespace SharedEnums
 		NOVA_GREEN,
 		GPT,
 		CHINA,
-		TICKET
+		TICKET,
+		SR_SERIES,
+		AE_PCR
 	}
 
 	public enum ISPRINTER : byte
