@@ -306,12 +306,10 @@ Public Class AttachedSSPDevice
       Dim realSer As UInt32 = 0
       Dim realProdCode As DEVICE_CODE = 0
 
-      Dim loadResult1 = .SendSSPCommand(SSP_COMMAND.GET_SERIAL_NUMBER)
-      ' A Nothing result is replaced with a default pair, so the key check below runs instead of a
-      ' null dereference.
-      Dim serialResponse = If(loadResult1, New KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte())())
+      Dim loadResult1 = .SendSSPCommand(SharedEnumsComs.SSP_COMMAND.GET_SERIAL_NUMBER)
+      Dim serialResponse = loadResult1
       ' If the command is not OK, realSer stays 0 and the comparison below decides the result.
-      If serialResponse.Key = SSP_COMMAND_RESPONSE.OK Then
+      If serialResponse.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
         'serial value is big endian
         For i As Integer = 0 To 4 - 1
           ' Value(0) is the most significant byte, so at least four bytes are read. Example: 00 00
@@ -322,10 +320,10 @@ Public Class AttachedSSPDevice
         'device has failed on us
       End If
 
-      Dim loadResult2 = .SendEXPANSIONCommand(SSP_EXP_COMMAND.GET_SENSOR_TYPE)
-      Dim productResponse = If(loadResult2, New KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte())())
+      Dim loadResult2 = .SendEXPANSIONCommand(SharedEnumsComs.SSP_EXP_COMMAND.GET_SENSOR_TYPE)
+      Dim productResponse = loadResult2
 
-      If productResponse.Key = SSP_COMMAND_RESPONSE.OK Then
+      If productResponse.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
         ' Only the first response byte is taken as the device code.
         realProdCode = productResponse.Value(0)
       Else

@@ -30,7 +30,7 @@ Public Class BLLUtils
             fileName = fileName.Replace("STACKLESS", "PLUS")
         End If
 
-        If (CommonMethods.IsDeviceModel(RAM_Type, SharedEnums.ISMODEL.CHINA_SERIES)) Then
+        If (CommonMethods.IsDeviceModel(RAM_Type, SharedEnums.ISMODEL.CHINA)) Then
             fileName = fileName.Replace("CHINA", "ST")
         End If
 

@@ -14,7 +14,7 @@ Public Class CoinValidators
     Public Shared Function SetOptions(ByVal device As DLLDevice.SSPDevice, ByVal options As Byte()) As Boolean
         If options Is Nothing Then Return False
         Dim registers As Byte() = {GetBinaryNumber(options, True), GetBinaryNumber(options, False)}
-        Return device.SendSSPCommand_ENCRYPT(SSP_COMMAND.SET_OPTIONS, registers).Key = SSP_COMMAND_RESPONSE.OK
+        Return device.SendSSPCommand_ENCRYPT(SharedEnumsComs.SSP_COMMAND.SET_OPTIONS, registers).Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK
     End Function
 
     ''' <summary>
@@ -22,9 +22,9 @@ Public Class CoinValidators
     ''' registers as read when asRegisters is set. Nothing when the device does not answer OK.
     ''' </summary>
     Public Shared Function GetOptions(ByVal device As DLLDevice.SSPDevice, ByVal useEncryption As Boolean, ByVal asRegisters As Boolean) As Byte()
-        Dim response As KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()) =
-            If(useEncryption, device.SendSSPCommand_ENCRYPT(SSP_COMMAND.GET_OPTIONS), device.SendSSPCommand(SSP_COMMAND.GET_OPTIONS))
-        If response.Key <> SSP_COMMAND_RESPONSE.OK OrElse response.Value Is Nothing OrElse response.Value.Length < 2 Then Return Nothing
+        Dim response As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) =
+            If(useEncryption, device.SendSSPCommand_ENCRYPT(SharedEnumsComs.SSP_COMMAND.GET_OPTIONS), device.SendSSPCommand(SharedEnumsComs.SSP_COMMAND.GET_OPTIONS))
+        If response.Key <> SharedEnumsComs.SSP_COMMAND_RESPONSE.OK OrElse response.Value Is Nothing OrElse response.Value.Length < 2 Then Return Nothing
         If asRegisters Then Return response.Value.Take(2).ToArray()
 
         Dim options([Enum].GetValues(GetType(COIN_OPTIONS)).Length - 1) As Byte

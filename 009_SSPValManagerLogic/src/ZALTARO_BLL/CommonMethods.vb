@@ -24,15 +24,15 @@ Namespace ZALTARO_BLL
             ' The order of these checks matters because the first match wins. A description that
             ' contains none of the tokens leaves the result at 0.
             If (Name.Contains("sh3")) Then
-                devType = REQUEST_CODE.DEV_TYPE_SH3
+                devType = REQUEST_CODE.SMART_HOPPER
             ElseIf (Name.Contains("sh4")) Then
-                devType = REQUEST_CODE.DEV_TYPE_SH4
+                devType = REQUEST_CODE.SMART_HOPPER
             ElseIf (Name.Contains("coin")) Then
-                devType = REQUEST_CODE.DEV_TYPE_COIN
+                devType = REQUEST_CODE.SMART_COIN_SYSTEM
             ElseIf (Name.Contains("nv12")) Then
-                devType = REQUEST_CODE.DEV_TYPE_NV12
+                devType = REQUEST_CODE.BANKNOTE_PRINTER
             ElseIf (Name.Contains("nv11")) Then
-                devType = REQUEST_CODE.DEV_TYPE_NV11
+                devType = REQUEST_CODE.NOTE_FLOAT
             End If
             Return devType
 
@@ -42,8 +42,8 @@ Namespace ZALTARO_BLL
         ''' The type is derived from the code only when the caller passes DEV_NONE. Passing a type
         ''' skips the description lookup.
         ''' </summary>
-        Public Shared Function GetValidatorName(ByRef devCode As DEVICE_CODE, Optional devType As REQUEST_CODE = 0) As String
-            If (devType = REQUEST_CODE.DEV_NONE) Then devType = GetDeviceType(devCode)
+        Public Shared Function GetValidatorName(ByRef devCode As DEVICE_CODE, Optional devType As REQUEST_CODE = REQUEST_CODE.NO_REQUEST_CODE) As String
+            If (devType = REQUEST_CODE.NO_REQUEST_CODE) Then devType = GetDeviceType(devCode)
             Return UtilsDLL.GetDeviceName(devCode, devType, False)
         End Function
 
@@ -417,7 +417,7 @@ Namespace ZALTARO_BLL
         ''' </summary>
         ''' <returns>True of False</returns>
         Public Shared Function IsSPECTRAL(ByVal deviceCode As DEVICE_CODE) As Boolean
-            Return UtilsDLL.Is_Model(deviceCode, ISMODEL.SPECTRAL)
+            Return UtilsDLL.Is_Model(deviceCode, ISMODEL.HS)
         End Function
 
         ''' <summary>
@@ -431,7 +431,7 @@ Namespace ZALTARO_BLL
             ' NullReferenceException when DeviceName is Nothing.
             Try
 
-                Dim spectralModel = UtilsDLL.Is_Model(deviceCode, ISMODEL.SPECTRAL)
+                Dim spectralModel = UtilsDLL.Is_Model(deviceCode, ISMODEL.HS)
                 Dim nv11Device = IsNV11(deviceCode)
                 Dim nv22Device = IsNV22(deviceCode)
                 Dim nv4kDevice = IsNV4000(deviceCode)
@@ -500,8 +500,8 @@ Namespace ZALTARO_BLL
         Public Shared Function SupportsPayout(ByVal deviceType As REQUEST_CODE) As Boolean
 
             ' Payout counts as supported when either Payout or NoteFloatLevel is supported.
-            If (Not UtilsDLL.IsSupported(deviceType, ISSUPPORTED.Payout) AndAlso
-                Not UtilsDLL.IsSupported(deviceType, ISSUPPORTED.NoteFloatLevel)) Then
+            If (Not UtilsDLL.IsSupported(deviceType, ISSUPPORTED.NOTE_PAY_OUT) AndAlso
+                Not UtilsDLL.IsSupported(deviceType, ISSUPPORTED.SEPARATED_PAYOUT)) Then
                 Return False
             End If
             Return True

@@ -244,9 +244,9 @@ Public Class ModifyFile
         Dim PanelInfoValue = ConnectedDevice.ReadDataEXP(104)
 
 
-        Dim ParsedPanelinfo = CType(PanelInfoValue, KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()))
+        Dim ParsedPanelinfo = CType(PanelInfoValue, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()))
 
-        If ParsedPanelinfo.Key <> SSP_COMMAND_RESPONSE.OK Then
+        If ParsedPanelinfo.Key <> SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
             Return False
         End If
 
@@ -274,9 +274,9 @@ Public Class ModifyFile
 
             Dim returnInfo = ConnectedDevice.ReadDataEXP(6, PanelPacketNo)
 
-            Dim ParsedReturnInfo = CType(returnInfo, KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()))
+            Dim ParsedReturnInfo = CType(returnInfo, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()))
 
-            If ParsedReturnInfo.Key <> SSP_COMMAND_RESPONSE.OK Then
+            If ParsedReturnInfo.Key <> SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
                 Return False
             End If
 
@@ -298,7 +298,7 @@ Public Class ModifyFile
         ConnectedDevice.SSPCommand.ParameterData(1) = 113  'char
 
         If ConnectedDevice.SendCommand(ConnectedDevice.SSPCommand) Then
-            If ConnectedDevice.SSPCommand.GenericResponse <> SSP_COMMAND_RESPONSE.OK Then Return False
+            If ConnectedDevice.SSPCommand.GenericResponse <> SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then Return False
             ' The address is read from the response in little-endian order but is sent back in the
             ' 7-byte read commands most significant byte first. Example: &H10000 goes out as 00 01
             ' 00 00.
@@ -322,7 +322,7 @@ Public Class ModifyFile
         Next
 
         If ConnectedDevice.SendCommand(ConnectedDevice.SSPCommand) Then
-            If ConnectedDevice.SSPCommand.GenericResponse <> SSP_COMMAND_RESPONSE.OK Then Return False
+            If ConnectedDevice.SSPCommand.GenericResponse <> SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then Return False
             For i = 0 To 127
                 coreintInfo(i) = ConnectedDevice.SSPCommand.ResponseData(i)
             Next
@@ -358,7 +358,7 @@ Public Class ModifyFile
             Next
 
             If ConnectedDevice.SendCommand(ConnectedDevice.SSPCommand) Then
-                If ConnectedDevice.SSPCommand.GenericResponse <> SSP_COMMAND_RESPONSE.OK Then Return False
+                If ConnectedDevice.SSPCommand.GenericResponse <> SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then Return False
                 For p = 0 To 127
                     ' The last packet can run past the declared length; those bytes are dropped.
                     If ((i * 128) + p) < coreIntLength Then
@@ -391,7 +391,7 @@ Public Class ModifyFile
         Next
 
         If ConnectedDevice.SendCommand(ConnectedDevice.SSPCommand) Then
-            If ConnectedDevice.SSPCommand.GenericResponse <> SSP_COMMAND_RESPONSE.OK Then Return False
+            If ConnectedDevice.SSPCommand.GenericResponse <> SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then Return False
             For i = 0 To 127
                 datasetInfo(i) = ConnectedDevice.SSPCommand.ResponseData(i)
             Next
@@ -417,7 +417,7 @@ Public Class ModifyFile
             Next
 
             If ConnectedDevice.SendCommand(ConnectedDevice.SSPCommand) Then
-                If ConnectedDevice.SSPCommand.GenericResponse <> SSP_COMMAND_RESPONSE.OK Then Return False
+                If ConnectedDevice.SSPCommand.GenericResponse <> SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then Return False
                 For p = 0 To 127
                     If ((i * 128) + p) < DatasetLength Then
                         datasetInfo((i * 128) + p) = ConnectedDevice.SSPCommand.ResponseData(p)
@@ -449,7 +449,7 @@ Public Class ModifyFile
         Next
 
         If ConnectedDevice.SendCommand(ConnectedDevice.SSPCommand) Then
-            If ConnectedDevice.SSPCommand.GenericResponse <> SSP_COMMAND_RESPONSE.OK Then Return False
+            If ConnectedDevice.SSPCommand.GenericResponse <> SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then Return False
             For i = 0 To 127
                 quickTestInfo(i) = ConnectedDevice.SSPCommand.ResponseData(i)
             Next
@@ -480,7 +480,7 @@ Public Class ModifyFile
             Next
 
             If ConnectedDevice.SendCommand(ConnectedDevice.SSPCommand) Then
-                If ConnectedDevice.SSPCommand.GenericResponse <> SSP_COMMAND_RESPONSE.OK Then Return False
+                If ConnectedDevice.SSPCommand.GenericResponse <> SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then Return False
                 For p = 0 To 127
                     If ((i * 128) + p) < qtlength Then
                         quickTestInfo((i * 128) + p) = ConnectedDevice.SSPCommand.ResponseData(p)

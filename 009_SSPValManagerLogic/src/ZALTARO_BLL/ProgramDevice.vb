@@ -1,6 +1,6 @@
-Imports DLLDevice
-Imports SharedUtils
 Imports SharedEnums
+Imports SharedUtils
+Imports SSPDevice
 
 Namespace ZALTARO_BLL
 ''' <summary>
@@ -202,42 +202,42 @@ Public Class ProgramDevice
             While Not isComplete
                 ProgramStatus = _device.Device.DownStat
                 Select Case ProgramStatus.Status
-                    Case DOWNLOAD_STATUS_ENUM.COMPLETE
+                    Case DOWNLOAD_STATUS.COMPLETE
                         isComplete = True
                         DidProgramSucceed = True
-                    Case DOWNLOAD_STATUS_ENUM.IDLE_STATUS
+                    Case DOWNLOAD_STATUS.IDLE
                         Progress = 0
-                    Case DOWNLOAD_STATUS_ENUM.RAM_FILE_UPDATE
+                    Case DOWNLOAD_STATUS.RAM_FILE_UPDATE
                         ' Each phase counts from its own start: block 30 of 120 gives 25, and
                         ' Progress restarts when the download phase begins.
                         Progress = (ProgramStatus.CurrentRamBlock / ProgramStatus.TotalRamBlocks) * 100
                         _currentBlock = ProgramStatus.CurrentRamBlock
                         _maxBlock = ProgramStatus.TotalRamBlocks
-                    Case DOWNLOAD_STATUS_ENUM.UPDATING
+                    Case DOWNLOAD_STATUS.UPDATING
                         Progress = (ProgramStatus.CurrentDownloadBlock / ProgramStatus.TotalDownloadBlocks) * 100
                         _currentBlock = ProgramStatus.CurrentDownloadBlock
                         _maxBlock = ProgramStatus.TotalDownloadBlocks
 
-                    Case DOWNLOAD_STATUS_ENUM.COMS_FAIL, _
-                        DOWNLOAD_STATUS_ENUM.FILE_IO_ERROR, _
-                        DOWNLOAD_STATUS_ENUM.NOT_MELMELIN_FILE, _
-                        DOWNLOAD_STATUS_ENUM.PROGRAM_COMMAND_FAIL, _
-                        DOWNLOAD_STATUS_ENUM.HEADER_FAIL, _
-                        DOWNLOAD_STATUS_ENUM.RAM_CHECKSUM_FAIL, _
-                        DOWNLOAD_STATUS_ENUM.RAM_CHECKSUM_TIMEOUT, _
-                        DOWNLOAD_STATUS_ENUM.UPDATE_CODE_TIMEOUT, _
-                        DOWNLOAD_STATUS_ENUM.UPDATE_CODE_RETURN_FAIL, _
-                        DOWNLOAD_STATUS_ENUM.UPDATE_HEADER_TIMEOUT, _
-                        DOWNLOAD_STATUS_ENUM.UPDATE_HEADER_FAIL, _
-                        DOWNLOAD_STATUS_ENUM.UPDATE_SECTION_TIMEOUT, _
-                        DOWNLOAD_STATUS_ENUM.UPDATE_SECTION_CHECKSUM_FAIL
+                    Case DOWNLOAD_STATUS.COMS_FAIL, _
+                        DOWNLOAD_STATUS.FILE_IO_ERROR, _
+                        DOWNLOAD_STATUS.NOT_MELMELIN_FILE, _
+                        DOWNLOAD_STATUS.PROGRAM_COMMAND_FAIL, _
+                        DOWNLOAD_STATUS.HEADER_FAIL, _
+                        DOWNLOAD_STATUS.RAM_CHECKSUM_FAIL, _
+                        DOWNLOAD_STATUS.RAM_CHECKSUM_TIMEOUT, _
+                        DOWNLOAD_STATUS.UPDATE_CODE_TIMEOUT, _
+                        DOWNLOAD_STATUS.UPDATE_CODE_RETURN_FAIL, _
+                        DOWNLOAD_STATUS.UPDATE_HEADER_TIMEOUT, _
+                        DOWNLOAD_STATUS.UPDATE_HEADER_FAIL, _
+                        DOWNLOAD_STATUS.UPDATE_SECTION_TIMEOUT, _
+                        DOWNLOAD_STATUS.UPDATE_SECTION_CHECKSUM_FAIL
 
                         'program has failed, so stop looping here
                         DidProgramSucceed = False
                         isComplete = True
 
                     ' Not yet started, so keep polling without touching Progress.
-                    Case DOWNLOAD_STATUS_ENUM.READY_FOR_DOWNLOAD
+                    Case DOWNLOAD_STATUS.READY_FOR_DOWNLOAD
 
                 End Select
 

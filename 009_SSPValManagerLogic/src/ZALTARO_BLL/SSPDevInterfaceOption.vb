@@ -1,4 +1,3 @@
-Option Strict On
 Option Explicit On
 Imports DLLDevice
 Imports SharedEnums
@@ -34,10 +33,17 @@ Public Class SSPDevInterfaceOption
     optCode = OptionCode
     optOffSet = OptionOffset
     optBit = RegisterBit
-    optMinFirmwVs = MinFirmwareVersion
+    optMinFirmwVs = MinimumFirmwareVersion
     optValue = Value
     optDefaultValue = GetDefaultValue()
   End Sub
+
+  ''' <summary>
+  ''' One line per option for SSPDevInterface.ToString: name, value, default and option code.
+  ''' </summary>
+  Public Function ToStringSummary() As String
+    Return String.Format("{0}: {1} (default {2}, code {3}){4}", optName, optValue, optDefaultValue, optCode, vbNewLine)
+  End Function
 
   Public Sub InterfaceOption()
 
@@ -59,7 +65,7 @@ Public Class SSPDevInterfaceOption
         .optCode = devOption.OptionCode
         .optOffSet = devOption.OptionOffset
         .optBit = devOption.RegisterBit
-        .optMinFirmwVs = devOption.MinFirmwareVersion
+        .optMinFirmwVs = devOption.MinimumFirmwareVersion
       End With
     End If
 

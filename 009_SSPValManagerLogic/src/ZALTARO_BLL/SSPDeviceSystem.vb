@@ -96,11 +96,11 @@ Public Class SSPDeviceSystem
 
     ' Tests GetDeviceInfo command with encrypt
     Public Shared Function TestWithEncryption(ByVal device As DLLDevice.SSPDevice, Optional ByRef isTimedOut As Boolean = False) As Boolean
-        Dim encryptResponse As KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()) = device.SendSSPCommand_ENCRYPT(SSP_COMMAND.GET_FIRMWARE_VERSION)
-        Dim encryptRes As SSP_COMMAND_RESPONSE = encryptResponse.Key
-        Dim testConnectionSuccess As Boolean = (encryptRes = SSP_COMMAND_RESPONSE.OK)
+        Dim encryptResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = device.SendSSPCommand_ENCRYPT(SharedEnumsComs.SSP_COMMAND.GET_FIRMWARE_VERSION)
+        Dim encryptRes As SharedEnumsComs.SSP_COMMAND_RESPONSE = encryptResponse.Key
+        Dim testConnectionSuccess As Boolean = (encryptRes = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK)
         ' The out flag separates a timeout from other failures; both still return False.
-        isTimedOut = (encryptRes = SSP_COMMAND_RESPONSE.TIME_OUT)
+        isTimedOut = (encryptRes = SharedEnumsComs.SSP_COMMAND_RESPONSE.TIME_OUT)
         Return testConnectionSuccess
     End Function
 
@@ -138,9 +138,9 @@ Public Class SSPDeviceSystem
 
     'Check GetDeviceInfo command works
     Private Function GetDeviceInfo(ByVal device As DLLDevice.SSPDevice) As Boolean
-        Dim encryptRes As SSP_COMMAND_RESPONSE = SSP_COMMAND_RESPONSE.COMMAND_NOT_KNOWN
+        Dim encryptRes As SharedEnumsComs.SSP_COMMAND_RESPONSE = SharedEnumsComs.SSP_COMMAND_RESPONSE.COMMAND_NOT_KNOWN
         encryptRes = device.GetDeviceInfo()
-        Dim testConnectionSuccess As Boolean = (encryptRes = SSP_COMMAND_RESPONSE.OK)
+        Dim testConnectionSuccess As Boolean = (encryptRes = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK)
         Return testConnectionSuccess
     End Function
 
@@ -242,7 +242,7 @@ Public Class SSPDeviceSystem
                 If returnEnum = Nothing Then
                     Dim unsupported As Boolean = False
 
-                    Dim encryptRes As SSP_COMMAND_RESPONSE = sspDevice.GetDeviceInfo()
+                    Dim encryptRes As SharedEnumsComs.SSP_COMMAND_RESPONSE = sspDevice.GetDeviceInfo()
                     Dim encryptSupport As Boolean = TestWithEncryption(sspDevice)
 
                     ' These events fire before the info result is checked, so an unsupported
@@ -254,7 +254,7 @@ Public Class SSPDeviceSystem
                     End If
 
                     ' A bad-value reply counts as a supported device, the same as OK.
-                    If encryptRes = SSP_COMMAND_RESPONSE.OK OrElse encryptRes = SSP_COMMAND_RESPONSE.PARAMETER_OUT_OF_RANGE Then
+                    If encryptRes = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK OrElse encryptRes = SharedEnumsComs.SSP_COMMAND_RESPONSE.PARAMETER_OUT_OF_RANGE Then
                         If encryptSupport Then
                             returnEnum = DEVICECONNECT_FAILREASON.SUCCESS
                         Else
@@ -309,27 +309,27 @@ Public Class SSPDeviceSystem
     End Function
 
     Public Function SetSpectralBuildRevision(ByVal device As DLLDevice.SSPDevice, ByVal buildRevision As UInt16)
-        Return device.SetSpectralBuildRevision(buildRevision) = SSP_COMMAND_RESPONSE.OK
+        Return device.SetSpectralBuildRevision(buildRevision) = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK
     End Function
 
     Public Function SetSCSBuildRevision(ByVal device As DLLDevice.SSPDevice, ByVal buildRevision As UInt16, ByVal deviceByte As Byte)
-        Return device.SetSCSBuildRevision(buildRevision, deviceByte) = SSP_COMMAND_RESPONSE.OK
+        Return device.SetSCSBuildRevision(buildRevision, deviceByte) = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK
     End Function
 
     Public Function SetSpectralPayoutBuildRevision(ByVal device As DLLDevice.SSPDevice, ByVal buildRevision As UInt16)
-        Return device.SetSpectralPayoutBuildRevision(buildRevision) = SSP_COMMAND_RESPONSE.OK
+        Return device.SetSpectralPayoutBuildRevision(buildRevision) = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK
     End Function
 
     Public Function SetNV22SpectralBuildRevision(ByVal device As DLLDevice.SSPDevice, ByVal buildRevision As UInt16)
-        Return device.SetNV22SpectralBuildRevision(buildRevision) = SSP_COMMAND_RESPONSE.OK
+        Return device.SetNV22SpectralBuildRevision(buildRevision) = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK
     End Function
 
     Public Function SetNV11SpectralBuildRevision(ByVal device As DLLDevice.SSPDevice, ByVal buildRevision As Byte)
-        Return device.SetNV11SpectralBuildRevision(buildRevision) = SSP_COMMAND_RESPONSE.OK
+        Return device.SetNV11SpectralBuildRevision(buildRevision) = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK
     End Function
 
     Public Function SetNV400BuildRevision(ByVal device As DLLDevice.SSPDevice, ByVal buildRevision As UInt16, ByVal module_number As Byte, Optional ByVal RCorDock As String = "")
-        Return device.SetNV400BuildRevision(buildRevision, module_number, RCorDock) = SSP_COMMAND_RESPONSE.OK
+        Return device.SetNV400BuildRevision(buildRevision, module_number, RCorDock) = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK
     End Function
 
     Private Sub OnDeviceReconnectedSuccessfully(ByVal device As AttachedSSPDevice)
@@ -464,7 +464,7 @@ Public Class SSPDeviceSystem
         }
 
         ' A device reporting DEVICE_NONE is kept but flagged as unknown.
-        If _attachedDevice.DeviceCode = DEVICE_CODE.DEVICE_NONE Then
+        If _attachedDevice.DeviceCode = DEVICE_CODE.UNKNOWN Then
 
             _attachedDevice.IsUnknownDevice = True
         End If

@@ -940,7 +940,7 @@ Namespace ZALTARO_BLL
             Dim dt As SharedEnums.DEVICE_CODE = CType(Me.m_DeviceCode, SharedEnums.DEVICE_CODE)
             Select Case dt
                 ' These two device codes get .cf1, and every other code gets .bv1.
-                Case SharedEnums.DEVICE_CODE.SSP4bar_Note_Validator, SharedEnums.DEVICE_CODE.NV11_Note_Validator
+                Case SharedEnums.DEVICE_CODE.SH4, SharedEnums.DEVICE_CODE.BULK_COIN
                     extension = ".cf1"
                 Case Else
                     extension = ".bv1"
