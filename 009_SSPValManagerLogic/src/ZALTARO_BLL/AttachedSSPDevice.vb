@@ -307,7 +307,9 @@ Public Class AttachedSSPDevice
       Dim realProdCode As DEVICE_CODE = 0
 
       Dim loadResult1 = .SendSSPCommand(SharedEnumsComs.SSP_COMMAND.GET_SERIAL_NUMBER)
-      Dim serialResponse = loadResult1
+      ' A Nothing result is replaced with a default pair, so the key check below runs instead of a
+      ' null dereference.
+      Dim serialResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = If(loadResult1, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())())
       ' If the command is not OK, realSer stays 0 and the comparison below decides the result.
       If serialResponse.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
         'serial value is big endian
@@ -321,7 +323,7 @@ Public Class AttachedSSPDevice
       End If
 
       Dim loadResult2 = .SendEXPANSIONCommand(SharedEnumsComs.SSP_EXP_COMMAND.GET_SENSOR_TYPE)
-      Dim productResponse = loadResult2
+      Dim productResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = If(loadResult2, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())())
 
       If productResponse.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
         ' Only the first response byte is taken as the device code.

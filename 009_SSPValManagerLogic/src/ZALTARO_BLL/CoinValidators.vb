@@ -14,7 +14,8 @@ Public Class CoinValidators
     Public Shared Function SetOptions(ByVal device As DLLDevice.SSPDevice, ByVal options As Byte()) As Boolean
         If options Is Nothing Then Return False
         Dim registers As Byte() = {GetBinaryNumber(options, True), GetBinaryNumber(options, False)}
-        Return device.SendSSPCommand_ENCRYPT(SharedEnumsComs.SSP_COMMAND.SET_OPTIONS, registers).Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK
+        Dim response As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = device.SendSSPCommand_ENCRYPT(SharedEnumsComs.SSP_COMMAND.SET_OPTIONS, registers)
+        Return response.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK
     End Function
 
     ''' <summary>
