@@ -114,7 +114,10 @@ public class DeviceStandInTests : IDisposable
     private readonly string link = Path.Combine(Path.GetTempPath(), "ssp-device-" + Guid.NewGuid().ToString("N"));
     private DLLDevice.SSPDevice device;
 
-    private void Start(string kind, params string[] options)
+    /// <summary>
+    /// Starts the stand-in and opens the device on it; returns the stand-in's control FIFO.
+    /// </summary>
+    private string Start(string kind, params string[] options)
     {
         string script = Path.Combine(Root, "stubs/device/start-device.sh");
         ProcessStartInfo start = new ProcessStartInfo("bash", $"{script} {kind} {link} {string.Join(" ", options)}") { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true };
@@ -125,6 +128,7 @@ public class DeviceStandInTests : IDisposable
         Assert.True(p.ExitCode == 0, output);
         device = new DLLDevice.SSPDevice(AppContext.BaseDirectory) { BaudRate = 9600, SSPAddress = 0 };
         Assert.True(device.OpenPort(link));
+        return System.Text.RegularExpressions.Regex.Match(output, @"CONTROL=(\S+)").Groups[1].Value;
     }
 
     public void Dispose()
@@ -160,8 +164,30 @@ public class DeviceStandInTests : IDisposable
         Assert.Equal(new[] { 0, 3 }, device.StoredLevel.Take(2));
         Assert.Equal(new[] { "Cashbox", "Payout" }, device.Route.Take(2));
 
-        var reply = device.SendSSPCommand(SSP_COMMAND.UINT_DATA);
+        var reply = (System.Collections.Generic.KeyValuePair<SSP_COMMAND_RESPONSE, byte[]>)device.SendSSPCommand(SSP_COMMAND.UINT_DATA);
         Assert.Equal(SSP_COMMAND_RESPONSE.COMMAND_NOT_KNOWN, reply.Key);
         Assert.Empty(reply.Value);
+    }
+
+    [Fact]
+    public void TheRunningPollReportsAnInsertedNoteAndRunsAQueuedRequest()
+    {
+        string control = Start("nv200");
+        Assert.Equal(SSP_COMMAND_RESPONSE.OK, device.GetDeviceInfo());
+        int credit = -1;
+        global::SSP_COMMAND_RESPONSE? response = null;
+        using ManualResetEventSlim credited = new ManualResetEventSlim(), answered = new ManualResetEventSlim();
+        device.NewDeviceEvent += e => { if ((int)e.EventType == 0xEE) { credit = e.get_EventValue(0); credited.Set(); } };
+        device.NewRequestEvent += r => { response = r.RequestResponse; answered.Set(); };
+        device.ChannelInhibits = 0xFF;
+
+        Assert.Equal(SSP_COMMAND_RESPONSE.OK, device.StartSystem(global::SSP_SYSTEM_MODE.RUN));
+        File.WriteAllText(control, "note 2\n");
+        Assert.True(credited.Wait(3000), "no credit event");
+        Assert.Equal(2, credit);
+        device.NewRequest(new SSPDevice.NewSystemRequest { NewRequest = SSPDevice.NEW_REQUEST.DISABLE });
+        Assert.True(answered.Wait(3000), "the queued request was not sent");
+        Assert.Equal(global::SSP_COMMAND_RESPONSE.OK, response);
+        device.StopSystem();
     }
 }

@@ -28,7 +28,7 @@ namespace DLLDevice
         /// <summary>
         /// Sends one command with its parameter bytes, encrypted when asked, on a copy of the
         /// device's command (its keys, retries and timeout), and returns the response code with
-        /// the reply's data bytes.
+        /// the reply's data bytes. The public senders hand this pair back boxed, as ValueType.
         /// </summary>
         private KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> Send(byte header, bool encrypt, byte[] data)
         {
@@ -46,12 +46,12 @@ namespace DLLDevice
             return new KeyValuePair<SSP_COMMAND_RESPONSE, byte[]>(cmd.GenericResponse, reply);
         }
 
-        public KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> SendSSPCommand(SSP_COMMAND command, byte[] data = null)
+        public ValueType SendSSPCommand(SSP_COMMAND command, byte[] data = null)
         {
             return Send((byte)command, false, data);
         }
 
-        public KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> SendSSPCommand_ENCRYPT(SSP_COMMAND command, byte[] data = null)
+        public ValueType SendSSPCommand_ENCRYPT(SSP_COMMAND command, byte[] data = null)
         {
             return Send((byte)command, true, data);
         }
@@ -59,7 +59,7 @@ namespace DLLDevice
         /// <summary>
         /// An expansion command: 0x30, 5, the expansion code, then the data.
         /// </summary>
-        public KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> SendEXPANSIONCommand(SSP_EXP_COMMAND command, byte[] data = null)
+        public ValueType SendEXPANSIONCommand(SSP_EXP_COMMAND command, byte[] data = null)
         {
             return SendEXPCommand_MULTDIM(command, null, data, false);
         }
@@ -68,7 +68,7 @@ namespace DLLDevice
         /// An expansion command with a second code: 0x30, 5, the code, the second code (when
         /// given), then the data.
         /// </summary>
-        public KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> SendEXPCommand_MULTDIM(SSP_EXP_COMMAND command, SSP_EXP_COMMAND? subCommand, byte[] data, bool encrypt)
+        public ValueType SendEXPCommand_MULTDIM(SSP_EXP_COMMAND command, SSP_EXP_COMMAND? subCommand, byte[] data, bool encrypt)
         {
             List<byte> parameters = new List<byte> { 5, (byte)command };
             if (subCommand.HasValue)
@@ -82,7 +82,7 @@ namespace DLLDevice
         /// <summary>
         /// Reads a whole expansion block: 0x30, 5, the code, 0xEF.
         /// </summary>
-        public KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> ReadDataEXP(byte command)
+        public ValueType ReadDataEXP(byte command)
         {
             return Send((byte)SSP_COMMAND.EXPANSION, false, new byte[] { 5, command, 0xEF });
         }
@@ -90,7 +90,7 @@ namespace DLLDevice
         /// <summary>
         /// Reads one page of an expansion block: 0x30, 5, the code, READ (1), the page.
         /// </summary>
-        public KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> ReadDataEXP(byte command, byte page)
+        public ValueType ReadDataEXP(byte command, byte page)
         {
             return Send((byte)SSP_COMMAND.EXPANSION, false, new byte[] { 5, command, (byte)SSP_EXP_COMMAND.READ_DATA, page });
         }
@@ -164,7 +164,7 @@ namespace DLLDevice
         /// <summary>
         /// PAYOUT AMOUNT: value, country, mode (TEST only checks that it could pay).
         /// </summary>
-        public KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> PayoutAmount(uint value, string country, PAYOUT_MODE payMode)
+        public ValueType PayoutAmount(uint value, string country, PAYOUT_MODE payMode)
         {
             return SendSSPCommand_ENCRYPT(SSP_COMMAND.PAYOUT_BY_AMOUNT, ValueCountry(new byte[0], value, country, (byte)payMode));
         }
@@ -172,7 +172,7 @@ namespace DLLDevice
         /// <summary>
         /// PAYOUT BY DENOMINATION for one value: 1, count, value, country, mode.
         /// </summary>
-        public KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> PayoutDenomination(uint value, ushort count, string country, PAYOUT_MODE payMode)
+        public ValueType PayoutDenomination(uint value, ushort count, string country, PAYOUT_MODE payMode)
         {
             byte[] prefix = new byte[] { 1, (byte)count, (byte)(count >> 8) };
             return SendSSPCommand_ENCRYPT(SSP_COMMAND.PAYOUT_BY_DENOMINATION, ValueCountry(prefix, value, country, (byte)payMode));
@@ -192,7 +192,7 @@ namespace DLLDevice
         /// </summary>
         public byte[] Get_RC_Module_Info()
         {
-            KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> reply = SendSSPCommand(SSP_COMMAND.NV4000_MODULE_INFORMATION);
+            KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> reply = (KeyValuePair<SSP_COMMAND_RESPONSE, byte[]>)SendSSPCommand(SSP_COMMAND.NV4000_MODULE_INFORMATION);
             return reply.Key == SSP_COMMAND_RESPONSE.OK ? reply.Value : new byte[0];
         }
 
@@ -227,7 +227,7 @@ namespace DLLDevice
         /// </summary>
         public string Get_SerialNumber_String(byte deviceByte)
         {
-            KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> reply = deviceByte == 0 ? SendSSPCommand(SSP_COMMAND.GET_SERIAL_NUMBER) : SendSSPCommand(SSP_COMMAND.GET_SERIAL_NUMBER, new byte[] { deviceByte });
+            KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> reply = (KeyValuePair<SSP_COMMAND_RESPONSE, byte[]>)(deviceByte == 0 ? SendSSPCommand(SSP_COMMAND.GET_SERIAL_NUMBER) : SendSSPCommand(SSP_COMMAND.GET_SERIAL_NUMBER, new byte[] { deviceByte }));
             if (reply.Key != SSP_COMMAND_RESPONSE.OK || reply.Value.Length < 4)
             {
                 return "";
@@ -241,7 +241,7 @@ namespace DLLDevice
         /// </summary>
         private int GetBuildRevision(int unit)
         {
-            KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> reply = SendSSPCommand(SSP_COMMAND.GET_BUILD_REVISION);
+            KeyValuePair<SSP_COMMAND_RESPONSE, byte[]> reply = (KeyValuePair<SSP_COMMAND_RESPONSE, byte[]>)SendSSPCommand(SSP_COMMAND.GET_BUILD_REVISION);
             int at = unit * 3;
             return reply.Key == SSP_COMMAND_RESPONSE.OK && at + 2 < reply.Value.Length ? reply.Value[at + 1] | reply.Value[at + 2] << 8 : 0;
         }
