@@ -211,6 +211,30 @@ namespace SSPDevice
         }
 
         /*********************************************
+         *  The keys as the setters take them, one    *
+         *  dash-separated hex part per byte.         *
+         *********************************************/
+        public string GetSSPDeviceKey()
+        {
+            return BitConverter.ToString(mSSPDeviceKey);
+        }
+
+        public string GetCCT_DESKey()
+        {
+            return BitConverter.ToString(mDESKey);
+        }
+
+        public string GetCCT_DefKey()
+        {
+            return string.Join("-", Array.ConvertAll(mDefaultBNVKey, b => b.ToString("X")));
+        }
+
+        public string GetCCT_CustKey()
+        {
+            return string.Join("-", Array.ConvertAll(mUserBNVKey, b => b.ToString("X")));
+        }
+
+        /*********************************************
          *  Get the ESSP masked encryption key        *
          *********************************************/
         public ulong[] GetESSPKey()

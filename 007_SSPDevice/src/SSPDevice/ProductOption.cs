@@ -385,7 +385,7 @@ namespace DLLDevice
                 return mOptionValue;
             }
 
-            internal set
+            set
             {
                 mOptionValue = value;
             }

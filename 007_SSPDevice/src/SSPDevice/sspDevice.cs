@@ -260,7 +260,7 @@ namespace SSPDevice
             get { return mProductOptions; }
         }
 
-        public ProductOptions get_InterfaceOption(string interfaceName)
+        public ProductOptions InterfaceOption(string interfaceName)
         {
             ProductOptions options = null;
             for (int num2 = 0; num2 < this.mProductOptions.Length; num2++)
@@ -274,7 +274,7 @@ namespace SSPDevice
             return options;
         }
 
-        public ProductOptions get_InterfaceOption(int index)
+        public ProductOptions InterfaceOption(int index)
         {
             return this.mProductOptions[index];
         }
