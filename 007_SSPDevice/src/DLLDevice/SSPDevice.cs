@@ -178,12 +178,20 @@ namespace DLLDevice
             return SendSSPCommand_ENCRYPT(SSP_COMMAND.PAYOUT_BY_DENOMINATION, ValueCountry(prefix, value, country, (byte)payMode));
         }
 
-        private static byte[] ValueCountry(byte[] prefix, uint value, string country, byte suffix)
+        /// <summary>
+        /// SET DENOMINATION ROUTE: route (0 payout, 1 cashbox), value, country.
+        /// </summary>
+        public ValueType SetRoute(global::SSPDevice.PAYOUT_ROUTE route, uint value, string country)
+        {
+            return SendSSPCommand(SSP_COMMAND.SET_ROUTE, ValueCountry(new byte[] { (byte)route }, value, country));
+        }
+
+        private static byte[] ValueCountry(byte[] prefix, uint value, string country, params byte[] suffix)
         {
             List<byte> data = new List<byte>(prefix);
             data.AddRange(BitConverter.GetBytes(value));
             data.AddRange(System.Text.Encoding.ASCII.GetBytes((country ?? "").PadRight(3).Substring(0, 3)));
-            data.Add(suffix);
+            data.AddRange(suffix);
             return data.ToArray();
         }
 

@@ -254,26 +254,6 @@ namespace SSPDevice
         }
 
         /// <summary>
-        /// Routes one value to the payout or the cashbox (SET DENOMINATION ROUTE) and keeps the
-        /// channel's route.
-        /// </summary>
-        public SSP_COMMAND_RESPONSE SetRoute(PAYOUT_ROUTE route, uint value, string country)
-        {
-            SSP_COMMAND_RESPONSE result = Send(0x3B, "SET DENOMINATION ROUTE", ValueData(new byte[] { (byte)route }, value, country));
-            if (result == SSP_COMMAND_RESPONSE.OK)
-            {
-                for (int i = 0; i < this.mDataset.HighestChannel; i++)
-                {
-                    if (this.mDataset.get_ChannelValues(i) == value && this.mDataset[i] == country)
-                    {
-                        this.mRoute[i] = route == PAYOUT_ROUTE.PAYOUT ? "Payout" : "Cashbox";
-                    }
-                }
-            }
-            return result;
-        }
-
-        /// <summary>
         /// Reads the TEBS transaction tables (REQUEST TEBS LOG, one per table): each reply holds
         /// the barcode (4 bytes, shown as two digits each), the country (3), eight channel counts
         /// and the unknown-note count (2 bytes each, least significant first) and a checksum (4).
@@ -474,7 +454,7 @@ namespace SSPDevice
                 case NEW_REQUEST.DISPENSE_NF: return Send(0x42, "PAYOUT NOTE");
                 case NEW_REQUEST.STACK_NF: return Send(0x43, "STACK NOTE");
                 case NEW_REQUEST.HALT_PAYOUT: return Send(0x38, "HALT PAYOUT");
-                case NEW_REQUEST.SET_ROUTE: return SetRoute(rq.Route, rq.Value[0], rq.Country[0]);
+                case NEW_REQUEST.SET_ROUTE: return Send(0x3B, "SET DENOMINATION ROUTE", ValueData(new byte[] { (byte)rq.Route }, rq.Value[0], rq.Country[0]));
                 case NEW_REQUEST.GET_ROUTE:
                     result = Send(0x3C, "GET DENOMINATION ROUTE", ValueData(new byte[0], rq.Value[0], rq.Country[0]));
                     if (result == SSP_COMMAND_RESPONSE.OK)
