@@ -136,3 +136,104 @@ Public Class LogicFileTests
         Assert.Equal({"x.bv1", "z.bv1", "y.bv1"}, New DownloadHistory("history.vmf").FilePaths)
     End Sub
 End Class
+
+' 009 against the stand-in SSP device of stubs/device, started for each test on its own pty link.
+Public Class LogicDeviceTests
+    Implements IDisposable
+
+    Private Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../.."))
+    Private Const GoodKey As String = "6745230167452301"
+    Private ReadOnly link As String = Path.Combine(Path.GetTempPath(), "ssp-logic-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly system As New SSPDeviceSystem With {.ComsLogFilePath = Path.Combine(Path.GetTempPath(), "logic-log-" & Guid.NewGuid().ToString("N"))}
+
+    Private Shared Sub Run(script As String, args As String)
+        Dim start As New ProcessStartInfo("bash", Path.Combine(Root, "stubs/device", script) & " " & args) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        start.EnvironmentVariables.Remove("LD_PRELOAD")
+        Using p As Process = Process.Start(start)
+            Dim output As String = p.StandardOutput.ReadToEnd() & p.StandardError.ReadToEnd()
+            p.WaitForExit()
+            Assert.True(p.ExitCode = 0, output)
+        End Using
+    End Sub
+
+    Private Function Connect(key As String) As SharedEnums.DEVICECONNECT_FAILREASON
+        Return system.ConnectToDevice(AppContext.BaseDirectory, link, 0, 9600, key)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        system.EndSystem()
+        Run("stop-device.sh", link)
+    End Sub
+
+    <Fact>
+    Public Sub ConnectsWithTheKeyAndWithoutEncryptionOnAWrongKey()
+        Run("start-device.sh", "nv200 " & link)
+        Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, Connect(GoodKey))
+        Assert.Equal(SharedEnums.DEVICE_CODE.NV200, system.AttachedDevice.DeviceCode)
+        Assert.True(system.AttachedDevice.HasPassedEncryption)
+        Assert.Single(Directory.GetFiles(system.ComsLogFilePath, "vm_nv200_*.txt"))
+
+        system.EndSystem()
+        Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION, Connect("1111222233334444"))
+        Assert.False(system.AttachedDevice.HasPassedEncryption)
+    End Sub
+
+    <Fact>
+    Public Sub ReadsTheDatasetAndBuildsAnUpdateImage()
+        Run("start-device.sh", "nv200 " & link)
+        Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, Connect(GoodKey))
+        Dim dataset As New OnDeviceDataset(system.AttachedDevice)
+        Assert.True(dataset.GetDeviceDataset())
+        dataset.ParseData()
+        Assert.Equal(New UInteger() {500, 1000, 2000, 5000, 10000, 20000, 50000},
+                     dataset.ChannelData.Select(Function(c) c.Denomination * dataset.DatasetData.SSPMultiplier).ToArray())
+        Assert.Equal("EUR", dataset.ChannelData(6).Country)
+
+        ' The stand-in's dataset has no ccTalk strings; a device's always has one per channel.
+        For Each ch In dataset.ChannelData
+            ch.CCTCountry = "EU" : ch.CCTDenomination = CUShort(ch.Channel) : ch.CCTIssue = "A"
+        Next
+        Assert.True(dataset.ChangeChannelInhibit(2, True))
+        Dim image As Byte() = dataset.GenerateUpdateFile()
+        Dim ramLength As Integer = BitConverter.ToInt32(image.Skip(7).Take(4).Reverse().ToArray(), 0)
+        Assert.Equal("ITL", Encoding.ASCII.GetString(image, 0, 3))
+        Assert.Equal(128, ramLength)
+        Dim config As Integer = 128 + ramLength + 4096
+        Assert.Equal(CByte(1), image(config + 24))
+        Assert.Equal(CByte(255), image(config + 58 + 1))
+        Assert.Equal("EU0002A", Encoding.ASCII.GetString(image, config + 106 + 7, 7))
+        Dim size As Integer = BitConverter.ToUInt16(image, config + 1)
+        Assert.Equal(BitConverter.GetBytes(ChecksumTools.CalculateChecksum(image, CUInt(config + 5), CUInt(size - 5))), image.Skip(config + 3).Take(2).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ProgramsAnUpdateFile()
+        Run("start-device.sh", "nv200 " & link)
+        Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, Connect(GoodKey))
+
+        ' Header, one 128-byte RAM block (the res image) and one 4096-byte update block.
+        Dim ram As Byte() = File.ReadAllBytes(Path.Combine(AppContext.BaseDirectory, "res", BLLUtils.GetRAM_fileName(system.AttachedDevice.Device, True)))
+        Dim update(128 + ram.Length + 4096 - 1) As Byte
+        Encoding.ASCII.GetBytes("ITL").CopyTo(update, 0)
+        update(5) = &H10 : update(6) = &H30
+        BitConverter.GetBytes(ram.Length).Reverse().ToArray().CopyTo(update, 7)
+        BitConverter.GetBytes(4096).Reverse().ToArray().CopyTo(update, 17)
+        update(62) = &H10
+        Encoding.ASCII.GetBytes("NV02009999999000").CopyTo(update, 32)
+        ram.CopyTo(update, 128)
+
+        Dim program As New ProgramDevice(system.AttachedDevice)
+        program.StartProgram(AppContext.BaseDirectory, update)
+        Dim deadline As Date = Now.AddSeconds(60)
+        While program.IsBusy AndAlso Now < deadline
+            Threading.Thread.Sleep(100)
+        End While
+        Assert.False(program.IsBusy)
+        Assert.True(program.DidProgramSucceed)
+
+        system.EndSystem()
+        Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, Connect(GoodKey))
+        Assert.Equal("NV02009999999000", system.AttachedDevice.Device.FirmwareVersion)
+    End Sub
+End Class
