@@ -89,7 +89,7 @@ public class DeviceTests
     {
         SSPDevice.sspDevice device = new SSPDevice.sspDevice { ProtocolVersion = 7 };
         var events = new System.Collections.Generic.List<SSPDeviceEvent.DeviceEvent>();
-        var states = new System.Collections.Generic.List<global::DEVICE_STATE>();
+        var states = new System.Collections.Generic.List<DEVICE_STATE>();
         device.NewDeviceEvent += events.Add;
         device.NewDeviceState += s => states.Add(s.State);
         byte[] poll = Bytes(0xEF, 3, 0xEE, 3, 0xCC, 0xDA, 1, BitConverter.GetBytes(2000), "EUR", 0xE8);
@@ -99,8 +99,8 @@ public class DeviceTests
         Assert.Equal(3, events[1].get_EventValue(0));
         Assert.Equal(2000, events[3].get_EventValue(0));
         Assert.Equal("EUR", events[3][0]);
-        Assert.Equal(global::DEVICE_STATE.DISABLED, Assert.Single(states));
-        Assert.Equal(global::DEVICE_STATE.DISABLED, device.State);
+        Assert.Equal(DEVICE_STATE.DISABLED, Assert.Single(states));
+        Assert.Equal(DEVICE_STATE.DISABLED, device.State);
     }
 }
 
@@ -181,7 +181,7 @@ public class DeviceStandInTests : IDisposable
         device.NewRequestEvent += r => { response = r.RequestResponse; answered.Set(); };
         device.ChannelInhibits = 0xFF;
 
-        Assert.Equal(SSP_COMMAND_RESPONSE.OK, device.StartSystem(global::SSP_SYSTEM_MODE.RUN));
+        Assert.Equal(SSP_COMMAND_RESPONSE.OK, device.StartSystem(SSP_SYSTEM_MODE.RUN));
         File.WriteAllText(control, "note 2\n");
         Assert.True(credited.Wait(3000), "no credit event");
         Assert.Equal(2, credit);

@@ -1,5 +1,7 @@
 using System;
 
+using SharedEnums;
+
 namespace Banknote
 {
     /// <summary>

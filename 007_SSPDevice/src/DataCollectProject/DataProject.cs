@@ -1,6 +1,8 @@
 using System;
 using System.Xml.Serialization;
 
+using SharedEnums;
+
 namespace DataCollectProject
 {
     [Serializable]

@@ -1,5 +1,6 @@
 using System;
 using SSPDevice;
+using SharedEnums;
 
 namespace NoteDenomination
 {

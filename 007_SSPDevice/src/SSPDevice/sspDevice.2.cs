@@ -314,32 +314,6 @@ namespace SSPDevice
 
 }
 
-/// <summary>
-/// These enums are declared outside the SSPDevice namespace, in the global namespace.
-/// </summary>
-public enum SSP_SYSTEM_MODE { DATA_COLLECT, RUN, STOPPED }
-public enum DEVICE_STATE
-{
-    NONE, INITIALISING , READY, READING, ACCEPTING, ESCROW, REJECTED, DATA_COLLECTING, DATA_COLLECTED, NEW_CREDIT, JAMMED, DISABLED
-}
-
-public enum DEVICE_SETUP_STATUS
-{
-     IDLE ,
-     KEY_SETUP , 
-     TEST_CONNECTION,
-     VERSION_DATA, 
-     DEVICE_DATA, 
-     DATASET_DATA, 
-     OPTION_DATA, 
-     SENSOR_DATA, 
-     MOTOR_DATA, 
-     PAYOUT_DATA,
-     TEBS_DATA
-
-}
-public enum COLLECT_TYPE { MAC, AT}
-
 namespace SharedEnums
 {
 /// <summary>
@@ -391,7 +365,6 @@ public enum BRIVOVIK_CODE
     NV11_ST = 0x98,                          // 152
     NV11_STACKLESS = 0x99					// 153
 }
-
 
 /// <summary>
 /// Some names share a code with BRIVOVIK_CODE but not all. NV12 is 0x1b here and 0x1c there. SH4
@@ -465,11 +438,6 @@ public enum DEVICE_CODE
 
 }
 
-public enum CURRENCY_TYPE
-{
-    GENUINE, FAKE
-}
-
 public enum DOWNLOAD_STATUS
 {
     IDLE,
@@ -493,37 +461,3 @@ public enum DOWNLOAD_STATUS
     COMPLETE
 }
 
-public enum COM_PORT_TYPE
-{
-    MELMELIN_USB, TTL, SERIAL_COMS, UNKNOWN
-}
-
-/// <summary>
-/// Implicit values 0..7 in this order; code that uses these as array positions depends on the order
-/// staying fixed.
-/// </summary>
-public enum SSP_KEY_INDEX
-{
-    KEY_GENERATOR,
-    KEY_MODULUS,
-    KEY_HOST_INTER,
-    KEY_HOST_RANDOM,
-    KEY_SLAVE_INTER,
-    KEY_SLAVE_RANDOM,
-    KEY_HOST,
-    KEY_SLAVE
-}
-
-/// <summary>
-/// Held in the [Serializable] DataProject, so reordering members can change what a saved project's
-/// type reads back as.
-/// </summary>
-public enum MELMELIN_PROJECT_TYPE
-{
-    CANCEL,
-    MODIFY_EXISTING,
-    CREATE_NEW,
-    ELIMINATE_FAKE,
-    ADD_NEW,
-    CONTINUE
-}

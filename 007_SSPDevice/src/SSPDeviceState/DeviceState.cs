@@ -1,3 +1,5 @@
+using SharedEnums;
+
 namespace SSPDeviceState
 {
     /// <summary>
