@@ -53,7 +53,7 @@ Public Class Bezels
 
             ' One shared SspCommand is reused for every step, so header, length and parameters
             ' must all be set again before each send.
-            Dim device As SSPDevice.sspDevice = gDeviceSystem.AttachedDevice.SSPDevice
+            Dim device As DLLDevice.SSPDevice = gDeviceSystem.AttachedDevice.Device
             device.SspCommand.CommandHeader = &H11
             device.SspCommand.ParameterLength = 0
             device.SspCommand.eSSPCommand = True
@@ -104,7 +104,7 @@ Public Class Bezels
     ''' </summary>
     Public Shared Sub TestColourOnDevice(bzColour As BezelColour)
         gDeviceSystem.StopDeviceAliveTimer()
-        Dim device As SSPDevice.sspDevice = gDeviceSystem.AttachedDevice.SSPDevice
+        Dim device As DLLDevice.SSPDevice = gDeviceSystem.AttachedDevice.Device
         device.SspCommand.CommandHeader = &H54
         device.SspCommand.eSSPCommand = True
         device.SspCommand.ParameterLength = 5
@@ -137,7 +137,7 @@ Public Class Bezels
 
     Public Shared Sub SetBezelOnDevice(ByRef bezel As Bezel)
         gDeviceSystem.StopDeviceAliveTimer()
-        Dim device As SSPDevice.sspDevice = gDeviceSystem.AttachedDevice.SSPDevice
+        Dim device As DLLDevice.SSPDevice = gDeviceSystem.AttachedDevice.Device
 
         device.SspCommand.CommandHeader = &H11
         device.SspCommand.ParameterLength = 0

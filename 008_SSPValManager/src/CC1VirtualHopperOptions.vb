@@ -283,7 +283,7 @@ Public Class CC1VirtualHopperOptions
    End Sub
 
    Private Sub WriteEEData(page As Byte, data As Byte())
-      Dim response = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SendEXPCommand_MULTDIM(SharedEnumsComs.SSP_EXP_COMMAND.SET_DATA, SharedEnumsComs.SSP_EXP_COMMAND.WRITE_EE, data, False)
+      Dim response = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SendEXPCommand_MULTDIM(SharedEnumsComs.SSP_EXP_COMMAND.WRITE_DATA, SharedEnumsComs.SSP_EXP_COMMAND.WRITE_EE_MEMORY, data, False)
       Dim result As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())
       result = If(response Is Nothing, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()), CType(response, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())))
       Dim commandResult As SharedEnumsComs.SSP_COMMAND_RESPONSE = result.Key
@@ -378,10 +378,10 @@ Public Class CC1VirtualHopperOptions
    Private Sub SetRouteBySSP(channelIndex As Integer)
       Dim device = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
       ' "Hopper" maps to PAYOUT; every other route maps to STORE.
-      Dim routeNewValue = CType(If(_cc1options.VirtualHoppers(channelIndex).Route = "Hopper", SharedEnums.PAYOUT_ROUTE.PAYOUT, SharedEnums.PAYOUT_ROUTE.STORE), Byte)
+      Dim routeNewValue = CType(If(_cc1options.VirtualHoppers(channelIndex).Route = "Hopper", SSPDevice.PAYOUT_ROUTE.PAYOUT, SSPDevice.PAYOUT_ROUTE.CASHBOX), Byte)
       Dim value = device.DeviceDataset.ChannelValues(channelIndex)
       Dim currencyCode = device.DeviceDataset.ChannelCodes(channelIndex)
-      Dim response = device.SetRoute(CType(routeNewValue, SharedEnums.PAYOUT_ROUTE), CType(value, UInteger), currencyCode)
+      Dim response = device.SetRoute(CType(routeNewValue, SSPDevice.PAYOUT_ROUTE), CType(value, UInteger), currencyCode)
       Dim result As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())
       result = If(response Is Nothing, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()), CType(response, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())))
       ' The cached route text on the device object changes only when the device answers CMD_OK.
@@ -568,7 +568,7 @@ Public Class CC1VirtualHopperOptions
       Dim device = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
       Dim data(-1) As Byte
       ' A response other than CMD_OK returns an empty array, which callers index into directly.
-      Dim response = device.ReadDataEXP(SharedEnumsComs.SSP_EXP_COMMAND.READ_EE, 23)
+      Dim response = device.ReadDataEXP(SharedEnumsComs.SSP_EXP_COMMAND.EEPROM, 23)
       Dim readCc1QR As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())
       readCc1QR = If(response Is Nothing, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()), CType(response, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())))
       If readCc1QR.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then

@@ -277,7 +277,7 @@ Partial Public Class CommandsTabReForm
           SetOptionToolStripMenuItem.Enabled = True
         Case SharedEnumsComs.SSP_COMMAND.SET_INHIBITS
           ChannelInhibitToolStripMenuItem.Enabled = True
-        Case SharedEnumsComs.SSP_COMMAND.SET_BEZEL_COLOUR
+        Case SharedEnumsComs.SSP_COMMAND.CONFIGURE_BEZEL
           BezelColourToolStripMenuItem.Enabled = True
         Case Else
           BezelColourToolStripMenuItem.Enabled = False
@@ -377,7 +377,7 @@ Partial Public Class CommandsTabReForm
 
       ' NONE shows every group. Hidden commands, and internal ones without canAccessInternal, are
       ' left out below.
-      If (selectedGroup = SSP_COMMAND_GROUP.NONE OrElse selectedGroup = commandData.CommandGroup) And IsSupportedByDevice(commandData) Then
+      If (selectedGroup = SSP_COMMAND_GROUP.ALL OrElse selectedGroup = commandData.CommandGroup) And IsSupportedByDevice(commandData) Then
         Dim displayCommand As Boolean = True
 
         If (commandData.Hidden = True) Then
@@ -541,7 +541,7 @@ Partial Public Class CommandsTabReForm
     commandToSend.ESSPCommand = selectedCommand.EncryptionRequired Or chkForceEncryption.Checked
     commandToSend.ParameterData = parameters.ToArray
 
-    Dim deviceComs As DLLComs.SSPComs = CType(VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SSPComs
+    Dim deviceComs As SSPComs.sspComs = CType(VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SSPComs
     Dim paramLength As Integer = parameters.Count
     Dim parameterBytes As New List(Of String)
 
@@ -561,9 +561,9 @@ Partial Public Class CommandsTabReForm
     ' SendCommand returns, so the change covers this one command.
     With VMGlobals.gDeviceSystem.AttachedDevice.Device
       Select Case selectedCommand.CommandGroup
-        Case SSP_COMMAND_GROUP.COMMS_DIAGNOISTICS
+        Case SSP_COMMAND_GROUP.COMMUNICATION
           CType(.Self, DLLDevice.DeviceCMD).SSPComs.SetAddress(CByte(64))
-        Case SSP_COMMAND_GROUP.GENERAL
+        Case SSP_COMMAND_GROUP.GENERIC
           CType(.Self, DLLDevice.DeviceCMD).SSPComs.SetAddress(CByte(0))
       End Select
     End With
@@ -583,7 +583,7 @@ Partial Public Class CommandsTabReForm
                                                                          Select Case commandEnum
                                                                            ' A successful RESET is logged here and again after
                                                                            ' the Select, so it appears twice.
-                                                                           Case SharedEnumsComs.SSP_COMMAND.RESET
+                                                                           Case SharedEnumsComs.SSP_COMMAND.RESET_CMD
                                                                              UpdateLog(selectedCommand, commandToSend, deviceComs)
                                                                            Case SharedEnumsComs.SSP_COMMAND.SET_INHIBITS
                                                                              Dim inhibited As UInteger = 0
@@ -601,7 +601,7 @@ Partial Public Class CommandsTabReForm
                                                                              Hex(inhibited)
                                                                              VMGlobals.gDeviceSystem.AttachedDevice.InhibitedChannels = inhibited
 
-                                                                           Case SharedEnumsComs.SSP_COMMAND.SET_BEZEL_COLOUR
+                                                                           Case SharedEnumsComs.SSP_COMMAND.CONFIGURE_BEZEL
                                                                              ' Each visible box is copied into BezelColour in box
                                                                              ' order, starting at index 0.
                                                                              For i As Integer = 0 To parameterBytes.Count - 1
@@ -633,7 +633,7 @@ Partial Public Class CommandsTabReForm
   ''' <param name="sentCommand"></param>
   ''' <param name="deviceComs"></param>
   ''' <remarks></remarks>
-  Private Sub UpdateLog(selectedCommand As SSPCommandData, sentCommand As SSPCommand, deviceComs As DLLComs.SSPComs)
+  Private Sub UpdateLog(selectedCommand As SSPCommandData, sentCommand As SSPCommand, deviceComs As SSPComs.sspComs)
     If (Me.InvokeRequired = True) Then
       Me.Invoke(New method(Sub() UpdateLog(selectedCommand, sentCommand, deviceComs)))
       Return

@@ -1,13 +1,14 @@
 Imports SSPComs
 Imports ISOCurrency
 Imports SSPValManagerLogic
+Imports SSPValManagerLogic.ZALTARO_BLL
 
 Namespace ZALTARO_Interface
 
 Public Class CommonUtilities
 
     Public Shared Function GetDenominationValue(channelIndex As Integer) As Integer
-        Return gDeviceSystem.AttachedDevice.SSPDevice.DeviceDataset.ChannelValues(channelIndex)
+        Return gDeviceSystem.AttachedDevice.Device.DeviceDataset.ChannelValues(channelIndex)
     End Function
 
     ''' <summary>
@@ -21,7 +22,7 @@ Public Class CommonUtilities
         If cmd IsNot Nothing Then
             sspCmd = New SSPCommand(cmd)
         Else
-            sspCmd = New SSPCommand(gDeviceSystem.AttachedDevice.SSPDevice.SspCommand)
+            sspCmd = New SSPCommand(gDeviceSystem.AttachedDevice.Device.SspCommand)
         End If
         Return sspCmd
     End Function
@@ -47,8 +48,8 @@ Public Class CommonUtilities
     ''' </summary>
     Public Shared Function GetChannelIndexWithValue(attachedDevice As AttachedSSPDevice, value As Integer)
         Dim channelIndex As Integer = 0
-        For i = 0 To attachedDevice.SSPDevice.DeviceDataset.HighestChannel - 1
-            If attachedDevice.SSPDevice.DeviceDataset.ChannelValues(i) = value Then
+        For i = 0 To attachedDevice.Device.DeviceDataset.HighestChannel - 1
+            If attachedDevice.Device.DeviceDataset.ChannelValues(i) = value Then
                 channelIndex = i
             End If
         Next
@@ -171,7 +172,7 @@ Public Class CommonUtilities
             ' new second starts another.
             Dim dtStamp As String = String.Join("_", dateStrings.ToArray)
 
-            Dim fileLocation As String = IO.Path.Combine(FPVM4Debug, "debug_log" + [Enum].GetName(GetType(DEVICE_CODE), gDeviceSystem.AttachedDevice.DeviceCode).ToLowerInvariant() + "_" + dtStamp + ".txt")
+            Dim fileLocation As String = IO.Path.Combine(FPVM4Debug, "debug_log" + [Enum].GetName(GetType(SharedEnums.DEVICE_CODE), gDeviceSystem.AttachedDevice.DeviceCode).ToLowerInvariant() + "_" + dtStamp + ".txt")
 
             If IO.File.Exists(fileLocation) = False Then
                 'Create log file if it deosn't exist.

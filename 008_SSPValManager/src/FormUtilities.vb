@@ -1,6 +1,7 @@
 Imports System.Reflection
 Imports System.Runtime.InteropServices
 Imports SSPValManagerLogic
+Imports SSPValManagerLogic.ZALTARO_BLL
 
 Module FormUtilities
 
@@ -258,48 +259,23 @@ Module FormUtilities
     ''' <summary>
     ''' Maps each device family to an image index; any code not listed falls back to 10.
     ''' </summary>
-    Public Function GetDeviceImageIndex(ByVal deviceCode As SSPDevice.DEVICE_CODE) As Integer
+    Public Function GetDeviceImageIndex(ByVal deviceCode As SharedEnums.DEVICE_CODE) As Integer
         Dim index As Integer = 10
         Select Case deviceCode
-            Case SSPDevice.DEVICE_CODE.BV_20, SSPDevice.DEVICE_CODE.BV_33, SSPDevice.DEVICE_CODE.BV_50
+            ' Families the tree's DEVICE_CODE does not name (BV33, GP100, BV200, coin mechs, RBA,
+            ' CPI, MAZ, COMBI, NV7, NVR, SH2, FCC, hoppers 5 and 8, smart coin, CCRTC, note loader,
+            ' HCM2, VM, NV10T) have no Case here.
+            Case SharedEnums.DEVICE_CODE.BV20, SharedEnums.DEVICE_CODE.BV50
                 index = 0
-            Case SSPDevice.DEVICE_CODE.BV_100, SSPDevice.DEVICE_CODE.GP_100
+            Case SharedEnums.DEVICE_CODE.BV100
                 index = 1
-            Case SSPDevice.DEVICE_CODE.BV_200
-                index = 2
-            Case SSPDevice.DEVICE_CODE.SMART_HOPPER, SSPDevice.DEVICE_CODE.SMART_PAYOUT, SSPDevice.DEVICE_CODE.COIN_MECH, SSPDevice.DEVICE_CODE.HOPPER_8, SSPDevice.DEVICE_CODE.NV_11
+            Case SharedEnums.DEVICE_CODE.SH3, SharedEnums.DEVICE_CODE.SMART_PAYOUT, SharedEnums.DEVICE_CODE.NV11
                 index = 3
-            Case SSPDevice.DEVICE_CODE.RBA_11, SSPDevice.DEVICE_CODE.RBA_13
-                index = 4
-            Case SSPDevice.DEVICE_CODE.NV9UsbOnboard, SSPDevice.DEVICE_CODE.NV9Usb2, SSPDevice.DEVICE_CODE.NV9ElectronicHolder, SSPDevice.DEVICE_CODE.NV9CoinHolder
+            Case SharedEnums.DEVICE_CODE.NV9_USB
                 index = 7
-            Case SSPDevice.DEVICE_CODE.CPI
-                index = 6
-            Case SSPDevice.DEVICE_CODE.NV_200, SSPDevice.DEVICE_CODE.MAZ, SSPDevice.DEVICE_CODE.COMBI
+            Case SharedEnums.DEVICE_CODE.NV200
                 index = 5
-            Case SSPDevice.DEVICE_CODE.NV11UsbSmiley, SSPDevice.DEVICE_CODE.NV7Usb, SSPDevice.DEVICE_CODE.NV11UsbTop
-                index = 8
-            Case SSPDevice.DEVICE_CODE.NVR, SSPDevice.DEVICE_CODE.SH_2
-                index = 9
-            Case SSPDevice.DEVICE_CODE.FCC
-                index = 19
-            Case SSPDevice.DEVICE_CODE.HOPPER_5
-                index = 14
-            Case SSPDevice.DEVICE_CODE.SMART_COIN
-                index = 13
-            Case SSPDevice.DEVICE_CODE.SMART_COIN_CASH_BOX
-                index = 20
-            Case SSPDevice.DEVICE_CODE.CCRTC
-                index = 12
-            Case SSPDevice.DEVICE_CODE.NOTE_LOADER
-                index = 17
-            Case SSPDevice.DEVICE_CODE.HCM2
-                index = 18
-            Case SSPDevice.DEVICE_CODE.VM
-                index = 16
-            Case SSPDevice.DEVICE_CODE.NV_10T
-                index = 15
-            Case SSPDevice.DEVICE_CODE.TEBS
+            Case SharedEnums.DEVICE_CODE.TEBS
                 index = 21
             Case Else
                 index = 10
@@ -314,7 +290,7 @@ Module FormUtilities
     Public Function GetDatasetCurrencies(attachedDevice As AttachedSSPDevice) As String
         Dim datasetCurrencies As String = ""
         Dim currencyList As New Generic.List(Of String)
-        With attachedDevice.SSPDevice
+        With attachedDevice.Device
             For i As Integer = 0 To .DeviceDataset.HighestChannel - 1
                 Dim currencyCode As String = .DeviceDataset.ChannelCodes(i)
                 If Not currencyList.Contains(currencyCode) Then
@@ -334,7 +310,7 @@ Module FormUtilities
         ' stays Nothing.
         Dim rVal(1) As String
         Dim band0 As New Text.StringBuilder
-        With attachedDevice.SSPDevice
+        With attachedDevice.Device
             For i As Integer = 0 To Math.Min(.NumberOfInterfaceOptions, 4) - 1
                 band0.Append(If(i = 0, "", ", "))
                 band0.Append(.InterfaceOptions(i).InterfaceName)
@@ -367,7 +343,7 @@ Module FormUtilities
 
     Public Function IsEndUserRelease() As Boolean
         ' Reads the IsEndUserRelease key from the appSettings section of the config file.
-        Return LocalSSPDevice.Utils.GetBooleanFromString(System.Configuration.ConfigurationSettings.AppSettings("IsEndUserRelease"))
+        Return SharedUtils.Shared.Utils.GetBooleanFromString(System.Configuration.ConfigurationSettings.AppSettings("IsEndUserRelease"))
     End Function
 
 End Module

@@ -439,7 +439,7 @@ Public Class NV4000SetRouteDialog
         If response = Windows.Forms.DialogResult.OK Then
             With gDeviceSystem.AttachedDevice.Device
                 Dim reset_response As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) =
-                    CType(.SendSSPCommand(SharedEnumsComs.SSP_COMMAND.RESET), KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()))
+                    CType(.SendSSPCommand(SharedEnumsComs.SSP_COMMAND.RESET_CMD), KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()))
                 Dim reset_code As SharedEnumsComs.SSP_COMMAND_RESPONSE = reset_response.Key
 
                 ' A failed reset shows the response name and leaves the dialog open with no wait.

@@ -57,6 +57,7 @@ Partial Public Class OptionsTabFrm
                     End If
 
                     Select Case po.OptionCode
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                         ' One edited row writes two device settings. Index 0 sets SSP On and HHP
                         ' On, 1 sets SSP Off and HHP On, and 2 sets both Off.
                         Case PRODUCT_OPTION_CODE.HID_PROTOCOL, PRODUCT_OPTION_CODE.KEYPAD_PROTOCOL, PRODUCT_OPTION_CODE.OPT_PROTOCOL
@@ -120,6 +121,7 @@ Partial Public Class OptionsTabFrm
                             End Select
                             _setOptionsInDLL.SetOption(po, value, interfaceName)
                             Exit Sub
+#End If
                         Case Else
                             ' Other options are passed on as the edited text without conversion.
                             _setOptionsInDLL.SetOption(po, response, interfaceName)
@@ -177,9 +179,11 @@ Partial Public Class OptionsTabFrm
                 grpCardPin.Show()
             End If
 
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             If CommonMethods.IsDevice(baseDeviceCode, ISDEVICE.SSP_CCT) Then
                 grpCCTKeys.Hide()
             End If
+#End If
 
             grpInterfaces.Enabled = True
             optionsTabFunctions = New OptionsTabFunctions()
@@ -371,9 +375,11 @@ Partial Public Class OptionsTabFrm
                           FormInterfaceSetup()
                       End Sub)
         Else
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             If VMGlobals.gDeviceSystem.AttachedDevice.BaseDeviceCode = DEVICE_CODE.SSP_CCT Then
                 grpCCTKeys.Hide()
             End If
+#End If
 
             If dgvInterfaces.Columns.Count > 2 Then
                 For x As Integer = 2 To dgvInterfaces.Columns.Count - 1
@@ -419,7 +425,7 @@ Partial Public Class OptionsTabFrm
         End If
     End Sub
 
-    Private Sub DisplayKeyValues(deviceKeys As DLLDevice.Keys)
+    Private Sub DisplayKeyValues(deviceKeys As SSPDevice.Keys)
         If Me.InvokeRequired Then
             Me.Invoke(Sub()
                           DisplayKeyValues(deviceKeys.GetSSPDeviceKey, deviceKeys.GetCCT_DESKey, deviceKeys.GetCCT_DefKey, deviceKeys.GetCCT_CustKey)

@@ -4,15 +4,15 @@
 Public Class PayoutCommandEventArgs
     Inherits EventArgs
 
-    Private _request As DLLDevice.NewSystemRequest
+    Private _request As SSPDevice.NewSystemRequest
 
-    Public ReadOnly Property Request As DLLDevice.NewSystemRequest
+    Public ReadOnly Property Request As SSPDevice.NewSystemRequest
         Get
             Return _request
         End Get
     End Property
 
-    Public Sub New(ByVal pRequest As DLLDevice.NewSystemRequest)
+    Public Sub New(ByVal pRequest As SSPDevice.NewSystemRequest)
         _request = pRequest
     End Sub
 End Class

@@ -33,17 +33,17 @@ Public Class PayoutControlNV11
     Private Sub OnPayoutNoteButtonPressed(sender As Object, e As System.EventArgs) Handles btnPayoutLast.Click
 
         'example of the type of request for different device types
-        Dim request As New DLLDevice.NewSystemRequest
+        Dim request As New SSPDevice.NewSystemRequest
         ' Only the command is set; no note or value is named in the request.
-        request.NewRequest = SharedEnums.NEW_REQUEST.SSP_CMD_PAYOUT_NOTE
+        request.NewRequest = SSPDevice.NEW_REQUEST.DISPENSE_NF
         RaiseEvent MakePayoutRequest(Me, New PayoutCommandEventArgs(request))
 
     End Sub
 
     Private Sub OnStackNoteButtonPressed(sender As Object, e As System.EventArgs) Handles btnStackLast.Click
         'example of the type of request for different device types
-        Dim request As New DLLDevice.NewSystemRequest
-        request.NewRequest = SharedEnums.NEW_REQUEST.SSP_CMD_STACK_NOTE
+        Dim request As New SSPDevice.NewSystemRequest
+        request.NewRequest = SSPDevice.NEW_REQUEST.STACK_NF
         RaiseEvent MakePayoutRequest(Me, New PayoutCommandEventArgs(request))
     End Sub
 

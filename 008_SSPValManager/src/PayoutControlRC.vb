@@ -60,23 +60,23 @@ Public Class PayoutControlRC
 
             Console.WriteLine("unformatted value = " + getValue.ToString)
 
-            Dim respIn As KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()) = CMD_FAIL_RESPONSE
+            Dim respIn As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = CMD_FAIL_RESPONSE
 
-            ' Only SMART_PAYOUT talks to the device and can return True; every other mode is
+            ' Only PAYOUT talks to the device and can return True; every other mode is
             ' handed to the host through MakePayoutRequest and returns False.
-            If (payMode = PAYOUT_MODE.SMART_PAYOUT) Then
+            If (payMode = PAYOUT_MODE.PAYOUT) Then
                 respIn = If(IsPayByAmount,
                     gDeviceSystem.AttachedDevice.Device.PayoutAmount(getValue, sspChan, payMode),
                     gDeviceSystem.AttachedDevice.Device.PayoutDenomination(getValue, CInt(_val), sspChan, payMode))
             Else
-                Dim con As New NewSystemRequest()
+                Dim con As New SSPDevice.NewSystemRequest()
                 con.PayMode = payMode
-                con.Req_Value(0) = getValue
+                con.Value(0) = getValue
                 con.Country(0) = sspChan
                 ' In denomination mode _val is the note count; ValidateValue has already rejected
                 ' zero and negative values before this point.
                 con.Level(0) = CUInt(_val)
-                con.NewRequest = If(IsPayByAmount, SharedEnums.NEW_REQUEST.PayoutAmount, SharedEnums.NEW_REQUEST.PayoutIndividual)
+                con.NewRequest = If(IsPayByAmount, SSPDevice.NEW_REQUEST.DISPENSE, SSPDevice.NEW_REQUEST.DISPENSE_DENOM)
 
                 RaiseEvent MakePayoutRequest(Me, New PayoutCommandEventArgs(con))
 
@@ -121,22 +121,23 @@ Public Class PayoutControlRC
 
         ' The routed payout is raised only after the device answered the smart payout with CMD_OK;
         ' a refusal has already warned the user.
-        If Not DoPayout2(PAYOUT_MODE.SMART_PAYOUT) Then
+        If Not DoPayout2(PAYOUT_MODE.PAYOUT) Then
             Exit Sub
         End If
 
-        ' On NV4000 the tray checkbox picks the route; elsewhere the checkbox is hidden and the
-        ' first route is always used.
+        ' PAYOUT_MODE has no route-to-store modes, so the follow-up request goes as a TEST payout,
+        ' which moves nothing. On NV4000 the tray checkbox picks the route; elsewhere the checkbox is
+        ' hidden and the first route is always used.
         If isNv4000 Then
 
             If chkRouteToTray.Checked Then
-                DoPayout2(PAYOUT_MODE.CHANGE_DISPENSE_VALUE_ROUTE_TO_STORE)
+                DoPayout2(PAYOUT_MODE.TEST)
             Else
-                DoPayout2(PAYOUT_MODE.CHANGE_NV4000_DISPENSE_VALUE_ROUTE_TO_RC_STORE)
+                DoPayout2(PAYOUT_MODE.TEST)
             End If
 
         Else
-            DoPayout2(PAYOUT_MODE.CHANGE_DISPENSE_VALUE_ROUTE_TO_STORE)
+            DoPayout2(PAYOUT_MODE.TEST)
         End If
     End Sub
 
@@ -165,7 +166,7 @@ Public Class PayoutControlRC
     Private Sub OnTextBoxKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles txtPayoutAmount.KeyDown
         ' Enter in the box runs the same path as the button, even when only the button was
         ' disabled through EnablePayoutBtn.
-        If e.KeyValue = Keys.Enter Then
+        If e.KeyValue = Windows.Forms.Keys.Enter Then
             OnButtonPressed(Nothing, Nothing)
         Else
             VALUE_VALIDATED = False

@@ -73,25 +73,25 @@ Public Class PayoutControlStandard
             _value = ISOCurrency.CurrencyInfo.UnFormatDenomination(_shortCurrency, CStr(_value))
             Console.WriteLine("unformatted value = " & _value.ToString())
 
-            Dim _result As KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()) = DeviceCMD.CMD_FAIL_RESPONSE
+            Dim _result As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = DeviceCMD.CMD_FAIL_RESPONSE
 
-            If (payMode = PAYOUT_MODE.RECYCLER) Then                        ' Direct request
+            If (payMode = PAYOUT_MODE.PAYOUT) Then                        ' Direct request
                 ' CUInt and CUShort throw on out-of-range values, and the Catch below logs that
                 ' and returns False.
                 Dim _reqPayout As ValueType = If(IsPayByAmount, gDeviceSystem.AttachedDevice.Device.PayoutAmount(CUInt(_value), _shortCurrency, payMode), gDeviceSystem.AttachedDevice.Device.PayoutDenomination(CUInt(_value), CUShort(requestedValue), _shortCurrency, payMode))
-                _result = If(_reqPayout Is Nothing, New KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte())(), CType(_reqPayout, KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte())))
+                _result = If(_reqPayout Is Nothing, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())(), CType(_reqPayout, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())))
             Else
-                ' Modes other than RECYCLER are not sent to the device here. The request goes to
+                ' Modes other than PAYOUT are not sent to the device here. The request goes to
                 ' the MakePayoutRequest handler, and False is returned so no success is assumed.
-                Dim _payreq As New NewSystemRequest With {
+                Dim _payreq As New SSPDevice.NewSystemRequest With {
                     .PayMode = payMode
                 }                                   ' check payout routine
-                _payreq.Req_Value(0) = CUInt(_value)
+                _payreq.Value(0) = CUInt(_value)
                 _payreq.Country(0) = _shortCurrency
                 ' CUInt rounds to the nearest whole number with halves going to even, so 2.5 gives
                 ' 2.
                 _payreq.Level(0) = CUInt(requestedValue)
-                _payreq.NewRequest = If(IsPayByAmount, NEW_REQUEST.PAYOUT_NV4000_AMOUNT, NEW_REQUEST.PAYOUT_NV4000_DENOMINATION)
+                _payreq.NewRequest = If(IsPayByAmount, SSPDevice.NEW_REQUEST.DISPENSE, SSPDevice.NEW_REQUEST.DISPENSE_DENOM)
                 RaiseEvent MakePayoutRequest(Me, New PayoutCommandEventArgs(_payreq))
                 Return False
             End If
@@ -130,15 +130,15 @@ Public Class PayoutControlStandard
         ' ValidateValue runs first so UserAmount is already rounded when DoPayout2 reads it, and
         ' AndAlso skips the payout when validation fails. The routing payout below runs only after
         ' the recycler payout returned CMD_OK.
-        If Not (ValidateValue() AndAlso DoPayout2(PAYOUT_MODE.RECYCLER)) Then Return
+        If Not (ValidateValue() AndAlso DoPayout2(PAYOUT_MODE.PAYOUT)) Then Return
         If (isNv4000) Then
             If (chkRouteToTray.Checked) Then
-                DoPayout2(PAYOUT_MODE.ROUTE_TO_STORAGE)
+                DoPayout2(PAYOUT_MODE.TEST)
             Else
-                DoPayout2(PAYOUT_MODE.CASHBOX)
+                DoPayout2(PAYOUT_MODE.TEST)
             End If
         Else
-            DoPayout2(PAYOUT_MODE.ROUTE_TO_STORAGE)
+            DoPayout2(PAYOUT_MODE.TEST)
         End If
     End Sub
     ''' <summary>

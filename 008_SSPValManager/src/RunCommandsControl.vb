@@ -1,4 +1,5 @@
 Imports SSPValManager.ZALTARO_Interface
+Imports SSPValManagerLogic
 
 ''' <summary>
 ''' The run tab's command buttons (IRunTabCommands): enable and disable the device, empty it,
@@ -37,7 +38,7 @@ Public Class RunCommandsControl
         EnableEmptyPayout(False)
     End Sub
 
-    Private Sub RaiseRequest(request As DLLDevice.NewSystemRequest)
+    Private Sub RaiseRequest(request As SSPDevice.NewSystemRequest)
         RaiseEvent MakeRequest(Me, New ChannelCommandMakeRequestEventArgs(request))
     End Sub
 
@@ -54,18 +55,18 @@ Public Class RunCommandsControl
 #Region "Buttons"
 
     Private Sub btnEnable_Click(sender As Object, e As EventArgs) Handles btnEnable.Click
-        RaiseRequest(New DLLDevice.NewSystemRequest With {.NewRequest = SharedEnums.NEW_REQUEST.ENABLE})
+        RaiseRequest(New SSPDevice.NewSystemRequest With {.NewRequest = SSPDevice.NEW_REQUEST.ENABLE})
     End Sub
 
     Private Sub btnDisable_Click(sender As Object, e As EventArgs) Handles btnDisable.Click
-        RaiseRequest(New DLLDevice.NewSystemRequest With {.NewRequest = SharedEnums.NEW_REQUEST.DISABLE})
+        RaiseRequest(New SSPDevice.NewSystemRequest With {.NewRequest = SSPDevice.NEW_REQUEST.DISABLE})
     End Sub
 
     ''' <summary>
     ''' Enable or disable the payout part of the device.
     ''' </summary>
     Private Sub chkEnableOptions_Click(sender As Object, e As EventArgs) Handles chkEnableOptions.Click
-        RaiseRequest(New DLLDevice.NewSystemRequest With {.NewRequest = If(chkEnableOptions.Checked, SharedEnums.NEW_REQUEST.PAYOUT_ENABLE, SharedEnums.NEW_REQUEST.PAYOUT_DISABLE)})
+        RaiseRequest(New SSPDevice.NewSystemRequest With {.NewRequest = If(chkEnableOptions.Checked, SSPDevice.NEW_REQUEST.PAYOUT_ENABLE, SSPDevice.NEW_REQUEST.PAYOUT_DISABLE)})
     End Sub
 
     ''' <summary>
@@ -110,7 +111,7 @@ Public Class RunCommandsControl
             frm.ShowDialog(Me)
             EmptyButtonClicked(False)
         Else
-            RaiseRequest(New DLLDevice.NewSystemRequest With {.NewRequest = SharedEnums.NEW_REQUEST.EMPTY_REQUEST})
+            RaiseRequest(New SSPDevice.NewSystemRequest With {.NewRequest = SSPDevice.NEW_REQUEST.EMPTY})
             EmptyButtonClicked(False)
         End If
     End Sub

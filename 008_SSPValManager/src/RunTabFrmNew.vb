@@ -131,8 +131,8 @@ Public Class RunTabFrmNew
     Private Sub OnChangeChannelRoute(sender As Object, e As RunChannelChangeRouteEventArgs) Handles _channelControl.ChangeChannelRoute
         SendRequest(Sub()
                         With _device.Device
-                            Dim response = .SetRoute(CType(e.Route, SharedEnums.PAYOUT_ROUTE), CUInt(.DeviceDataset.ChannelValues(e.Channel)), .DeviceDataset.ChannelCodes(e.Channel))
-                            If response = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
+                            Dim response = CType(.SetRoute(CType(e.Route, SSPDevice.PAYOUT_ROUTE), CUInt(.DeviceDataset.ChannelValues(e.Channel)), .DeviceDataset.ChannelCodes(e.Channel)), KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()))
+                            If response.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
                                 .Route(e.Channel) = If(e.Route = RunChannelRoute.Cashbox, "Cashbox", "Payout")
                                 _channelControl.UpdatePayoutRouteStatus(e.Channel, e.Route)
                             End If
@@ -160,7 +160,7 @@ Public Class RunTabFrmNew
 
     Private Sub OnUpdateLevelAndRoute(sender As Object, e As ChannelCommandUpdatePayoutEventArgs) Handles _commandsControl.UpdateLevelAndRoute
         SendRequest(Sub()
-                        _device.Device.SetRoute(CType(e.Route, SharedEnums.PAYOUT_ROUTE), CUInt(e.Value), e.Country)
+                        _device.Device.SetRoute(CType(e.Route, SSPDevice.PAYOUT_ROUTE), CUInt(e.Value), e.Country)
                         UpdateCounters()
                     End Sub)
     End Sub

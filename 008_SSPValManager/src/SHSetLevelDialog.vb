@@ -35,8 +35,8 @@ Public Class SHSetLevelDialog
             ' empty.
             For countryIndex As Integer = 0 To .DeviceDataset.HighestChannel - 1
 
-                Dim isoCode As String = .DeviceDataset.DatasetChannelCodes(countryIndex)
-                Dim multiplier As Integer = .DeviceDataset.DatasetChannelMultipliers(countryIndex)
+                Dim isoCode As String = .DeviceDataset.ChannelCodes(countryIndex)
+                Dim multiplier As Integer = .DeviceDataset.ChannelValues(countryIndex)
                 Dim denominationN As String = CurrencyInfo.FormatDenomination(isoCode, multiplier)
 
                 denominationLevels.Add(New DenominationLevel(denominationN, isoCode, .Route(countryIndex), .StoredLevel(countryIndex)))

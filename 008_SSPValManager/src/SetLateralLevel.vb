@@ -71,7 +71,7 @@ Public Class SetLateralLevel
 
 
          ' send SAPPHIRE_PC_COMMAND.GET_DENOMINATION_LEVEL command
-         Dim cmdResp As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SendSSPCommand(SharedEnumsComs.SSP_COMMAND.GET_DENOMINATION_LEVEL, cmdData)
+         Dim cmdResp As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = CType(CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SendSSPCommand(SharedEnumsComs.SSP_COMMAND.GET_DENOMINATION_LEVEL, cmdData), KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()))
 
          ' if command successful
          If (cmdResp.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK) Then

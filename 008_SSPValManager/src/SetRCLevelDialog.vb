@@ -31,7 +31,7 @@ Public Class SetRCLevelDialog
             End If
 
             Dim DeviceLib As DLLDevice.SSPDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
-            Dim sspCommand As SharedEnumsComs.SSP_COMMAND = SharedEnumsComs.SSP_COMMAND.SET_RC_LVL
+            Dim sspCommand As SharedEnumsComs.SSP_COMMAND = SharedEnumsComs.SSP_COMMAND.SET_DENOMINATION_LEVEL
             Dim comData() As Byte = New Byte(2) {}
             ' The level goes out little-endian in the first two bytes whatever the host order. For
             ' example, 300 (0x012C) becomes 2C 01, and the third byte stays zero.

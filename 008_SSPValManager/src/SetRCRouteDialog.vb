@@ -95,7 +95,7 @@ Public Class SetRCRouteDialog
                 Next
             End With
 
-            comboValues = New System.Collections.Generic.Dictionary(Of SSPComs.SharedEnumsComs.SSP_COMMAND, List(Of String))
+            comboValues = New System.Collections.Generic.Dictionary(Of SharedEnumsComs.SSP_COMMAND, List(Of String))
             comboValues.Clear()
             comboValues.Add(CType(70, SharedEnumsComs.SSP_COMMAND), tempMainList)
             Dim tempList As List(Of String) = New List(Of String)

@@ -209,7 +209,7 @@ Public Class SetRcRouteAndLevelDialog
             tmpDevice.SetHighestProtocolVersion()
 
             'enable reciplcator
-            tmpDevice.SendSSPCommand(SSP_COMMAND.ENABLE_RECYCLER)
+            tmpDevice.SendSSPCommand(SSP_COMMAND.ENABLE_PAYOUT_DEVICE)
             'set the level
             SetRcLevel()
         End If
@@ -274,7 +274,7 @@ Public Class SetRcRouteAndLevelDialog
             tmpDevice.SetHighestProtocolVersion()
 
             'enable reciplcator
-            tmpDevice.SendSSPCommand(SSP_COMMAND.ENABLE_RECYCLER)
+            tmpDevice.SendSSPCommand(SSP_COMMAND.ENABLE_PAYOUT_DEVICE)
 
             ' Nine bytes: the level as two bytes little-endian, then the four value bytes and the
             ' three currency bytes from tmpCommand. For example, level 300 gives 2C 01.
@@ -296,7 +296,7 @@ Public Class SetRcRouteAndLevelDialog
             tmpLevelParam(8) = tmpCommand(6)
 
             'send the level
-            Dim sendResponse = tmpDevice.SendSSPCommand_ENCRYPT(SSP_COMMAND.SET_RC_LEVEL, tmpLevelParam)
+            Dim sendResponse = tmpDevice.SendSSPCommand_ENCRYPT(SSP_COMMAND.SET_DENOMINATION_LEVEL, tmpLevelParam)
             'convert to a response data and check
             Dim sendResponseData = DirectCast(sendResponse, KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()))
 
@@ -350,7 +350,7 @@ Public Class SetRcRouteAndLevelDialog
 
 
             'send the level
-            Dim sendResponse = tmpDevice.SendSSPCommand_ENCRYPT(SSP_COMMAND.SET_RC_LEVEL, tmpLevelParam)
+            Dim sendResponse = tmpDevice.SendSSPCommand_ENCRYPT(SSP_COMMAND.SET_DENOMINATION_LEVEL, tmpLevelParam)
             'convert to a response data and check
             Dim sendResponseData = DirectCast(sendResponse, KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()))
 
@@ -405,7 +405,7 @@ Public Class SetRcRouteAndLevelDialog
             Dim cmdValues As List(Of String)
 
             'get the device dataset
-            Dim gDeviceDataset As Dataset.dataset = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.DeviceDataset
+            Dim gDeviceDataset As ObteDor.dataset = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.DeviceDataset
 
             Dim cmbCurrency As String
             Dim cmbDenomination As String
@@ -430,12 +430,12 @@ Public Class SetRcRouteAndLevelDialog
             comboValues = New Dictionary(Of SSP_COMMAND, List(Of String))
             comboValues.Clear()
             ' The GET_COUNTER key is only a lookup slot for the list here.
-            comboValues.Add(SSP_COMMAND.GET_COUNTER, countryValuePairs)
+            comboValues.Add(SSP_COMMAND.GET_COUNTERS, countryValuePairs)
 
             'assign these values to the combo boxes
             'Set the combo values on initialising the control
             cmdValues = New List(Of String)
-            cmdValues = comboValues.Item(SSP_COMMAND.GET_COUNTER)
+            cmdValues = comboValues.Item(SSP_COMMAND.GET_COUNTERS)
 
             'pour values into the currency combo box
             cmbRCValue.Items.Clear()

@@ -26,7 +26,7 @@ Public Class SetTwinMode
             mycmnd = VMGlobals.gDeviceSystem.AttachedDevice.Device
 
             Dim response As Generic.KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte())
-            response = mycmnd.SendSSPCommand(SSP_COMMAND.SSP_CMD_MELMELIN_SSP_COMMAND, outBuf)
+            response = mycmnd.SendSSPCommand(SSP_COMMAND.EXPANSION, outBuf)
 
             '   Check device received command OK
             If (response.Key = SSP_COMMAND_RESPONSE.OK) Then
@@ -130,7 +130,7 @@ Public Class SetTwinMode
             mycmnd = VMGlobals.gDeviceSystem.AttachedDevice.Device
 
             Dim response As Generic.KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte())
-            response = mycmnd.SendSSPCommand(SSP_COMMAND.SSP_CMD_MELMELIN_SSP_COMMAND, outBuf)
+            response = mycmnd.SendSSPCommand(SSP_COMMAND.EXPANSION, outBuf)
 
             '   Check device received command OK
             If (response.Key = SSP_COMMAND_RESPONSE.OK) Then

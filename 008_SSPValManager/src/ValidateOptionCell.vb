@@ -1,6 +1,8 @@
 Option Compare Text
 
 Imports SSPDevice
+Imports DLLDevice
+Imports SharedEnums
 
 ''' <summary>
 ''' simple validation object for validating the table cells
@@ -49,7 +51,7 @@ Public Class ValidateOptionCell
 
         ' Types other than byte and string are accepted without checks.
         Select Case productOption.Type
-            Case PRODUCT_OPTION_TYPE.BYTE_OPTION
+            Case PRODUCT_OPTION_TYPE.BYTE
 
                 valid = ValidateByteCell(productOption.OptionCode, value)
                 Exit Select
@@ -63,11 +65,13 @@ Public Class ValidateOptionCell
 
         ' Must stay after the type check: DEVICE_NAME is always valid, whatever that check
         ' returned.
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
         Select Case productOption.OptionCode
             Case PRODUCT_OPTION_CODE.DEVICE_NAME
                 valid = True
                 Exit Select
         End Select
+#End If
 
         Return valid
     End Function
@@ -85,20 +89,21 @@ Public Class ValidateOptionCell
         Dim byteVal As Byte = 0 'byte wasnt compiling inline so i did it out here for fun
 
         Select Case optionCode
-            Case PRODUCT_OPTION_CODE.STACKER_RETRY_TIME_OUT
+            Case PRODUCT_OPTION_CODE.STACKER_RETRY_TIME
                 ' Accepts 0 to 126.
                 If Byte.TryParse(value, byteVal) AndAlso byteVal >= 0 AndAlso byteVal < 127 Then
                     valid = True
                 End If
 
                 Exit Select
-            Case PRODUCT_OPTION_CODE.SSP_BUILD_IN_SSP_ADDRESS
+            Case PRODUCT_OPTION_CODE.SSP_ADDRESS
                 ' Accepts 1 to 255; 0 is rejected.
                 If Byte.TryParse(value, byteVal) AndAlso (byteVal > 0 And byteVal <= 255) Then
                     valid = True
                 End If
 
                 Exit Select
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             Case PRODUCT_OPTION_CODE.STACKER_RETRY_COUNT
                 ' Any text that parses as a Byte (0 to 255) is accepted.
                 If Byte.TryParse(value, byteVal) AndAlso byteVal <= 255 Then
@@ -106,18 +111,24 @@ Public Class ValidateOptionCell
                 End If
 
                 Exit Select
-            Case PRODUCT_OPTION_CODE.SSP_HIGH_SPEED
+#End If
+            Case PRODUCT_OPTION_CODE.HIGH_SPEED_BAUD
                 ' Exact text match, so " 9600" or "9,600" is rejected.
                 If {"9600", "38400", "115200"}.Contains(value) Then
                     valid = True
                 End If
                 Exit Select
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             Case PRODUCT_OPTION_CODE.CCT_ADDRESS, PRODUCT_OPTION_CODE.HOPPER_M_A_DMULITPLIER
+#Else
+            Case PRODUCT_OPTION_CODE.CCT_ADDRESS
+#End If
                 If Byte.TryParse(value, byteVal) AndAlso byteVal < 256 Then
                     valid = True
                 End If
 
                 Exit Select
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             Case PRODUCT_OPTION_CODE.MINIMUM_CHANNEL_LEVEL_AUTOTYPE
                 ' Accepts 1 to 255. Non-numeric text throws InvalidCastException from CInt instead
                 ' of returning False.
@@ -127,6 +138,7 @@ Public Class ValidateOptionCell
                 End If
 
                 Exit Select
+#End If
             Case Else
                 valid = True
                 Exit Select

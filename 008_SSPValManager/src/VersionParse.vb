@@ -41,11 +41,13 @@ Public Class VersionParse
         If Not updater.IsUpdateAvailable Then Return False
 
         If MessageBox.Show(owner, String.Format("Version {0} is available. Download it now?", updater.ServerVersion), "Validator Manager Update", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
-            Dim progress As New DownloadProgress(updater.GetUpdateFileName(My.Settings.downloadLinkLocation))
+            Dim progress As New DownloadProgress(updater.GetUpdateFileName(My.Settings.downloadLinkLocation)) With {.Dock = DockStyle.Fill}
+            Dim host As New Form With {.Text = "Validator Manager Update", .ClientSize = progress.Size, .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterParent}
+            host.Controls.Add(progress)
             AddHandler updater.DownloadProgressChanged, Sub(sender, e) progress.UpdateDownloadProgress(CInt(e.BytesReceived), CInt(e.TotalBytesToReceive), e.ProgressPercentage)
-            AddHandler progress.ButtonPressed, Sub(sender, e) progress.Close()
+            AddHandler progress.ButtonPressed, Sub(sender, e) host.Close()
             updater.DoDownload(My.Settings.downloadLinkLocation, Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments))
-            progress.ShowDialog(owner)
+            host.ShowDialog(owner)
         End If
         Return True
     End Function

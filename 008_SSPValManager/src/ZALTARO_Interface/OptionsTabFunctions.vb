@@ -76,7 +76,7 @@ Public Class OptionsTabFunctions
         Try
             With VMGlobals.gDeviceSystem.AttachedDevice.Device.NewKeys
                 .SetDefaultBNVKey(defaultBNVKey)
-                .SetCustomBNVKey(userBNVKey)
+                .SetUserBNVKey(userBNVKey)
                 .SetDESKey(desKey)
             End With
             Return True

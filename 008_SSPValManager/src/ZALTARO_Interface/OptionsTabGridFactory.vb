@@ -20,20 +20,23 @@ Public Class OptionsTabGridFactory
     Public Function GetOptionCell(ByVal productOption As DLLDevice.ProductOption, ByVal iface As String) As DataGridViewCell
 
         Select Case productOption.Type
-            Case SharedEnums.PRODUCT_OPTION_TYPE.DropDownCombo
+            Case SharedEnums.PRODUCT_OPTION_TYPE.BOOLEAN
                 Select Case productOption.OptionCode
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                     Case SharedEnums.PRODUCT_OPTION_CODE.CDCMode
                         Return ReturnDropDownBoolCell(productOption, "HID", "CDC")
                     Case SharedEnums.PRODUCT_OPTION_CODE.EnableBootMode
                         Return ReturnDropDownBoolCell(productOption, "High", "Low")
                     Case SharedEnums.PRODUCT_OPTION_CODE.CDCFlowControlSetting
                         Return ReturnDropDownBoolCell(productOption, "Software", "Hardware")
+#End If
                     Case Else
                         Return ReturnDropDownCell(productOption)
                 End Select
-            Case SharedEnums.PRODUCT_OPTION_TYPE.DropDownBox
+            Case SharedEnums.PRODUCT_OPTION_TYPE.BYTE
                 Dim byteCell = ReturnOptionByteCell(productOption, iface)
                 If byteCell Is Nothing Then
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                     If productOption.OptionCode = SharedEnums.PRODUCT_OPTION_CODE.HopperType AndAlso
                    SSPValManagerLogic.ZALTARO_BLL.CommonMethods.IsCoinValidator(gDeviceSystem.AttachedDevice.Device.DeviceCode) AndAlso
                    CDbl(productOption.Value) = 0 Then
@@ -42,22 +45,27 @@ Public Class OptionsTabGridFactory
                     Else
                         Return New DataGridViewTextBoxCell() With {.Value = CInt(productOption.Value), .Tag = "ByteCell"}
                     End If
+#Else
+                    Return New DataGridViewTextBoxCell() With {.Value = CInt(productOption.Value), .Tag = "ByteCell"}
+#End If
                 Else
                     Return byteCell
                 End If
 
-            Case SharedEnums.PRODUCT_OPTION_TYPE.PoweredUpInhibitsRegister
+            Case SharedEnums.PRODUCT_OPTION_TYPE.INHIBITS
                 Return ReturnInhibitRegisterCell(productOption.Value)
 
-            Case SharedEnums.PRODUCT_OPTION_TYPE.DropDownString
+            Case SharedEnums.PRODUCT_OPTION_TYPE.STRING
                 Select Case productOption.OptionCode
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                     Case SharedEnums.PRODUCT_OPTION_CODE.PrinterCode
                         Return ReturnDropDownStringCell(productOption, New String() {"Unidesa", "Cent", "Wincor", String.Empty})
+#End If
                     Case Else
                         Return ReturnTextCell("StringCell", productOption.Value)
                 End Select
 
-            Case SharedEnums.PRODUCT_OPTION_TYPE.CommandE
+            Case SharedEnums.PRODUCT_OPTION_TYPE.COMMAND_EXP
                 Return ReturnCommandECell(productOption)
 
         End Select
@@ -69,6 +77,7 @@ Public Class OptionsTabGridFactory
         Dim ret As DataGridViewCell = Nothing
 
         Select Case productOption.OptionCode
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             Case SharedEnums.PRODUCT_OPTION_CODE.Data_MDBTubeLevels
 
                 ret = New DataGridViewComboBoxCell()
@@ -92,6 +101,7 @@ Public Class OptionsTabGridFactory
 
                 End With
 
+#End If
         End Select
 
         Return ret
@@ -143,6 +153,7 @@ Public Class OptionsTabGridFactory
             cell.Value = offOptionName
         Else
             Select Case productOption.OptionCode
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                 Case SharedEnums.PRODUCT_OPTION_CODE.DisableReCalibration,
                     SharedEnums.PRODUCT_OPTION_CODE.HaltCoinAcceptanceOnReelCall
                     If CInt(productOption.Value) > -1 AndAlso CInt(productOption.Value) < 256 Then
@@ -159,6 +170,7 @@ Public Class OptionsTabGridFactory
                         cell.Value = offOptionName
                     End If
 
+#End If
                 Case Else
                     Dim invalidText = "Invalid"
                     cell.Items.Add(invalidText)
@@ -180,6 +192,7 @@ Public Class OptionsTabGridFactory
             cell.Tag = "ByteCell"
 
             Select Case productOption.OptionCode
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                 Case SharedEnums.PRODUCT_OPTION_CODE.Data_PayMode
                     cell.Items.Add("Free Pay")
                     cell.Items.Add("Highest Split")
@@ -278,6 +291,7 @@ Public Class OptionsTabGridFactory
                         Case Else
                             cell.Value = "Off"
                     End Select
+#End If
                 Case Else
                     cell = Nothing
             End Select
@@ -289,6 +303,7 @@ Public Class OptionsTabGridFactory
         End Try
     End Function
 
+#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
     Public Function GetPayoutSecurityOptionCell(ByVal productOption As DLLDevice.ProductOption, ByVal iface As String) As DataGridViewComboBoxCell
         Try
 
@@ -362,6 +377,7 @@ Public Class OptionsTabGridFactory
             Return Nothing
         End Try
     End Function
+#End If
 
 End Class
 End Namespace

@@ -388,28 +388,16 @@ x:
         ' fallback.
         Select Case True
 
-            Case CommonMethods.IsPrinter(devCode, ISPRINTER.GENERAL)
+            Case CommonMethods.IsPrinter(devCode)
 
-                Select Case True
-                    ' The specific printer types are tested before the general one. The GENERAL
-                    ' case always matches here, because the outer case already checked it.
-                    Case CommonMethods.IsPrinter(devCode, ISPRINTER.MCM) : imageIndex = 26
-                    Case CommonMethods.IsPrinter(devCode, ISPRINTER.RFPU) : imageIndex = 18
-                    Case CommonMethods.IsPrinter(devCode, ISPRINTER.EASYCODER) : imageIndex = 16
-                    Case CommonMethods.IsPrinter(devCode, ISPRINTER.GENERAL) : imageIndex = 15
-                End Select
+                ' ISPRINTER names no MCM, RFPU or EASYCODER printer, so every printer gets the
+                ' general printer image.
+                imageIndex = 15
 
             Case CommonMethods.IsCoinValidator(devCode)
 
-                ' Coin validators get their image from the request code rather than the model.
-                Select Case devType
-
-                    Case REQUEST_CODE.NONE_POLL, REQUEST_CODE.NONE_RESET : imageIndex = 9
-                    Case REQUEST_CODE.NONE_ENABLE : imageIndex = 14
-                    Case REQUEST_CODE.NONE_DISABLE : imageIndex = 19
-                    Case REQUEST_CODE.NONE_EMPTY : imageIndex = 25
-                    Case Else : imageIndex = 9
-                End Select
+                ' REQUEST_CODE names no per-request coin images, so coin validators get one image.
+                imageIndex = 9
 
             Case CommonMethods.IsBILLValidator(devCode)
 
@@ -418,18 +406,15 @@ x:
                     Case CommonMethods.IsBV50(devCode) : imageIndex = 1
                     Case CommonMethods.IsBV100(devCode) : imageIndex = 2
                     ' A bill validator that matches none of these models keeps index 10.
-                    Case CommonMethods.IsDevice(devCode, ISDEVICE.EBOX_LITE) : imageIndex = 31
                 End Select
 
             Case CommonMethods.IsNV9(devCode)
-                If CommonMethods.IsSPECTRAL(devCode) OrElse CommonMethods.IsDeviceModel(devCode, ISMODEL.FLEXCASH) Then imageIndex = 23 Else imageIndex = 3
+                If CommonMethods.IsSPECTRAL(devCode) Then imageIndex = 23 Else imageIndex = 3
 
             Case CommonMethods.IsNV10(devCode) : imageIndex = 4
             Case CommonMethods.IsNV11(devCode) : imageIndex = 7
             Case CommonMethods.IsNV12(devCode) : imageIndex = 6
             Case CommonMethods.IsNV22(devCode) : imageIndex = 28
-            Case CommonMethods.IsDevice(devCode, ISDEVICE.HCM) : imageIndex = 12
-            Case CommonMethods.IsDevice(devCode, ISDEVICE.BAUDERM) : imageIndex = 29
             Case CommonMethods.IsNV200(devCode)
                 If CommonMethods.IsSPECTRAL(devCode) Then imageIndex = 22 Else imageIndex = 5
 
@@ -439,7 +424,6 @@ x:
                 ' Spectral is checked on devBaseCode here, not on devCode.
                 If CommonMethods.IsSPECTRAL(devBaseCode) Then imageIndex = 30 Else imageIndex = 8
             Case CommonMethods.IsNV4000(devCode) : imageIndex = 32
-            Case CommonMethods.IsDevice(devCode, ISDEVICE.MEI_CMD) : imageIndex = 21
             Case Else : imageIndex = 10
 
         End Select

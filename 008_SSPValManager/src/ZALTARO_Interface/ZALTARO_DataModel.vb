@@ -84,7 +84,7 @@ Namespace ZALTARO_Interface
                 If Not item.Name.ToLower.Equals("validatorcode") Then
                     item.SetValue(_firmwareLibraryItem, String.Empty)
                 Else
-                    item.SetValue(_firmwareLibraryItem, SharedEnums.DEVICE_CODE.NV10HS)
+                    item.SetValue(_firmwareLibraryItem, SharedEnums.DEVICE_CODE.UNKNOWN)
                 End If
             Next
         End Sub
@@ -279,7 +279,7 @@ Namespace ZALTARO_Interface
                         ' Must come before ValidatorName, because the name lookup reads
                         ' _validatorCode.
                         Me.ValidatorCode = CType(.DeviceCode, SharedEnums.DEVICE_CODE)
-                        Me.ValidatorName = CommonMethods.GetValidatorName(_validatorCode, SharedEnums.REQUEST_CODE.NONE)
+                        Me.ValidatorName = CommonMethods.GetValidatorName(_validatorCode, SharedEnums.REQUEST_CODE.NO_REQUEST_CODE)
                         Me.FirmwareIssue = .FirmwareIssue
                         Me.FirmwareVersion = .FirmwareVersion
                         Me.FileLocation = .FileLocation
