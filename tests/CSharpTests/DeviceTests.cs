@@ -182,10 +182,11 @@ public class DeviceStandInTests : IDisposable
         device.ChannelInhibits = 0xFF;
 
         Assert.Equal(SSP_COMMAND_RESPONSE.OK, device.StartSystem(SSP_SYSTEM_MODE.RUN));
+        // Both within the first 2 s: the system stops at a watch tick that finds no request queued.
         File.WriteAllText(control, "note 2\n");
+        device.NewRequest(new SSPDevice.NewSystemRequest { NewRequest = SSPDevice.NEW_REQUEST.GET_REJECT_CODE });
         Assert.True(credited.Wait(3000), "no credit event");
         Assert.Equal(2, credit);
-        device.NewRequest(new SSPDevice.NewSystemRequest { NewRequest = SSPDevice.NEW_REQUEST.DISABLE });
         Assert.True(answered.Wait(3000), "the queued request was not sent");
         Assert.Equal(global::SSP_COMMAND_RESPONSE.OK, response);
         device.StopSystem();
