@@ -39,6 +39,23 @@ public class DeviceTests
     }
 
     [Fact]
+    public void DeviceNamesAndFamiliesFollowTheCodeAndTheUnitType()
+    {
+        DEVICE_CODE code = DEVICE_CODE.NV9_USB;
+        Assert.Equal("NV9 USB", DLLDevice.UtilsDLL.GetDeviceName(ref code, REQUEST_CODE.BANKNOTE_VALIDATOR, true));
+        Assert.Equal(DEVICE_CODE.NV9_USB, code);
+        Assert.Equal("NV11 USB", DLLDevice.UtilsDLL.GetDeviceName(ref code, REQUEST_CODE.NOTE_FLOAT, true));
+        Assert.Equal(DEVICE_CODE.NV11, code);
+        code = DEVICE_CODE.SH4;
+        Assert.Equal("SMART Coin System", DLLDevice.UtilsDLL.GetDeviceName(ref code, REQUEST_CODE.SMART_COIN_SYSTEM, false));
+
+        Assert.True(DLLDevice.UtilsDLL.Is_Device_CoinValidator(DEVICE_CODE.SH4));
+        Assert.True(DLLDevice.UtilsDLL.Is_Device_NoteValidator(DEVICE_CODE.NV200_ST));
+        Assert.False(DLLDevice.UtilsDLL.Is_Device_NoteValidator(DEVICE_CODE.COUPON_PRINTER));
+        Assert.True(DLLDevice.UtilsDLL.Is_Model(DEVICE_CODE.NV200_ST, ISMODEL.ST));
+    }
+
+    [Fact]
     public void SetupReplyOfAValidatorFromProtocolSixGivesEachChannelItsValueAndCountry()
     {
         SSPDevice.sspDevice device = new SSPDevice.sspDevice();

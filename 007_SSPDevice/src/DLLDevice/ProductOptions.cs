@@ -65,7 +65,7 @@ namespace DLLDevice
 
         /// <summary>
         /// Builds one option with its display name, type, default, access level and storage
-        /// location. The location is the option table, the byte offset in it and, for BIT options,
+        /// location. The location is the option table, the byte offset in it and, for REGISTER (bit) options,
         /// the bit inside that byte. Value always starts equal to DefaultValue. When chckDb is
         /// true, the name and description may then be replaced from UtilsDLL.GetDBDefault, looked
         /// up by table, offset, bit and code. A null or false chckDb skips the lookup entirely.
@@ -81,7 +81,7 @@ namespace DLLDevice
             ProductOption productOption = new ProductOption(optionCode);
             switch (optionCode)
             {
-                // For FLAG options, Value holds the raw stored string, not a boolean. Always
+                // For BOOLEAN (flag) options, Value holds the raw stored string, not a boolean. Always
                 // compare it with OnValue or OffValue. Several options below store ON as "0" and
                 // OFF as "255", "1" or "254".
                 case PRODUCT_OPTION_CODE.SSP_ADDRESS:
@@ -233,7 +233,7 @@ namespace DLLDevice
                     productOption.OptionOffset = 40;
                     break;
 
-                // A FLAG whose two states are 255 and 254 rather than 0 and nonzero. A write of 0
+                // A BOOLEAN flag whose two states are 255 and 254 rather than 0 and nonzero. A write of 0
                 // would match neither state.
                 case PRODUCT_OPTION_CODE.SH3_MOTOR_SPEED:
                     productOption = new ProductOption("Motor Speed", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
@@ -548,7 +548,7 @@ namespace DLLDevice
                     productOption.OptionOffset = 59;
                     break;
 
-                // BIT options name one bit of a byte shared with other options. Table 1, offset 54
+                // REGISTER options name one bit of a byte shared with other options. Table 1, offset 54
                 // holds bits 0 to 5 (credit after fraud or jam, escrow reject, serial output,
                 // abort escrow, DES), bit 6 here and bit 7 for the bezel. A writer must change
                 // only its own bit.
