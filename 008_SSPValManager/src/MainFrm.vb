@@ -14,6 +14,10 @@ Public Class MainFrm
     Private _deviceTabs As New List(Of TabPage)
 
     Private Sub MainFrm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' The comms log settings reach the device system here at the start, as ConfigureFrm hands
+        ' them on after a change; with no folder set, the logs go under My Documents.
+        VMGlobals.gDeviceSystem.UseComsLog = My.Settings.logCommsEnabled
+        VMGlobals.gDeviceSystem.ComsLogFilePath = If(String.IsNullOrEmpty(My.Settings.logCommsFilePath), IO.Path.Combine(VMGlobals.FPMyDocs, VMGlobals.FPVM4Logs, VMGlobals.FPVM4SSPComs), My.Settings.logCommsFilePath)
         AddTab("Library", New LibraryParent)
         If My.Settings.canAccessInternal Then
             AddTab("Internal", New InternalTabForm)

@@ -56,3 +56,56 @@ Public Class ProgramTests
     End Sub
 
 End Class
+
+' 008 with the stand-in device (stubs/device): a scan from the main window connects and the tabs
+' for the device appear; removing the device takes them away again.
+Public Class ProgramDeviceTests
+    Implements IDisposable
+
+    Private Shared ReadOnly Root As String = IO.Path.GetFullPath(IO.Path.Combine(AppContext.BaseDirectory, "../../../.."))
+    Private ReadOnly link As String = IO.Path.Combine(IO.Path.GetTempPath(), "ssp-program-" & Guid.NewGuid().ToString("N"))
+
+    Private Shared Sub Run(script As String, args As String)
+        Dim start As New ProcessStartInfo("bash", IO.Path.Combine(Root, "stubs/device", script) & " " & args) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        start.EnvironmentVariables.Remove("LD_PRELOAD")
+        Using p As Process = Process.Start(start)
+            Dim output As String = p.StandardOutput.ReadToEnd() & p.StandardError.ReadToEnd()
+            p.WaitForExit()
+            Assert.True(p.ExitCode = 0, output)
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SSPValManager.ZALTARO_Interface.VMGlobals.gDeviceSystem.EndSystem()
+        Run("stop-device.sh", link)
+    End Sub
+
+    <Fact>
+    Public Sub ScanSetsUpTheDeviceTabsAndRemoveResetsThem()
+        Run("start-device.sh", "nv200 " & link)
+        ' The scan tries the last connected port, address and baud first.
+        With SSPValManager.My.MySettings.Default
+            .lastConnectedPort = link
+            .lastConnectedAddress = "0"
+            .lastConnectedBaud = "9600"
+        End With
+        Using main As New MainFrm
+            main.Show()
+            Application.DoEvents()
+            Dim tabs = main.Controls.OfType(Of TabControl).Single()
+            Dim titles = Function() tabs.TabPages.Cast(Of TabPage).Select(Function(p) p.Text).ToArray()
+
+            main.btnScanDevices.PerformClick()
+            Assert.Equal({"Run", "Options", "Commands", "Library"}, titles())
+            Assert.IsType(Of RunTabFrmNew)(Application.OpenForms("RunTabFrmNew"))
+            Assert.False(main.btnScanDevices.Enabled)
+
+            main.btnRemoveDevices.PerformClick()
+            Assert.Equal({"Library"}, titles())
+            Assert.Null(SSPValManager.ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice)
+            Assert.True(main.btnScanDevices.Enabled)
+        End Using
+    End Sub
+
+End Class

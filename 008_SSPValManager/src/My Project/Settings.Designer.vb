@@ -50,7 +50,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(), _
-         Global.System.Configuration.DefaultSettingValueAttribute("0123456701234567")> _
+         Global.System.Configuration.DefaultSettingValueAttribute("6745230167452301")> _
         Public Property hostESSPKey() As String
             Get
                 Return CType(Me("hostESSPKey"), String)
