@@ -109,7 +109,16 @@ Public Class LogicFileTests
     <Fact>
     Public Sub LibraryAndHistoryAddAndRemovePaths()
         Dim dir As String = TempDir()
+        Dim configHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", dir)
+        Try
+            LibraryAndHistory(dir)
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", configHome)
+        End Try
+    End Sub
+
+    Private Shared Sub LibraryAndHistory(dir As String)
         Dim listFile As String = Path.Combine(CommonMethods.FilePathDirectory, "FirmwareLibraryPaths.vmf")
         Assert.StartsWith(dir, listFile)
 
@@ -205,6 +214,21 @@ Public Class LogicDeviceTests
         Assert.Equal("EU0002A", Encoding.ASCII.GetString(image, config + 106 + 7, 7))
         Dim size As Integer = BitConverter.ToUInt16(image, config + 1)
         Assert.Equal(BitConverter.GetBytes(ChecksumTools.CalculateChecksum(image, CUInt(config + 5), CUInt(size - 5))), image.Skip(config + 3).Take(2).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub SetsAndReadsHopperOptions()
+        Run("start-device.sh", "hopper " & link)
+        Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, Connect(GoodKey))
+        Dim device As DLLDevice.SSPDevice = system.AttachedDevice.Device
+        Dim options(12) As Byte
+        options(COIN_OPTIONS.Pay_Mode) = 1 : options(COIN_OPTIONS.Motor_Speed) = 1
+        options(COIN_OPTIONS.Reject_Event_Full) = 1 : options(COIN_OPTIONS.Report_CoinAdded_Payout) = 1
+
+        Assert.True(CoinValidators.SetOptions(device, options))
+        Assert.Equal(New Byte() {&H5, &H12}, CoinValidators.GetOptions(device, True, True))
+        Assert.Equal(options, CoinValidators.GetOptions(device, False, False))
+        Assert.False(CoinValidators.SetOptions(device, Nothing))
     End Sub
 
     <Fact>
