@@ -63,6 +63,7 @@ public class DeviceTests
             "EURGBPEUR", BitConverter.GetBytes(5), BitConverter.GetBytes(10), BitConverter.GetBytes(20));
         Assert.Equal(SSP_COMMAND_RESPONSE.OK, device.ParseDeviceSetup(reply, reply.Length));
         ObteDor.dataset dataset = device.DeviceDataset;
+        Assert.Equal("0400", device.FirmwareIssue);
         Assert.Equal(3, dataset.HighestChannel);
         Assert.Equal("EUR", dataset.CountryCode);
         Assert.Equal(1, dataset.ValueMultiplier);

@@ -138,8 +138,7 @@ namespace DLLDevice
             get
             {
                 double issue;
-                string text = this.DeviceDataset.Firmware.Length >= 10 ? this.DeviceDataset.Firmware.Substring(6, 4) : this.FirmwareIssue;
-                return double.TryParse(text, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, out issue) ? issue / 100 : 0;
+                return double.TryParse(this.FirmwareIssue, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, out issue) ? issue / 100 : 0;
             }
         }
 

@@ -86,8 +86,9 @@ namespace SSPDevice
         }
 
         /// <summary>
-        /// Reads the setup request reply into the dataset: country, value multiplier, the number of
-        /// channels and each channel's value (in the currency's smallest unit) and country. A
+        /// Reads the setup request reply into the device's firmware issue and the dataset: country,
+        /// value multiplier, the number of channels and each channel's value (in the currency's
+        /// smallest unit) and country. A
         /// validator replies: unit type, firmware (4), country (3), value multiplier (3, most
         /// significant first), channel count n, n channel values, n security bytes, real value
         /// multiplier (3), protocol version, and from protocol 6 on n countries (3 each) and n
@@ -177,6 +178,8 @@ namespace SSPDevice
                 return SSP_COMMAND_RESPONSE.FAIL;
             }
             int channels, at;
+            this.mFirmwareIssue = Encoding.ASCII.GetString(d, 1, 4);
+            this.mDataset.FirmwareIssue = this.mFirmwareIssue;
             string country = Encoding.ASCII.GetString(d, 5, 3);
             this.mDataset.CountryCode = country;
             if ((REQUEST_CODE)d[0] == REQUEST_CODE.SMART_HOPPER || (REQUEST_CODE)d[0] == REQUEST_CODE.SMART_COIN_SYSTEM)
