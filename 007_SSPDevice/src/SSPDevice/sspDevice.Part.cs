@@ -88,9 +88,8 @@ namespace SSPDevice
         /// <summary>
         /// Reads the setup request reply into the device's firmware issue and the dataset: country,
         /// value multiplier, the number of channels and each channel's value (in the currency's
-        /// smallest unit) and country. A
-        /// validator replies: unit type, firmware (4), country (3), value multiplier (3, most
-        /// significant first), channel count n, n channel values, n security bytes, real value
+        /// smallest unit) and country. A validator replies: unit type, firmware (4), country (3),
+        /// value multiplier (3, most significant first), channel count n, n channel values, n security bytes, real value
         /// multiplier (3), protocol version, and from protocol 6 on n countries (3 each) and n
         /// values (4 each, least significant first). A SMART Hopper replies: unit type, firmware,
         /// country, protocol version, n, n values (2 each) and, from protocol 6 on, n countries.
