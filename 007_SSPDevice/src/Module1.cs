@@ -14,7 +14,7 @@ internal static class Module1
     }
 
     /// <summary>
-    /// Set once the typed printer lookup is available; UtilsDLL.Is_Printer checks a printer type only when it is set.
+    /// UtilsDLL.Is_Printer matches a printer type only while this is set; it always is.
     /// </summary>
     internal static readonly object lz = new object();
 }
