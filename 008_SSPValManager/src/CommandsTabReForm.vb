@@ -81,7 +81,7 @@ Partial Public Class CommandsTabReForm
         Dim commandConfigFilePath As String = IO.Path.Combine(Application.StartupPath, "res\sspCommandNew.vmc")
         If IO.File.Exists(commandConfigFilePath) Then
           ' == Read command data from file and populate the dataset ==
-          Dim sspCommandStructure As SSPCommandStucture = If(CType(VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SSPComs.GetSSP.MELMELINCommands, New SSPCommandStucture())
+          Dim sspCommandStructure As SSPCommandFormat.SSPCommandStucture = If(CType(VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SSPComs.GetSSP.MELMELINCommands, New SSPCommandFormat.SSPCommandStucture())
           Dim commandSetIstializeResponse As String = sspCommandStructure.InitialiseCommandStructure(commandConfigFilePath)
           If commandSetIstializeResponse = "OK" Then
             _originalCommandData.AddRange(sspCommandStructure.sspCommandData)
@@ -525,7 +525,7 @@ Partial Public Class CommandsTabReForm
   ''' <param name="parameters"></param>
   ''' <remarks></remarks>
   Private Sub SendAndProcessCommand(selectedCommand As SSPCommandData, headerCode As Byte, parameters As List(Of Byte))
-    Dim commandToSend As New SSPCommand
+    Dim commandToSend As New SSPComs.SSPCommand
 
     ' Reading chkForceEncryption and the packet boxes needs the UI thread, so a call from
     ' elsewhere re-enters this method through Invoke.
@@ -791,16 +791,16 @@ Partial Public Class CommandsTabReForm
     Select Case DirectCast(e.ClickedItem, ToolStripMenuItem).Name
       Case OneByteValueToolStripMenuItem.Name
         Dim isLittleEndian As Boolean = selectedCommand.Endian = ENDIANNESS.LITTLE
-        selectedDataForm = New CommandTabHelper(New ConvertValueToByte(1, isLittleEndian), selectedCommand)
+        selectedDataForm = New CommandTabHelper(New ConvertValueToByte(1, Not isLittleEndian), selectedCommand)
       Case TwoByteValueToolStripMenuItem.Name
         Dim isLittleEndian As Boolean = selectedCommand.Endian = ENDIANNESS.LITTLE
-        selectedDataForm = New CommandTabHelper(New ConvertValueToByte(2, isLittleEndian), selectedCommand)
+        selectedDataForm = New CommandTabHelper(New ConvertValueToByte(2, Not isLittleEndian), selectedCommand)
       Case FourByteValueToolStripMenuItem.Name
         Dim isLittleEndian As Boolean = selectedCommand.Endian = ENDIANNESS.LITTLE
-        selectedDataForm = New CommandTabHelper(New ConvertValueToByte(4, isLittleEndian), selectedCommand)
+        selectedDataForm = New CommandTabHelper(New ConvertValueToByte(4, Not isLittleEndian), selectedCommand)
       Case EightByteValueToolStripMenuItem.Name
         Dim isLittleEndian As Boolean = selectedCommand.Endian = ENDIANNESS.LITTLE
-        selectedDataForm = New CommandTabHelper(New ConvertValueToByte(8, isLittleEndian), selectedCommand)
+        selectedDataForm = New CommandTabHelper(New ConvertValueToByte(8, Not isLittleEndian), selectedCommand)
       Case ChannelInhibitToolStripMenuItem.Name
         Dim isNV200 As Boolean = CommonMethods.IsNV200FTree(VMGlobals.gDeviceSystem.AttachedDevice.DeviceCode)
         selectedDataForm = New CommandTabHelper(New InhibitChannel(VMGlobals.gDeviceSystem.AttachedDevice.Device.DeviceDataset.HighestChannel), selectedCommand)

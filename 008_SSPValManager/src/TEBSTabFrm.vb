@@ -7,7 +7,7 @@ Public Class TEBSTabFrm
     Private Const MinPage As Int32 = 1
     Private Const MaxPage As Int32 = 5
 
-    Private _transactionData As List(Of TEBSTransactionData)
+    Private _transactionData As List(Of BRIVOVIK.TEBS.TransactionData)
 
 
     Public Sub New(ByVal attachedDevice As ZALTARO_BLL.AttachedSSPDevice)
@@ -19,7 +19,7 @@ Public Class TEBSTabFrm
 
         _currentPage = 1
 
-        _transactionData = New List(Of TEBSTransactionData)
+        _transactionData = New List(Of BRIVOVIK.TEBS.TransactionData)
         _transactionData.AddRange(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.TEBSTransactionData)
         ' Add any initialization after the InitializeComponent() call.
 
@@ -36,7 +36,7 @@ Public Class TEBSTabFrm
         ' Pages are 1-based and the list is 0-based, so page 3 reads index 2. The list must hold
         ' at least MaxPage entries, and a Nothing entry shows the no-data notice instead of the
         ' table.
-        Dim rdata As TEBSTransactionData = _transactionData(_currentPage - 1)
+        Dim rdata As BRIVOVIK.TEBS.TransactionData = _transactionData(_currentPage - 1)
         If rdata IsNot Nothing Then
             'show the table
             tlpTransactionData.SetRow(lblNoData, 0)
@@ -62,7 +62,7 @@ Public Class TEBSTabFrm
     End Sub
 
 
-    Private Sub SetupTable(ByVal tdata As TEBSTransactionData)
+    Private Sub SetupTable(ByVal tdata As BRIVOVIK.TEBS.TransactionData)
         lstBottom.Items.Clear()
 
         ZALTARO_Interface.Utilities.AddListViewItem(lstBottom, 0, "Table Checksum", tdata.TableChecksum)

@@ -49,6 +49,7 @@ namespace SSPDeviceStandIn
 
         bool IsHopper => Unit == 3;
         bool HasStore => Capacity > 0;
+        bool IsTebs => Unit == 0x0D || Unit == 0x0E;                            // --unit 13 or 14: a TEBS validator
 
         public void Start()
         {
@@ -254,9 +255,10 @@ namespace SSPDeviceStandIn
                 case 0x4C: return KeyExchange(p);
                 case 0x50: if (p.Length < 2) return R(0xF3); options = p.Take(2).ToArray(); return Ok;
                 case 0x51: return OkWith(options);
-                case 0x54:                                                             // CONFIGURE BEZEL r g b store type
+                case 0x54:                                                             // CONFIGURE BEZEL r g b store [type, 0 when left out]
                     if (IsHopper) break;
-                    if (p.Length < 5) return R(0xF3);
+                    if (p.Length < 4) return R(0xF3);
+                    if (p.Length == 4) p = p.Concat(new byte[1]).ToArray();
                     bezel = p.Take(5).ToArray();
                     if (p[3] == 1)
                     {
@@ -268,6 +270,12 @@ namespace SSPDeviceStandIn
                     return Ok;
                 case 0x61: fixedKey = DefaultFixedKey; return Ok;
             }
+            if (IsTebs)
+                switch (c[0])
+                {
+                    case 0x65: return OkWith(BagBarcode());                             // REQUEST TEBS BARCODE
+                    case 0x66: return p.Length < 1 ? R(0xF3) : p[0] > 4 ? R(0xF4) : OkWith(TebsTable(p[0]));  // REQUEST TEBS LOG
+                }
             if (IsHopper)
                 switch (c[0])
                 {
@@ -371,6 +379,21 @@ namespace SSPDeviceStandIn
                 foreach (var d in Denoms) o.AddRange(BitConverter.GetBytes(d.Value / RealMultiplier));
             }
             return o.ToArray();
+        }
+
+        // The bag's barcode: the serial number's decimal digits, two to a byte (12345678 is 12 34 56 78).
+        byte[] BagBarcode() => Enumerable.Range(0, 4).Select(k => (byte)(Serial / (uint)Math.Pow(100, 3 - k) % 100)).ToArray();
+
+        // TEBS log table: barcode (4), country (3), notes per channel 1-8 and unknown notes (u16 LE),
+        // checksum (u32 LE, the byte sum). Table 0 is the bag in the device, counting the notes stacked;
+        // 1-4 are earlier bags, which the stand-in never had, so they are empty.
+        byte[] TebsTable(byte table)
+        {
+            var t = new List<byte>(table == 0 ? BagBarcode() : new byte[4]);
+            t.AddRange(Encoding.ASCII.GetBytes(Country));
+            for (int i = 0; i < 9; i++) t.AddRange(U16(table == 0 && i < 8 && i < Denoms.Count ? Denoms[i].Cashbox : 0));
+            t.AddRange(BitConverter.GetBytes((uint)t.Sum(b => b)));
+            return t.ToArray();
         }
 
         byte[] Poll()
