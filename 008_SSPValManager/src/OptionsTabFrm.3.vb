@@ -57,7 +57,6 @@ Partial Public Class OptionsTabFrm
                     End If
 
                     Select Case po.OptionCode
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                         ' One edited row writes two device settings. Index 0 sets SSP On and HHP
                         ' On, 1 sets SSP Off and HHP On, and 2 sets both Off.
                         Case PRODUCT_OPTION_CODE.HID_PROTOCOL, PRODUCT_OPTION_CODE.KEYPAD_PROTOCOL, PRODUCT_OPTION_CODE.OPT_PROTOCOL
@@ -121,7 +120,6 @@ Partial Public Class OptionsTabFrm
                             End Select
                             _setOptionsInDLL.SetOption(po, value, interfaceName)
                             Exit Sub
-#End If
                         Case Else
                             ' Other options are passed on as the edited text without conversion.
                             _setOptionsInDLL.SetOption(po, response, interfaceName)
@@ -179,11 +177,9 @@ Partial Public Class OptionsTabFrm
                 grpCardPin.Show()
             End If
 
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             If CommonMethods.IsDevice(baseDeviceCode, ISDEVICE.SSP_CCT) Then
                 grpCCTKeys.Hide()
             End If
-#End If
 
             grpInterfaces.Enabled = True
             optionsTabFunctions = New OptionsTabFunctions()
@@ -375,11 +371,9 @@ Partial Public Class OptionsTabFrm
                           FormInterfaceSetup()
                       End Sub)
         Else
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             If VMGlobals.gDeviceSystem.AttachedDevice.BaseDeviceCode = DEVICE_CODE.SSP_CCT Then
                 grpCCTKeys.Hide()
             End If
-#End If
 
             If dgvInterfaces.Columns.Count > 2 Then
                 For x As Integer = 2 To dgvInterfaces.Columns.Count - 1
@@ -597,6 +591,15 @@ Partial Public Class OptionsTabFrm
         If rowIndex < 0 OrElse rowIndex >= dgvOptions.Rows.Count OrElse dgvOptions.Rows(rowIndex).Tag Is Nothing OrElse dgvInterfaces.SelectedRows.Count = 0 Then Return Nothing
         Dim interfaceName As String = dgvInterfaces.SelectedRows(0).Cells(0).Value
         Return VMGlobals.gDeviceSystem.AttachedDevice.Device.InterfaceOption(interfaceName).Options(CInt(dgvOptions.Rows(rowIndex).Tag))
+    End Function
+
+    ''' <summary>
+    ''' The position of the chosen text among the choices of a row's value cell; -1 when the cell
+    ''' has no such choice.
+    ''' </summary>
+    Private Function GetOptionIndexFromDGV(rowIndex As Integer, response As String) As Integer
+        Dim cell = TryCast(dgvOptions.Rows(rowIndex).Cells(1), DataGridViewComboBoxCell)
+        Return If(cell Is Nothing, -1, cell.Items.IndexOf(response))
     End Function
 
     ''' <summary>

@@ -185,11 +185,7 @@ Public Class SetHopperOption
 
     Public Function GetCoinsPaidOutEvent() As Boolean
         Dim bReturn As Boolean
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
-        Dim myOpts = {CInt(ZALTARO_BLL.COIN_OPTIONS.Coin_Paid_Out_Event)}
-#Else
-        Dim myOpts As Integer() = {}
-#End If
+        Dim myOpts = {CInt(ZALTARO_BLL.COIN_OPTIONS.Report_CoinAdded_Payout)}
         Dim optName As String = String.Empty
 
 

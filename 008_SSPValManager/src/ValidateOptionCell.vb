@@ -65,13 +65,11 @@ Public Class ValidateOptionCell
 
         ' Must stay after the type check: DEVICE_NAME is always valid, whatever that check
         ' returned.
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
         Select Case productOption.OptionCode
             Case PRODUCT_OPTION_CODE.DEVICE_NAME
                 valid = True
                 Exit Select
         End Select
-#End If
 
         Return valid
     End Function
@@ -103,7 +101,6 @@ Public Class ValidateOptionCell
                 End If
 
                 Exit Select
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             Case PRODUCT_OPTION_CODE.STACKER_RETRY_COUNT
                 ' Any text that parses as a Byte (0 to 255) is accepted.
                 If Byte.TryParse(value, byteVal) AndAlso byteVal <= 255 Then
@@ -111,24 +108,18 @@ Public Class ValidateOptionCell
                 End If
 
                 Exit Select
-#End If
             Case PRODUCT_OPTION_CODE.HIGH_SPEED_BAUD
                 ' Exact text match, so " 9600" or "9,600" is rejected.
                 If {"9600", "38400", "115200"}.Contains(value) Then
                     valid = True
                 End If
                 Exit Select
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             Case PRODUCT_OPTION_CODE.CCT_ADDRESS, PRODUCT_OPTION_CODE.HOPPER_M_A_DMULITPLIER
-#Else
-            Case PRODUCT_OPTION_CODE.CCT_ADDRESS
-#End If
                 If Byte.TryParse(value, byteVal) AndAlso byteVal < 256 Then
                     valid = True
                 End If
 
                 Exit Select
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             Case PRODUCT_OPTION_CODE.MINIMUM_CHANNEL_LEVEL_AUTOTYPE
                 ' Accepts 1 to 255. Non-numeric text throws InvalidCastException from CInt instead
                 ' of returning False.
@@ -138,7 +129,6 @@ Public Class ValidateOptionCell
                 End If
 
                 Exit Select
-#End If
             Case Else
                 valid = True
                 Exit Select

@@ -5,6 +5,23 @@ namespace DLLDevice
 
     public class ProductOption : IDisposable
     {
+        /// <summary>
+        /// The cc2 payout security choices by name. Each entry holds: the code of the option that
+        /// turns the algorithm on (0 for None), its number in the sh3 list, and its number in the
+        /// sh2 list, where DES instead gives the code of its own on/off option.
+        /// </summary>
+        public static readonly System.Collections.Generic.Dictionary<string, int[]> CC2_PAYOUT_SECURITY = new System.Collections.Generic.Dictionary<string, int[]>
+        {
+            { "None", new[] { 0, 0, 0 } },
+            { "Level 1", new[] { (int)PRODUCT_OPTION_CODE.SH3_CCT_LEVEL1_ENCRYPTION, 1, 1 } },
+            { "CMF 1-1", new[] { (int)PRODUCT_OPTION_CODE.SH3_CCT_CMF11_ENCRYPTION, 2, 2 } },
+            { "BNV", new[] { (int)PRODUCT_OPTION_CODE.SH3_CCT_BNV_ENCRYPTION, 3, 3 } },
+            { "DES", new[] { (int)PRODUCT_OPTION_CODE.SH3_CCT_DES_ENCRYPTION, 4, (int)PRODUCT_OPTION_CODE.SH3_CCT_DES_ENCRYPTION } },
+            { "CMF 1-2", new[] { (int)PRODUCT_OPTION_CODE.SH3_CCT_CMF12_ENCRYPTION, 5, 5 } },
+            { "CMF 1-3", new[] { (int)PRODUCT_OPTION_CODE.SH3_CCT_CMF13_ENCRYPTION, 6, 6 } },
+            { "CMF 2-1", new[] { (int)PRODUCT_OPTION_CODE.SH3_CCT_CMF21_ENCRYPTION, 7, 7 } },
+        };
+
         private string mName;
         private string mDescription;
         private uint mMinimumFirmwareVersion;

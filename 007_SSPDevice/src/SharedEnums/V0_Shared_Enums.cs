@@ -147,7 +147,8 @@ namespace SharedEnums
 		NV4000,
 		BNV,
 		BRS,
-		icash
+		icash,
+		SSP_CCT
 	}
 
 	public enum ISMODEL : byte
@@ -293,5 +294,33 @@ namespace SharedEnums
 		DATA_COLLECT = 1,
 		RUN = 2,
 		STOPPED = 3
+	}
+
+	/// <summary>
+	/// Pay modes as the hopper's pay mode option holds them.
+	/// </summary>
+	public enum PayMode
+	{
+		LOGICDLL_ALL_ROUTE_HIGHEST = 252,
+		LOGICDLL_ALL_ROUTE_FREE_PAY = 253,
+		LOGICDLL_HIGHEST_SPLIT = 254,
+		LOGICDLL_FREE_PAY = 255
+	}
+
+	/// <summary>
+	/// Cashbox models as the currency model option holds them.
+	/// </summary>
+	public enum DBVCurrencyModelOption
+	{
+		StandardCashboxSI = 1,
+		StandardTEBSSI = 170,
+		StackerlessSI = 187,
+		NoCashbox = 221,
+		TEBS = 238
+	}
+
+	public enum MELMELIN_BoardTrackMode
+	{
+		STANDARD_MODE = 0
 	}
 }

@@ -22,21 +22,18 @@ Public Class OptionsTabGridFactory
         Select Case productOption.Type
             Case SharedEnums.PRODUCT_OPTION_TYPE.BOOLEAN
                 Select Case productOption.OptionCode
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                     Case SharedEnums.PRODUCT_OPTION_CODE.CDCMode
                         Return ReturnDropDownBoolCell(productOption, "HID", "CDC")
                     Case SharedEnums.PRODUCT_OPTION_CODE.EnableBootMode
                         Return ReturnDropDownBoolCell(productOption, "High", "Low")
                     Case SharedEnums.PRODUCT_OPTION_CODE.CDCFlowControlSetting
                         Return ReturnDropDownBoolCell(productOption, "Software", "Hardware")
-#End If
                     Case Else
                         Return ReturnDropDownCell(productOption)
                 End Select
             Case SharedEnums.PRODUCT_OPTION_TYPE.BYTE
                 Dim byteCell = ReturnOptionByteCell(productOption, iface)
                 If byteCell Is Nothing Then
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                     If productOption.OptionCode = SharedEnums.PRODUCT_OPTION_CODE.HopperType AndAlso
                    SSPValManagerLogic.ZALTARO_BLL.CommonMethods.IsCoinValidator(gDeviceSystem.AttachedDevice.Device.DeviceCode) AndAlso
                    CDbl(productOption.Value) = 0 Then
@@ -45,9 +42,6 @@ Public Class OptionsTabGridFactory
                     Else
                         Return New DataGridViewTextBoxCell() With {.Value = CInt(productOption.Value), .Tag = "ByteCell"}
                     End If
-#Else
-                    Return New DataGridViewTextBoxCell() With {.Value = CInt(productOption.Value), .Tag = "ByteCell"}
-#End If
                 Else
                     Return byteCell
                 End If
@@ -57,10 +51,8 @@ Public Class OptionsTabGridFactory
 
             Case SharedEnums.PRODUCT_OPTION_TYPE.STRING
                 Select Case productOption.OptionCode
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                     Case SharedEnums.PRODUCT_OPTION_CODE.PrinterCode
                         Return ReturnDropDownStringCell(productOption, New String() {"Unidesa", "Cent", "Wincor", String.Empty})
-#End If
                     Case Else
                         Return ReturnTextCell("StringCell", productOption.Value)
                 End Select
@@ -77,7 +69,6 @@ Public Class OptionsTabGridFactory
         Dim ret As DataGridViewCell = Nothing
 
         Select Case productOption.OptionCode
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             Case SharedEnums.PRODUCT_OPTION_CODE.Data_MDBTubeLevels
 
                 ret = New DataGridViewComboBoxCell()
@@ -101,7 +92,6 @@ Public Class OptionsTabGridFactory
 
                 End With
 
-#End If
         End Select
 
         Return ret
@@ -153,7 +143,6 @@ Public Class OptionsTabGridFactory
             cell.Value = offOptionName
         Else
             Select Case productOption.OptionCode
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                 Case SharedEnums.PRODUCT_OPTION_CODE.DisableReCalibration,
                     SharedEnums.PRODUCT_OPTION_CODE.HaltCoinAcceptanceOnReelCall
                     If CInt(productOption.Value) > -1 AndAlso CInt(productOption.Value) < 256 Then
@@ -170,7 +159,6 @@ Public Class OptionsTabGridFactory
                         cell.Value = offOptionName
                     End If
 
-#End If
                 Case Else
                     Dim invalidText = "Invalid"
                     cell.Items.Add(invalidText)
@@ -192,7 +180,6 @@ Public Class OptionsTabGridFactory
             cell.Tag = "ByteCell"
 
             Select Case productOption.OptionCode
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                 Case SharedEnums.PRODUCT_OPTION_CODE.Data_PayMode
                     cell.Items.Add("Free Pay")
                     cell.Items.Add("Highest Split")
@@ -291,7 +278,6 @@ Public Class OptionsTabGridFactory
                         Case Else
                             cell.Value = "Off"
                     End Select
-#End If
                 Case Else
                     cell = Nothing
             End Select
@@ -303,7 +289,6 @@ Public Class OptionsTabGridFactory
         End Try
     End Function
 
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
     Public Function GetPayoutSecurityOptionCell(ByVal productOption As DLLDevice.ProductOption, ByVal iface As String) As DataGridViewComboBoxCell
         Try
 
@@ -377,7 +362,6 @@ Public Class OptionsTabGridFactory
             Return Nothing
         End Try
     End Function
-#End If
 
 End Class
 End Namespace

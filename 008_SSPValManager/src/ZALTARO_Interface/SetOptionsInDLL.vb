@@ -33,7 +33,6 @@ Public Class SetOptionsInDLL
                 SetCommandExpOptions(productOption, value)
             Case SharedEnums.PRODUCT_OPTION_TYPE.REGISTER
                 SetRegisterCellOptions(productOption, value)
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                 'Multi profile select option. Set all SP options to Off.
                 If ((productOption.OptionCode = SharedEnums.PRODUCT_OPTION_CODE.SP_enabled) OrElse (productOption.OptionCode = SharedEnums.PRODUCT_OPTION_CODE.sph_cct_enabled)) Then
                     value = "Off"
@@ -50,7 +49,6 @@ Public Class SetOptionsInDLL
                     Dim sp5 = New DLLDevice.ProductOption(SharedEnums.PRODUCT_OPTION_CODE.SP5)
                     SetRegisterCellOptions(sp5, value)
                 End If
-#End If
             Case Else
                 gDeviceSystem.AttachedDevice.Device.ChangeOptionParameter(productOption, value)
         End Select
@@ -64,14 +62,12 @@ Public Class SetOptionsInDLL
     Private Sub SetCommandExpOptions(productOption As DLLDevice.ProductOption, value As String)
         Dim finalValue = ""
         Select Case productOption.OptionCode
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             Case SharedEnums.PRODUCT_OPTION_CODE.sh3_cct_8600
                 If (value = "None") Then
                     finalValue = CStr(&H0)
                 Else
                     finalValue = $"0x{Hex(CByte(Text.RegularExpressions.Regex.Match(value, "\d+").Value))}, 0x00, 0x00"
                 End If
-#End If
             Case Else
                 finalValue = value
         End Select
@@ -88,16 +84,13 @@ Public Class SetOptionsInDLL
     Private Sub SetByteCellOptions(productOption As DLLDevice.ProductOption, userSelection As String, iFace As String)
         Try
             Dim options() As DLLDevice.ProductOptions = gDeviceSystem.AttachedDevice.Device.InterfaceOptions
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             Dim encryptionAlgorithmList = DLLDevice.ProductOption.CC2_PAYOUT_SECURITY
             Dim argEncryption = ""
             ' Column of the CC2_PAYOUT_SECURITY entry to read: 0 for cc2_payoutsecurity, 1 for
             ' sh3_cct_8400, 2 for every other code, including sh2_cct_8400.
             Dim index As Integer = If(productOption.OptionCode = SharedEnums.PRODUCT_OPTION_CODE.cc2_payoutsecurity, 0, If(productOption.OptionCode = SharedEnums.PRODUCT_OPTION_CODE.sh3_cct_8400, 1, 2))
-#End If
             Dim val = userSelection
             Select Case productOption.OptionCode
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
                 Case SharedEnums.PRODUCT_OPTION_CODE.SH_STACK_SINGLE
                     ' Unmatched text falls through and is sent as typed.
                     Select Case userSelection.ToLower()
@@ -192,7 +185,6 @@ Public Class SetOptionsInDLL
                         End If
                     Next
                     Return
-#End If
                 Case Else
             End Select
             ' Reached for every code except cc2_payoutsecurity, which returns early.
@@ -207,7 +199,6 @@ Public Class SetOptionsInDLL
     ''' </summary>
     Private Sub SetBoolCellOptions(ByRef productOption As DLLDevice.ProductOption, ByVal value As String)
         Select Case productOption.OptionCode
-#If DEVICE_LAYER_NAMES Then ' names the device layer does not define (README)
             Case SharedEnums.PRODUCT_OPTION_CODE.SH_CASHBOX_DETECTION
                 value = If(value = "High", productOption.OnValue, productOption.OffValue)
             Case SharedEnums.PRODUCT_OPTION_CODE.Hopper_control
@@ -222,7 +213,6 @@ Public Class SetOptionsInDLL
                 Else
                     productOption.SetOptionOFF()
                 End If
-#End If
             Case Else
                 If (value = "On") Then
                     productOption.SetOptionON()
