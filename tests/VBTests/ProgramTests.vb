@@ -1,7 +1,9 @@
 Imports System.Windows.Forms
 Imports SSPValManager
 
-' 008 SSPValManager: the main window, its tabs and the dialogs it opens.
+' 008 SSPValManager: the main window, its tabs and the dialogs it opens. One collection, so the
+' main windows of these tests are not open at once.
+<Collection("Program")>
 Public Class ProgramTests
 
     <Fact>
@@ -38,7 +40,7 @@ Public Class ProgramTests
                     Dim opened As Form = Nothing
                     Using closer As New Timer With {.Interval = 300}
                         AddHandler closer.Tick, Sub()
-                                                    opened = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f IsNot main AndAlso f.Modal)
+                                                    opened = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Owner Is main AndAlso f.Modal)
                                                     If opened IsNot Nothing Then
                                                         closer.Stop()
                                                         opened.Close()
@@ -59,6 +61,7 @@ End Class
 
 ' 008 with the stand-in device (stubs/device): a scan from the main window connects and the tabs
 ' for the device appear; removing the device takes them away again.
+<Collection("Program")>
 Public Class ProgramDeviceTests
     Implements IDisposable
 
