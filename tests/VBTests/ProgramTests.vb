@@ -23,7 +23,7 @@ Public Class ProgramTests
     End Sub
 
     ''' <summary>
-    ''' Each dialog of the Tools and Help menus opens (its resources load) and is closed again.
+    ''' Add Device and each dialog of the Tools and Help menus opens (its resources load) and is closed again.
     ''' </summary>
     <Fact>
     Public Sub MenuOpensEachDialog()
@@ -32,7 +32,7 @@ Public Class ProgramTests
             Application.DoEvents()
             Dim menu = main.MainMenuStrip
             Dim expected As New Dictionary(Of String, Type) From {
-                {"&Configure...", GetType(ConfigureFrm)}, {"&Supported Devices...", GetType(frmSupportedDevices)},
+                {"&Add Device...", GetType(AddDeviceFrm)}, {"&Configure...", GetType(ConfigureFrm)}, {"&Supported Devices...", GetType(frmSupportedDevices)},
                 {"&Information...", GetType(InfoDialog)}, {"&Contact Support...", GetType(Contact_Form)}, {"&About...", GetType(NewAboutForm)}}
             For Each top As ToolStripMenuItem In menu.Items
                 For Each item As ToolStripMenuItem In top.DropDownItems
