@@ -1,7 +1,9 @@
 Imports System.Windows.Forms
 Imports SSPValManager
 
-' 008 SSPValManager: the main window, its tabs and the dialogs it opens.
+' 008 SSPValManager: the main window, its tabs and the dialogs it opens. One collection, so the
+' main windows of these tests are not open at once.
+<Collection("Program")>
 Public Class ProgramTests
 
     <Fact>
@@ -21,7 +23,7 @@ Public Class ProgramTests
     End Sub
 
     ''' <summary>
-    ''' Each dialog of the Tools and Help menus opens (its resources load) and is closed again.
+    ''' Add Device and each dialog of the Tools and Help menus opens (its resources load) and is closed again.
     ''' </summary>
     <Fact>
     Public Sub MenuOpensEachDialog()
@@ -30,7 +32,7 @@ Public Class ProgramTests
             Application.DoEvents()
             Dim menu = main.MainMenuStrip
             Dim expected As New Dictionary(Of String, Type) From {
-                {"&Configure...", GetType(ConfigureFrm)}, {"&Supported Devices...", GetType(frmSupportedDevices)},
+                {"&Add Device...", GetType(AddDeviceFrm)}, {"&Configure...", GetType(ConfigureFrm)}, {"&Supported Devices...", GetType(frmSupportedDevices)},
                 {"&Information...", GetType(InfoDialog)}, {"&Contact Support...", GetType(Contact_Form)}, {"&About...", GetType(NewAboutForm)}}
             For Each top As ToolStripMenuItem In menu.Items
                 For Each item As ToolStripMenuItem In top.DropDownItems
@@ -38,7 +40,7 @@ Public Class ProgramTests
                     Dim opened As Form = Nothing
                     Using closer As New Timer With {.Interval = 300}
                         AddHandler closer.Tick, Sub()
-                                                    opened = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f IsNot main AndAlso f.Modal)
+                                                    opened = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Owner Is main AndAlso f.Modal)
                                                     If opened IsNot Nothing Then
                                                         closer.Stop()
                                                         opened.Close()
@@ -59,6 +61,7 @@ End Class
 
 ' 008 with the stand-in device (stubs/device): a scan from the main window connects and the tabs
 ' for the device appear; removing the device takes them away again.
+<Collection("Program")>
 Public Class ProgramDeviceTests
     Implements IDisposable
 
