@@ -282,8 +282,11 @@ Public Class CC1VirtualHopperOptions
       End If
    End Sub
 
+   ''' <summary>
+   ''' Writes one EEPROM page, as ReadEEData reads it: 0x30, 5, EEPROM, WRITE_DATA, the page, the data.
+   ''' </summary>
    Private Sub WriteEEData(page As Byte, data As Byte())
-      Dim response = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SendEXPCommand_MULTDIM(SharedEnumsComs.SSP_EXP_COMMAND.WRITE_DATA, SharedEnumsComs.SSP_EXP_COMMAND.WRITE_EE_MEMORY, data, False)
+      Dim response = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SendEXPCommand_MULTDIM(SharedEnumsComs.SSP_EXP_COMMAND.EEPROM, SharedEnumsComs.SSP_EXP_COMMAND.WRITE_DATA, {page}.Concat(data).ToArray(), False)
       Dim result As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())
       result = If(response Is Nothing, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()), CType(response, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())))
       Dim commandResult As SharedEnumsComs.SSP_COMMAND_RESPONSE = result.Key

@@ -295,7 +295,10 @@ Partial Public Class OptionsTabFrm
         End If
     End Sub
 
-    Private Sub btnSetCardPin_Click(sender As Object, e As EventArgs) Handles btnSetPin.Click
+    ''' <summary>
+    ''' Not wired: btnSetPin.Click sends the PIN through SetCardPinButton_Click, once.
+    ''' </summary>
+    Private Sub btnSetCardPin_Click(sender As Object, e As EventArgs)
         If txtCardPin.Text.Length = 0 Then
             MessageBox.Show("Card pin is empty. Please enter a 5 digit pin number, using numerals only.")
         Else
@@ -347,6 +350,10 @@ Partial Public Class OptionsTabFrm
 
         Dim device As DLLDevice.SSPDevice = VMGlobals.gDeviceSystem.AttachedDevice.Device
 
+        ' The ccTalk keys go to the device with the options; the eSSP key is sent when it differs.
+        SetDeviceKeys()
+        uiSSPKey = String.Concat(_listeSSPTextBoxes.Select(Function(t) t.Text.PadLeft(2, "0"c)))
+        Dim eSSPKey As String = uiSSPKey
 
         Dim interfaceSelected As Boolean = False
 
@@ -377,7 +384,7 @@ Partial Public Class OptionsTabFrm
                 If (bail = False) Then
                     ' iName and restart are captured per iteration, so the queued request uses
                     ' this row's values.
-                    VMGlobals.gDeviceSystem.AddNewSystemRequest("OptionsTab", Sub() optionsTabFunctions.ChangeSelectedInterfaceAttemptReset(iName, restart))
+                    VMGlobals.gDeviceSystem.AddNewSystemRequest("OptionsTab", Sub() optionsTabFunctions.ChangeSelectedInterfaceAttemptReset(iName, restart, eSSPKey))
                 Else
                     CancelOperation()
                 End If

@@ -634,7 +634,7 @@ Partial Public Class OptionsTabFrm
 
     ''' <summary>
     ''' Shows a bezel colour in the preview panel and, with updateControls, in the sliders and
-    ''' number boxes too.
+    ''' number boxes too. The mode and type chosen on the form stay as they are.
     ''' </summary>
     Private Sub SetBezelColourOnUI(colour As ZALTARO_Interface.BezelColour, Optional mode As BezelMode = BezelMode.Solid, Optional type As BezelType = BezelType.Enabled, Optional updateControls As Boolean = False)
         If InvokeRequired Then
@@ -649,9 +649,6 @@ Partial Public Class OptionsTabFrm
             nudRedValue.Value = colour.Red
             nudGreenValue.Value = colour.Green
             nudBlueValue.Value = colour.Blue
-            chkFlashMode.Checked = (mode = BezelMode.Flashing)
-            rdoBezelDisabled.Checked = (type = BezelType.Disabled)
-            rdoBezelEnabled.Checked = (type = BezelType.Enabled)
         End If
     End Sub
 
@@ -662,6 +659,107 @@ Partial Public Class OptionsTabFrm
         If Not CommonMethods.HasBezel(VMGlobals.gDeviceSystem.AttachedDevice.DeviceCode) Then Return
         Dim selected As BezelType = If(rdoBezelDisabled.Checked, BezelType.Disabled, BezelType.Enabled)
         VMGlobals.gDeviceSystem.AddNewSystemRequest("OptionsTab", Sub() ShowDeviceBezel(_currentBezels, selected))
+    End Sub
+
+#End Region
+
+#Region " Bezel colour "
+
+    ''' <summary>
+    ''' The sliders and the number boxes follow each other; the preview repaints with them.
+    ''' </summary>
+    Private Sub BezelSlider_ValueChanged(sender As Object, e As EventArgs) Handles tbarRedAmount.ValueChanged, tbarGreenAmount.ValueChanged, tbarBlueAmount.ValueChanged
+        nudRedValue.Value = tbarRedAmount.Value
+        nudGreenValue.Value = tbarGreenAmount.Value
+        nudBlueValue.Value = tbarBlueAmount.Value
+        pnlBzlColourPreview.Invalidate()
+    End Sub
+
+    Private Sub BezelNumber_ValueChanged(sender As Object, e As EventArgs) Handles nudRedValue.ValueChanged, nudGreenValue.ValueChanged, nudBlueValue.ValueChanged
+        tbarRedAmount.Value = CInt(nudRedValue.Value)
+        tbarGreenAmount.Value = CInt(nudGreenValue.Value)
+        tbarBlueAmount.Value = CInt(nudBlueValue.Value)
+    End Sub
+
+    Private Sub pnlBzlColourPreview_Paint(sender As Object, e As PaintEventArgs) Handles pnlBzlColourPreview.Paint
+        pnlBzlColourPreview.BackColor = Color.FromArgb(tbarRedAmount.Value, tbarGreenAmount.Value, tbarBlueAmount.Value)
+    End Sub
+
+    Private Function SelectedBezelType() As BezelType
+        Return If(rdoBezelDisabled.Checked, BezelType.Disabled, BezelType.Enabled)
+    End Function
+
+    Private Function ColourOnUI() As ZALTARO_Interface.BezelColour
+        Return New ZALTARO_Interface.BezelColour(CByte(tbarRedAmount.Value), CByte(tbarGreenAmount.Value), CByte(tbarBlueAmount.Value))
+    End Function
+
+    ''' <summary>
+    ''' Switching bezel type shows that bezel's colour as last read from the device.
+    ''' </summary>
+    Private Sub rdoBezel_CheckedChanged(sender As Object, e As EventArgs) Handles rdoBezelEnabled.CheckedChanged, rdoBezelDisabled.CheckedChanged
+        If Not DirectCast(sender, RadioButton).Checked OrElse _currentBezels Is Nothing Then Return
+        prevRadio = SelectedBezelType()
+        Dim bz = _currentBezels.GetBezel(prevRadio)
+        chkFlashMode.Enabled = (prevRadio = BezelType.Enabled)
+        SetBezelColourOnUI(bz.Colour, bz.Mode, prevRadio, True)
+    End Sub
+
+    ''' <summary>
+    ''' Flash, Restore Rainbow and Restore Default are a choice of one; clicking the chosen one
+    ''' again clears it. Default and Rainbow show their colour, and clearing them brings back the
+    ''' colour shown before.
+    ''' </summary>
+    Private Sub BezelMode_Click(sender As Object, e As EventArgs) Handles chkFlashMode.Click, chkRestoreDefault.Click, chkRestoreRainbow.Click
+        Dim rdo = DirectCast(sender, RadioButton)
+        If rdo Is prevControl Then
+            rdo.Checked = False
+            prevControl = New RadioButton
+        Else
+            If prevControl IsNot chkRestoreDefault AndAlso prevControl IsNot chkRestoreRainbow Then prevBezColour = ColourOnUI()
+            prevControl = rdo
+        End If
+        isBezRainb = chkRestoreRainbow.Checked
+        If chkRestoreDefault.Checked Then
+            SetBezelColourOnUI(New ZALTARO_Interface.BezelColour(), , SelectedBezelType(), True)
+        ElseIf isBezRainb Then
+            SetBezelColourOnUI(ZALTARO_Interface.BezelColour.GetDefaultRainbow(VMGlobals.gDeviceSystem.AttachedDevice.DeviceCode), BezelMode.Rainbow, SelectedBezelType(), True)
+        Else
+            SetBezelColourOnUI(prevBezColour, If(chkFlashMode.Checked, BezelMode.Flashing, BezelMode.Solid), SelectedBezelType(), True)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows the colour on the device's bezel without storing it.
+    ''' </summary>
+    Private Sub btnTestBezel_Click(sender As Object, e As EventArgs) Handles btnTestBezel.Click
+        Dim colour = ColourOnUI()
+        VMGlobals.gDeviceSystem.AddNewSystemRequest("OptionsTab", Sub() Bezels.TestColourOnDevice(colour))
+    End Sub
+
+    ''' <summary>
+    ''' Stores the selected bezel's colour and mode on the device (the default or rainbow colour
+    ''' when one of those is chosen), then reads the bezels back.
+    ''' </summary>
+    Private Sub btn_setColour_Click(sender As Object, e As EventArgs) Handles btn_setColour.Click
+        If _currentBezels Is Nothing Then Return
+        Dim type = SelectedBezelType()
+        Dim bz = _currentBezels.GetBezel(type)
+        bz.SetColours(ColourOnUI())
+        bz.Mode = If(chkFlashMode.Checked AndAlso type = BezelType.Enabled, BezelMode.Flashing, If(isBezRainb, BezelMode.Rainbow, BezelMode.Solid))
+        If type = BezelType.Enabled Then isEnableBezelDefault = chkRestoreDefault.Checked Else isDisableBezelDefault = chkRestoreDefault.Checked
+        VMGlobals.gDeviceSystem.AddNewSystemRequest("OptionsTab", Sub()
+                                                                      Bezels.SetBezelOnDevice(bz)
+                                                                      ShowDeviceBezel(_currentBezels, type)
+                                                                  End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' After ForceReloadOnNextEnter, entering the tab reads the options and bezels again.
+    ''' </summary>
+    Private Sub OptionsTabFrm_Enter(sender As Object, e As EventArgs) Handles Me.Enter
+        If Not _reloadVariablesOnEnter Then Return
+        _reloadVariablesOnEnter = False
+        btnReload.PerformClick()
     End Sub
 
 #End Region

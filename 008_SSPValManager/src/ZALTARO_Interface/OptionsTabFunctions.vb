@@ -191,12 +191,15 @@ Public Class OptionsTabFunctions
     End Function
 
     ''' <summary>
-    ''' For the interface ticked on the options tab: with restart, the device is switched to it,
-    ''' reset and, for SSP, reconnected (SendOptions3); without, it stays in SSP as it is.
+    ''' Applies the options tab: the options and ccTalk keys are written (SendOptions2); then, with
+    ''' restart or a changed eSSP key, the device takes the interface ticked on the tab (with
+    ''' restart), the new key, is reset and, in SSP, reconnected (SendOptions3).
     ''' </summary>
-    Public Sub ChangeSelectedInterfaceAttemptReset(ByVal interfaceName As String, ByVal restart As Boolean)
-        If restart Then
-            SendOptions3(Nothing, interfaceName, True, False)
+    Public Sub ChangeSelectedInterfaceAttemptReset(ByVal interfaceName As String, ByVal restart As Boolean, Optional ByVal eSSPKey As String = Nothing)
+        If Not SendOptions2() Then Return
+        Dim keyChanged As Boolean = eSSPKey IsNot Nothing AndAlso eSSPKey <> VMGlobals.gDeviceSystem.AttachedDevice.Device.NewKeys.GetSSPDeviceKey().Replace("-", "")
+        If restart OrElse keyChanged Then
+            If SendOptions3(eSSPKey, interfaceName, restart, keyChanged) Then OneSSPKeySetSuccess()
         Else
             OnOptionsSetSuccess()
         End If

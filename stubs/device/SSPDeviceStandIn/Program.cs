@@ -28,6 +28,7 @@ namespace SSPDeviceStandIn
         public byte Code, Unit, Address, MaxProtocol = 7;
         public uint Serial = 12345678, RealMultiplier = 100;
         public ulong DefaultFixedKey = 0x0123456701234567;
+        public string LastInterface = "SSP";
         public int Capacity;
         public bool Verbose;
         public List<Denom> Denoms = new List<Denom>();
@@ -468,8 +469,8 @@ namespace SSPDeviceStandIn
                     for (int k = 0; k < 128; k++)
                         if (a + k >= DatasetAddress && a + k - DatasetAddress < memory.Length) m[k] = memory[a + k - DatasetAddress];
                     return OkWith(m);
-                case 0x81 when sub == 0x02 && p.Length >= 11:                           // user fixed key, 8 bytes LE
-                    fixedKey = BitConverter.ToUInt64(p, 3); Log("fixed key set"); return Ok;
+                case 0x81 when sub == 0x02 && p.Length >= 11:                           // user fixed key, 8 bytes, most significant first
+                    fixedKey = BitConverter.ToUInt64(p.Skip(3).Take(8).Reverse().ToArray(), 0); Log("fixed key set"); return Ok;
                 case 0x81 when sub == 0x0D && p.Length >= 6:                            // hopper interface name
                     Array.Copy(p, 3, Page("68:"), 9, 3); return Ok;
                 case 0x85 when p.Length >= 3:                                           // MDB note float channel option
@@ -494,7 +495,7 @@ namespace SSPDeviceStandIn
         {
             if (pages.TryGetValue(key, out var page)) return page;
             page = new byte[key.StartsWith("68") ? 128 : 64];
-            if (key == "68:") { Encoding.ASCII.GetBytes("SSPSSP").CopyTo(page, 6); }   // current and last interface
+            if (key == "68:") { Encoding.ASCII.GetBytes("SSP" + LastInterface).CopyTo(page, 6); }   // current and last interface
             if (key == "68:EF") { page[1] = 0x80; page[12] = 100; page[13] = 100; page[14] = 1; }
             if (key == "06:18") page[1] = 0x40;
             return pages[key] = page;
@@ -587,7 +588,7 @@ namespace SSPDeviceStandIn
             {
                 Console.Error.WriteLine("usage: SSPDeviceStandIn.exe --port PTY --kind nv200|nv11|payout|hopper [--control FIFO] [--config FILE]\n" +
                     "  [--code N] [--unit N] [--firmware S] [--dataset S] [--country CCY] [--channels v1,v2..] [--levels n1,n2..]\n" +
-                    "  [--routes r1,r2..] [--serial N] [--key HEX] [--address N] [--protocol N] [--capacity N] [--verbose 1]");
+                    "  [--routes r1,r2..] [--serial N] [--key HEX] [--address N] [--protocol N] [--capacity N] [--interface CC1] [--verbose 1]");
                 return 2;
             }
             var dev = new Device
@@ -606,6 +607,7 @@ namespace SSPDeviceStandIn
                 Verbose = Get("verbose", "0") == "1",
             };
             if (o.TryGetValue("key", out string key)) dev.DefaultFixedKey = Convert.ToUInt64(key, 16);
+            if (o.TryGetValue("interface", out string last)) dev.LastInterface = last;
             uint[] values = Get("channels", def[4]).Split(',').Select(x => (uint)Num(x)).ToArray();
             string[] levels = Get("levels", "").Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
             string[] routes = Get("routes", kind == "nv11" ? "0" + string.Concat(Enumerable.Repeat(",1", values.Length - 1)) : "").Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
