@@ -571,12 +571,12 @@ Public Class CC1VirtualHopperOptions
       Dim device = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
       Dim data(-1) As Byte
       ' A response other than CMD_OK returns an empty array, which callers index into directly.
-      Dim response = device.ReadDataEXP(SharedEnumsComs.SSP_EXP_COMMAND.EEPROM, 23)
+      Dim response = device.ReadDataEXP(SharedEnumsComs.SSP_EXP_COMMAND.EEPROM, page)
       Dim readCc1QR As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())
       readCc1QR = If(response Is Nothing, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()), CType(response, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())))
       If readCc1QR.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
-         Array.Resize(data, device.SSPCommand.ResponseDataLength)
-         Array.Copy(device.SSPCommand.ResponseData, data, device.SSPCommand.ResponseDataLength)
+         ' The reply's data comes with the response code (the device's own command is not the one sent).
+         data = readCc1QR.Value
       End If
       Return data
    End Function

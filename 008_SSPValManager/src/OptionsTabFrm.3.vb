@@ -497,7 +497,7 @@ Partial Public Class OptionsTabFrm
 
         btnCell.Value = "Show Options"
         btnCell.Tag = "ShowOptionsButton"
-        Dim pxlX As Integer = TextRenderer.MeasureText(btnCell.Value, btnCell.Style.Font).Width
+        Dim pxlX As Integer = TextRenderer.MeasureText(btnCell.Value, If(btnCell.Style.Font, dgvOptions.Font)).Width
         ' The right padding leaves the button about as wide as its text plus 12 pixels. With a
         ' 200-pixel column and 80-pixel text the padding is 108.
         pxlX = dgvOptions.Columns(1).Width - pxlX - 12
@@ -535,21 +535,21 @@ Partial Public Class OptionsTabFrm
     Private Function SetDeviceKeys() As Boolean
         Try
             Dim ccTDefaultKey As String = "", ccTUserKey As String = "", ccTDesKey As String = ""
+            ' The BNV keys are six decimal digits, one a box (an empty box counts as 0), as
+            ' DisplayKeyValues shows them.
             For Each txtBox As TextBox In _listccTDefaultTextBoxes
-                ' A box shorter than two characters gets one leading zero: "A" becomes "0A", but
-                ' an empty box adds only "0".
-                ccTDefaultKey &= (If(txtBox.Text.Length < 2, "0", "") & txtBox.Text)
+                ccTDefaultKey &= If(txtBox.Text = "", "0", txtBox.Text)
             Next
             For Each txtBox As TextBox In _listccTUserTextBoxes
-                ccTUserKey &= (If(txtBox.Text.Length < 2, "0", "") & txtBox.Text)
+                ccTUserKey &= If(txtBox.Text = "", "0", txtBox.Text)
             Next
             Dim txt As New TextBox
             ' The DES key is built from the last box to the first, so txtDESKey7 gives the first
             ' characters of the key.
             For i As Integer = _listccTDESTextBoxes.Count() - 1 To 0 Step -1
                 txt = _listccTDESTextBoxes(i)
-                ' The same single-zero padding applies up to the box's MaxLength: with MaxLength
-                ' 2, "5" becomes "05".
+                ' A box shorter than its MaxLength gets one leading zero: with MaxLength 2, "5"
+                ' becomes "05".
                 ccTDesKey &= (If(txt.Text.Length < txt.MaxLength, "0", "") & txt.Text)
             Next
             SetDeviceKeys = optionsTabFunctions.SetDeviceKeys(ccTDefaultKey, ccTUserKey, ccTDesKey)

@@ -166,6 +166,19 @@ Public Class OptionsTabTests
         Return ShownColour()
     End Function
 
+    Private Function BezelReads() As Integer
+        Return device.Log.Split({vbLf}, StringSplitOptions.None).Count(Function(l) l.Contains(" 06 01 1F -> "))
+    End Function
+
+    ''' <summary>Set Colour, until the device shows the colour sent and the tab has read it back.</summary>
+    Private Sub SetColour(sent As String)
+        Dim reads = BezelReads()
+        tab.btn_setColour.PerformClick()
+        Assert.True(StandInDevice.WaitFor(Function() device.Log.Contains("bezel colour " & sent) AndAlso BezelReads() > reads))
+        Threading.Thread.Sleep(200)
+        Application.DoEvents()
+    End Sub
+
     <Fact>
     Public Sub BezelColourIsTestedSetAndReadBack()
         Connect("nv200")
@@ -177,8 +190,7 @@ Public Class OptionsTabTests
         Assert.True(StandInDevice.WaitFor(Function() device.Log.Contains("bezel colour 0A 14 1E type 2")))
 
         tab.chkFlashMode.PerformClick()
-        tab.btn_setColour.PerformClick()
-        Assert.True(StandInDevice.WaitFor(Function() device.Log.Contains("bezel colour 0A 14 1E type 1")))
+        SetColour("0A 14 1E type 1")
         Assert.Equal({10, 20, 30}, CurrentColour({10, 20, 30}))
         Dim bz = tab._currentBezels.GetBezel(BezelType.Enabled)
         Assert.Equal(BezelMode.Flashing, bz.Mode)
@@ -189,15 +201,13 @@ Public Class OptionsTabTests
         Connect("nv200")
         tab.chkRestoreRainbow.PerformClick()
         Assert.Equal({0, 255, 0}, ShownColour())
-        tab.btn_setColour.PerformClick()
-        Assert.True(StandInDevice.WaitFor(Function() device.Log.Contains("bezel colour 00 FF 00 type 0")))
+        SetColour("00 FF 00 type 0")
 
         tab.rdoBezelDisabled.PerformClick()
         tab.chkRestoreDefault.PerformClick()
         Assert.Equal({255, 255, 255}, ShownColour())
-        tab.btn_setColour.PerformClick()
         ' White goes to the device as 254, 255, 255.
-        Assert.True(StandInDevice.WaitFor(Function() device.Log.Contains("bezel colour FE FF FF type 2")))
+        SetColour("FE FF FF type 2")
         Assert.Equal({254, 255, 255}, CurrentColour({254, 255, 255}))
         tab.rdoBezelEnabled.PerformClick()
         Assert.Equal({0, 255, 0}, ShownColour())
@@ -209,15 +219,22 @@ Public Class OptionsTabTests
         tab.dgvInterfaces.CurrentCell = tab.dgvInterfaces.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "CC1").Cells(0)
         Dim button = Row("Virtual Hopper Options")
         Dim opened As New List(Of CC1VirtualHopperOptions)
+        Dim readBack As Object = Nothing
         Dim onTick = Sub()
                          Dim dlg = Application.OpenForms.OfType(Of CC1VirtualHopperOptions).FirstOrDefault()
-                         If dlg Is Nothing OrElse opened.Contains(dlg) OrElse dlg.dgvVirtualHopper.Rows.Count = 0 Then Return
+                         If dlg Is Nothing OrElse opened.Contains(dlg) Then Return
+                         ' The dialog reads the device a moment after it is shown.
+                         If dlg.Tag Is Nothing Then dlg.Tag = DateTime.UtcNow
+                         If DateTime.UtcNow - CDate(dlg.Tag) < TimeSpan.FromSeconds(1.5) Then Return
                          opened.Add(dlg)
                          If opened.Count = 1 Then
-                             dlg.dgvVirtualHopper.Rows(0).Cells(2).Value = 9
+                             dlg.dgvVirtualHopper.CurrentCell = dlg.dgvVirtualHopper.Rows(0).Cells(2)
+                             dlg.dgvVirtualHopper.BeginEdit(True)
+                             dlg.dgvVirtualHopper.EditingControl.Text = "9"
+                             dlg.dgvVirtualHopper.EndEdit()
                              dlg.btnSaveOptions.PerformClick()
                          Else
-                             dlg.Tag = dlg.dgvVirtualHopper.Rows(0).Cells(2).Value
+                             readBack = dlg.dgvVirtualHopper.Rows(0).Cells(2).Value
                              dlg.btnCancel.PerformClick()
                          End If
                      End Sub
@@ -231,7 +248,7 @@ Public Class OptionsTabTests
         End Using
         Assert.Equal(2, opened.Count)
         Assert.Contains("wrote 06:0F", device.Log)
-        Assert.Equal(9, CInt(opened(1).Tag))
+        Assert.Equal(9, CInt(readBack))
     End Sub
 
 End Class
