@@ -109,7 +109,7 @@ Public Class RunCommandsControl
         If ZALTARO_BLL.CommonMethods.IsNV4000(device.DeviceCode) OrElse device.Device.isRCConnected Then
             Dim frm As New EmptyRecyclerFrm
             frm.ShowDialog(Me)
-            EmptyButtonClicked(False)
+            CType(ParentForm, RunTabFrmNew).CallEmptyButtonClicked(False)
         Else
             RaiseRequest(New SSPDevice.NewSystemRequest With {.NewRequest = SSPDevice.NEW_REQUEST.EMPTY})
             EmptyButtonClicked(False)
@@ -120,7 +120,7 @@ Public Class RunCommandsControl
         ReplenishButtonClicked(True)
         Dim frm As New ReplenishFrm
         frm.ShowDialog(Me)
-        ReplenishButtonClicked(False)
+        CType(ParentForm, RunTabFrmNew).CallReplenishButtonClicked(False)
     End Sub
 
 #End Region

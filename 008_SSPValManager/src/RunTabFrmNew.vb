@@ -10,6 +10,8 @@ Imports SSPValManager.ZALTARO_Interface
 Public Class RunTabFrmNew
 
     Private Const RequestOrigin As String = "RunTab"
+    ' A payout in test mode only asks whether the amount could be paid; its refusal needs no notice.
+    Private Const PayoutTestMode As Integer = &H19
     Private ReadOnly RecyclerLabels As New List(Of String) From {"Recycler 1", "Recycler 2", "Recycler 3", "Recycler 4"}
 
     Private _device As ZALTARO_BLL.AttachedSSPDevice
@@ -19,6 +21,10 @@ Public Class RunTabFrmNew
     Private _recyclerControl As RecyclerControlNV4000
     Private _replenishControl As ReplenishControlRC
     Private WithEvents _commandsControl As RunCommandsControl
+    ' False after the user disabled the device: the run loop is then left stopped.
+    Private _running As Boolean = True
+    ' The channel (0-based) of the last credit, for the events that name none.
+    Private _lastChannel As Integer
 
     Public Sub New(ByVal device As ZALTARO_BLL.AttachedSSPDevice)
         InitializeComponent()
@@ -26,6 +32,14 @@ Public Class RunTabFrmNew
         _device = device
         lblDevice.Text = device.DeviceName
         CreateRunControls()
+        AddHandler device.Device.NewDeviceEvent, AddressOf OnDeviceEvent
+        AddHandler device.Device.NewRequestEvent, AddressOf OnRequestAnswered
+        AddHandler device.Device.SystemRequestTimeoutEvent, AddressOf OnSystemTimeout
+        AddHandler Disposed, Sub() device.Device.StopSystem()
+        _channelControl.EnableControls()
+        _payoutControl.EnableControls()
+        _commandsControl.DeviceDisabled()
+        SendRequest(AddressOf StartRun)
     End Sub
 
     ''' <summary>
@@ -99,11 +113,100 @@ Public Class RunTabFrmNew
         _channelControl.UpdateDisplay()
     End Sub
 
-    Private Sub RunTabFrmNew_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        _channelControl.EnableControls()
-        _payoutControl.EnableControls()
-        _commandsControl.DeviceDisabled()
+
+#Region "The device's run loop and its events"
+
+    ''' <summary>
+    ''' Starts the device's own poll loop (enable, then a poll every 200 ms that also sends the
+    ''' requests queued with NewRequest) with the channel mask the run tab shows.
+    ''' </summary>
+    Private Sub StartRun()
+        _device.Device.ChannelInhibits = _device.InhibitedChannels
+        If _device.Device.StartSystem(SharedEnums.SSP_SYSTEM_MODE.RUN) = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then _commandsControl.DeviceEnabled()
     End Sub
+
+    ''' <summary>
+    ''' The device's watch stops the loop at a tick that finds no request queued; while the user
+    ''' has not disabled the device, the run tab starts it again.
+    ''' </summary>
+    Private Sub OnSystemTimeout(source As Object, reason As String)
+        If _running AndAlso Not IsDisposed Then StartRun()
+    End Sub
+
+    ''' <summary>
+    ''' A poll event (on the device's poll thread): channel reads and credits, notes stacked,
+    ''' stored, rejected and paid out, coins in, and jams. The header shows the last event.
+    ''' </summary>
+    Private Sub OnDeviceEvent(ev As SSPDeviceEvent.DeviceEvent)
+        Dim value As Integer = If(ev.NumberOfEventParameters > 0, ev.get_EventValue(0), 0)
+        Select Case CInt(ev.EventType)
+            Case &HEF ' read: channel 0 while the note is still being read
+                If value > 0 Then _channelControl.HighlightChannelRead(value - 1)
+            Case &HEE ' credit
+                _lastChannel = value - 1
+                _channelControl.ChangeChannelCreditCount(_lastChannel, 1)
+            Case &HEB ' stacked
+                _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextTotalStacked, "1")
+            Case &HDB ' stored in the payout
+                UpdateCounters()
+                _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextTotalStored, "1")
+            Case &HEC ' rejected
+                _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextTotalRejected, "1")
+            Case &HBA ' coin rejected
+                _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextCoinsRejected, "1")
+            Case &HDF ' coin credit: value and country
+                Dim ds = _device.Device.DeviceDataset
+                _lastChannel = Enumerable.Range(0, ds.HighestChannel).FirstOrDefault(Function(i) CInt(ds.ChannelValues(i)) = value AndAlso ds.ChannelCodes(i) = ev(0))
+                _channelControl.ChangeChannelCreditCount(_lastChannel, 1)
+                _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextCoinIn, "1")
+                If _device.Device.Route(_lastChannel) = "Cashbox" Then
+                    _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextCoinsCashbox, "1")
+                Else
+                    UpdateCounters()
+                End If
+            Case &HD2 ' dispensed: the stored levels are read again
+                Dim paid As Integer = -UpdateCounters()
+                _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextTotalDispensed, CStr(paid))
+                _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextCoinOut, CStr(paid))
+            Case &HE9, &HEA ' unsafe or safe jam
+                BeginInvoke(New Action(AddressOf ShowJamRecovery))
+        End Select
+        OnUI(Sub() lblDevice.Text = _device.DeviceName & ": " & ev.EventType.ToString())
+    End Sub
+
+    ''' <summary>
+    ''' The jam notice; with its restart box ticked the device is reset.
+    ''' </summary>
+    Private Sub ShowJamRecovery()
+        Dim notice As New UCNotifyRunJamRecovery With {.EnableRestart = True}
+        Using box As New NotificationBox(notice, "The device reports a jam. Clear it, then press OK.")
+            box.ShowDialog(Me)
+        End Using
+        If notice.RestartRequired Then _device.Device.NewRequest(New SSPDevice.NewSystemRequest With {.NewRequest = SSPDevice.NEW_REQUEST.RESET})
+    End Sub
+
+    ''' <summary>
+    ''' A request queued with NewRequest has been sent: a payout request's result goes to the payout
+    ''' control, a refusal with the reason the device gave.
+    ''' </summary>
+    Private Sub OnRequestAnswered(rq As SSPDevice.NewSystemRequest)
+        Select Case rq.NewRequest
+            Case SSPDevice.NEW_REQUEST.DISPENSE, SSPDevice.NEW_REQUEST.DISPENSE_DENOM, SSPDevice.NEW_REQUEST.DISPENSE_NF, SSPDevice.NEW_REQUEST.STACK_NF
+                If rq.RequestResponse = Global.SSP_COMMAND_RESPONSE.OK Then
+                    _payoutControl.PayoutSuccess()
+                ElseIf CInt(rq.PayMode) = PayoutTestMode Then
+                    _payoutControl.PayoutFail()
+                Else
+                    _payoutControl.PayoutFail()
+                    Dim reason As String = If(rq.PayResponse = 0, rq.RequestResponse.ToString(), rq.PayResponse.ToString()).Replace("_", " ")
+                    BeginInvoke(Sub() MessageBox.Show(Me, "The device refused the payout." & vbNewLine & vbNewLine & "Reason: " & reason, "Unable to pay", MessageBoxButtons.OK, MessageBoxIcon.Information))
+                End If
+            Case SSPDevice.NEW_REQUEST.EMPTY, SSPDevice.NEW_REQUEST.SMART_EMPTY
+                UpdateCounters()
+        End Select
+    End Sub
+
+#End Region
 
 #Region "Requests from the run controls"
 
@@ -140,18 +243,30 @@ Public Class RunTabFrmNew
                     End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Queued for the device's poll loop; OnRequestAnswered reports the result.
+    ''' </summary>
     Private Sub OnMakePayoutRequest(sender As Object, e As PayoutCommandEventArgs) Handles _payoutControl.MakePayoutRequest
-        SendRequest(Sub()
-                        If _device.Device.NewRequest(e.Request) = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
-                            _payoutControl.PayoutSuccess()
-                        Else
-                            _payoutControl.PayoutFail()
-                        End If
-                    End Sub)
+        SendRequest(Sub() _device.Device.NewRequest(e.Request))
     End Sub
 
+    ''' <summary>
+    ''' Enable and Disable start and stop the device's run loop; the other requests are queued for it.
+    ''' </summary>
     Private Sub OnMakeRequest(sender As Object, e As ChannelCommandMakeRequestEventArgs) Handles _commandsControl.MakeRequest
-        SendRequest(Sub() _device.Device.NewRequest(e.Request))
+        Select Case e.Request.NewRequest
+            Case SSPDevice.NEW_REQUEST.ENABLE
+                _running = True
+                SendRequest(AddressOf StartRun)
+            Case SSPDevice.NEW_REQUEST.DISABLE
+                _running = False
+                SendRequest(Sub()
+                                _device.Device.StopSystem()
+                                _commandsControl.DeviceDisabled()
+                            End Sub)
+            Case Else
+                SendRequest(Sub() _device.Device.NewRequest(e.Request))
+        End Select
     End Sub
 
     Private Sub OnSendCommand(sender As Object, e As ChannelCommandSendCommandEventArgs) Handles _commandsControl.SendCommand
@@ -202,24 +317,34 @@ Public Class RunTabFrmNew
     End Sub
 
     ''' <summary>
-    ''' Shows the device's stored levels again in the channel and session controls.
+    ''' Reads the device's stored levels again and shows them in the channel and session controls.
+    ''' Returns how many more are stored than before.
     ''' </summary>
-    Public Sub UpdateCounters()
-        For i As Integer = 0 To _device.Device.DeviceDataset.HighestChannel - 1
+    Public Function UpdateCounters() As Integer
+        Dim channels = Enumerable.Range(0, _device.Device.DeviceDataset.HighestChannel)
+        Dim before As Integer = channels.Sum(Function(i) _device.Device.StoredLevel(i))
+        _device.Device.GetStoredLevels()
+        For Each i In channels
             _channelControl.SetStoredLevel(i, _device.Device.StoredLevel(i))
         Next
         OnUI(Sub()
                  _channelControl.UpdateDisplay()
                  _sessionControl.UpdateDisplay()
              End Sub)
-    End Sub
+        Return channels.Sum(Function(i) _device.Device.StoredLevel(i)) - before
+    End Function
 
+    ''' <summary>
+    ''' True while a replenish is under way; False when it is over, and the levels are read again.
+    ''' </summary>
     Public Sub CallReplenishButtonClicked(ByVal value As Boolean)
         _commandsControl.ReplenishButtonClicked(value)
+        If Not value Then SendRequest(Sub() UpdateCounters())
     End Sub
 
     Public Sub CallEmptyButtonClicked(ByVal value As Boolean)
         _commandsControl.EmptyButtonClicked(value)
+        If Not value Then SendRequest(Sub() UpdateCounters())
     End Sub
 
     Private Sub OnUI(action As Action)

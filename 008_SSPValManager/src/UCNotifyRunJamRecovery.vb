@@ -76,7 +76,7 @@ Public Class UCNotifyRunJamRecovery
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 
-    Private Sub chkBoxRestart_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkBoxRestart_CheckedChanged(sender As Object, e As EventArgs) Handles chkBoxRestart.CheckedChanged
         btnStay.Text = If(chkBoxRestart.Checked, "Restart", "OK")
     End Sub
 
