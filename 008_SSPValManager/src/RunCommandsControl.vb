@@ -26,11 +26,13 @@ Public Class RunCommandsControl
     Friend WithEvents btnCashbox As New Button With {.Text = "Unlock cashbox", .Width = 140}
     Friend WithEvents btnEmpty As New Button With {.Text = "Empty", .Width = 140}
     Friend WithEvents btnReplenish As New Button With {.Text = "Replenish", .Width = 140}
+    Friend WithEvents btnSetLevels As New Button With {.Text = "Set Levels", .Width = 140, .Visible = False}
+    Friend WithEvents btnHopperOptions As New Button With {.Text = "Set Hopper Options", .Width = 140, .Visible = False}
     Private _cashboxLocked As Boolean = True
 
     Public Sub New()
         Controls.Add(flpButtons)
-        flpButtons.Controls.AddRange(New Control() {btnEnable, btnDisable, chkEnableOptions, chkEscrow, btnHold, btnReject, chkBarcode, btnCashbox, btnEmpty, btnReplenish})
+        flpButtons.Controls.AddRange(New Control() {btnEnable, btnDisable, chkEnableOptions, chkEscrow, btnHold, btnReject, chkBarcode, btnCashbox, btnEmpty, btnReplenish, btnSetLevels, btnHopperOptions})
         EnableEscrowCommands(False)
         EnableEscrowMode(False)
         EnableBarcodeMode(False)
@@ -121,6 +123,28 @@ Public Class RunCommandsControl
         Dim frm As New ReplenishFrm
         frm.ShowDialog(Me)
         CType(ParentForm, RunTabFrmNew).CallReplenishButtonClicked(False)
+    End Sub
+
+    ''' <summary>
+    ''' The hopper's levels and routes as the user sets them in SHSetLevelDialog, one
+    ''' UpdateLevelAndRoute per channel.
+    ''' </summary>
+    Private Sub btnSetLevels_Click(sender As Object, e As EventArgs) Handles btnSetLevels.Click
+        Using frm As New SHSetLevelDialog
+            If frm.ShowDialog(Me) <> DialogResult.OK Then Return
+            Dim dataset = VMGlobals.gDeviceSystem.AttachedDevice.Device.DeviceDataset
+            For i As Integer = 0 To frm.DenominationLevels.Count - 1
+                With frm.DenominationLevels(i)
+                    RaiseEvent UpdateLevelAndRoute(Me, New ChannelCommandUpdatePayoutEventArgs(.Country, CInt(dataset.ChannelValues(i)), .Level, If(.Route = "Cashbox", RunChannelRoute.Cashbox, RunChannelRoute.Payout)))
+                End With
+            Next
+        End Using
+    End Sub
+
+    Private Sub btnHopperOptions_Click(sender As Object, e As EventArgs) Handles btnHopperOptions.Click
+        Using frm As New SetHopperOption
+            frm.ShowDialog(Me)
+        End Using
     End Sub
 
 #End Region

@@ -36,10 +36,16 @@ Public Class RunTabFrmNew
         AddHandler device.Device.NewRequestEvent, AddressOf OnRequestAnswered
         AddHandler device.Device.SystemRequestTimeoutEvent, AddressOf OnSystemTimeout
         AddHandler Disposed, Sub() device.Device.StopSystem()
-        _channelControl.EnableControls()
-        _payoutControl.EnableControls()
         _commandsControl.DeviceDisabled()
         SendRequest(AddressOf StartRun)
+    End Sub
+
+    ''' <summary>
+    ''' The channel controls build their channels as they load.
+    ''' </summary>
+    Private Sub RunTabFrmNew_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        _channelControl.EnableControls()
+        _payoutControl.EnableControls()
     End Sub
 
     ''' <summary>
@@ -89,6 +95,8 @@ Public Class RunTabFrmNew
         _commandsControl.EnableCashboxButton(ZALTARO_BLL.CommonMethods.IsTEBS(code))
         _commandsControl.EnableEscrowMode(Not ZALTARO_BLL.CommonMethods.IsCoinSystem(code))
         _replenishControl.EnableReplenish(isRC)
+        _commandsControl.btnSetLevels.Visible = ZALTARO_BLL.CommonMethods.IsCoinSystem(code)
+        _commandsControl.btnHopperOptions.Visible = ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse ZALTARO_BLL.CommonMethods.IsCoinValidator(code)
     End Sub
 
     ''' <summary>
@@ -110,6 +118,9 @@ Public Class RunTabFrmNew
             Next
         End With
         _payoutControl.SetPayoutValues(payoutValues.Distinct.ToList, _device.Device.isRCConnected)
+        ' The channel filter's items read "CCC ch first-last": the country, then its channels.
+        Dim dataset = _device.Device.DeviceDataset
+        _channelControl.SetFilterCountries(Enumerable.Range(0, dataset.HighestChannel).GroupBy(Function(i) dataset.ChannelCodes(i)).Select(Function(g) String.Format("{0} ch {1}-{2}", g.Key, g.Min() + 1, g.Max() + 1)).ToList())
         _channelControl.UpdateDisplay()
     End Sub
 
@@ -201,7 +212,7 @@ Public Class RunTabFrmNew
                     Dim reason As String = If(rq.PayResponse = 0, rq.RequestResponse.ToString(), rq.PayResponse.ToString()).Replace("_", " ")
                     BeginInvoke(Sub() MessageBox.Show(Me, "The device refused the payout." & vbNewLine & vbNewLine & "Reason: " & reason, "Unable to pay", MessageBoxButtons.OK, MessageBoxIcon.Information))
                 End If
-            Case SSPDevice.NEW_REQUEST.EMPTY, SSPDevice.NEW_REQUEST.SMART_EMPTY
+            Case SSPDevice.NEW_REQUEST.EMPTY, SSPDevice.NEW_REQUEST.SMART_EMPTY, SSPDevice.NEW_REQUEST.SET_LEVEL
                 UpdateCounters()
         End Select
     End Sub
@@ -213,8 +224,8 @@ Public Class RunTabFrmNew
     ''' <summary>
     ''' Sends a request to the device through the request queue.
     ''' </summary>
-    Private Sub SendRequest(request As Action)
-        VMGlobals.gDeviceSystem.AddNewSystemRequest(RequestOrigin, request)
+    Private Sub SendRequest(request As Action, Optional origin As String = RequestOrigin)
+        VMGlobals.gDeviceSystem.AddNewSystemRequest(origin, request)
     End Sub
 
     ''' <summary>
@@ -273,11 +284,26 @@ Public Class RunTabFrmNew
         SendRequest(Sub() _device.SendCommand(e.Command))
     End Sub
 
+    ''' <summary>
+    ''' One channel's route and level (queued per channel). SET DENOMINATION LEVEL adds to the
+    ''' level and 0 clears it, so a changed level is cleared and then added.
+    ''' </summary>
     Private Sub OnUpdateLevelAndRoute(sender As Object, e As ChannelCommandUpdatePayoutEventArgs) Handles _commandsControl.UpdateLevelAndRoute
         SendRequest(Sub()
-                        _device.Device.SetRoute(CType(e.Route, SSPDevice.PAYOUT_ROUTE), CUInt(e.Value), e.Country)
-                        UpdateCounters()
-                    End Sub)
+                        With _device.Device
+                            Dim channel As Integer = Enumerable.Range(0, .DeviceDataset.HighestChannel).First(Function(i) CInt(.DeviceDataset.ChannelValues(i)) = e.Value AndAlso .DeviceDataset.ChannelCodes(i) = e.Country)
+                            Dim response = CType(.SetRoute(CType(e.Route, SSPDevice.PAYOUT_ROUTE), CUInt(e.Value), e.Country), KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()))
+                            If response.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then .Route(channel) = If(e.Route = RunChannelRoute.Cashbox, "Cashbox", "Payout")
+                            If .StoredLevel(channel) = e.Level Then Return
+                            For Each level In If(e.Level = 0, {0}, {0, e.Level})
+                                Dim rq As New SSPDevice.NewSystemRequest With {.NewRequest = SSPDevice.NEW_REQUEST.SET_LEVEL}
+                                rq.Value(0) = CUInt(e.Value)
+                                rq.Country(0) = e.Country
+                                rq.Level(0) = CUShort(level)
+                                .NewRequest(rq)
+                            Next
+                        End With
+                    End Sub, RequestOrigin & e.Country & e.Value)
     End Sub
 
 #End Region

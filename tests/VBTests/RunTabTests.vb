@@ -48,7 +48,7 @@ Public Class RunTabTests
     Private Shared Sub WaitFor(done As Func(Of Boolean), what As String, Optional ms As Integer = 6000)
         Dim watch = Stopwatch.StartNew()
         While Not done()
-            Assert.True(watch.ElapsedMilliseconds < ms, what & ": " & DebugText())
+            If watch.ElapsedMilliseconds > ms Then Assert.Fail(what & ": " & DebugText())
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         End While
@@ -165,6 +165,42 @@ Public Class RunTabTests
         End Using
         WaitFor(Function() Levels.Take(2).Sum() = 2, "the notes were not replenished from the cashbox")
         Assert.True(commands.btnReplenish.Enabled)
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action while a timer hands each open dialog of type T to the given sub.
+    ''' </summary>
+    Private Shared Sub WithDialog(Of T As Form)(action As Action, use As Action(Of T))
+        Dim seen As Boolean = False
+        Using watcher As New Timer With {.Interval = 100}
+            AddHandler watcher.Tick, Sub()
+                                         Dim frm = Application.OpenForms.OfType(Of T).FirstOrDefault()
+                                         If frm Is Nothing OrElse seen Then Return
+                                         seen = True
+                                         use(frm)
+                                     End Sub
+            watcher.Start()
+            action()
+        End Using
+        Assert.True(seen, GetType(T).Name & " was not shown")
+    End Sub
+
+    <Fact>
+    Public Sub HopperCountsCoinsAndSendsTheLevelsAndRoutesSet()
+        Connect("hopper")
+        device.Send("coin 100")
+        WaitFor(Function() Stat(RunTabSessionStatsConsts.TextCoinIn) = 1 AndAlso Levels(6) = 1, "the coin was not counted")
+
+        Dim commands = Find(Of RunCommandsControl)()
+        WithDialog(Of SHSetLevelDialog)(Sub() commands.btnSetLevels.PerformClick(),
+                                        Sub(frm)
+                                            frm.DenominationLevels(0).ChangeLevel(5)
+                                            frm.DenominationLevels(1).ChangeRoute("Cashbox")
+                                            frm.btnSetLevels.PerformClick()
+                                        End Sub)
+        WaitFor(Function() Levels(0) = 5 AndAlso Levels(6) = 1, "the level set was not sent")
+        WaitFor(Function() VMGlobals.gDeviceSystem.AttachedDevice.Device.Route(1) = "Cashbox", "the route set was not sent")
+        WithDialog(Of SetHopperOption)(Sub() commands.btnHopperOptions.PerformClick(), Sub(frm) frm.Close())
     End Sub
 
 End Class
