@@ -28,11 +28,13 @@ Public Class RunCommandsControl
     Friend WithEvents btnReplenish As New Button With {.Text = "Replenish", .Width = 140}
     Friend WithEvents btnSetLevels As New Button With {.Text = "Set Levels", .Width = 140, .Visible = False}
     Friend WithEvents btnHopperOptions As New Button With {.Text = "Set Hopper Options", .Width = 140, .Visible = False}
+    Friend WithEvents btnSetRoutes As New Button With {.Text = "Set Routes", .Width = 140, .Visible = False}
+    Friend WithEvents btnMoreRcCommands As New Button With {.Text = "More RC Commands", .Width = 140, .Visible = False}
     Private _cashboxLocked As Boolean = True
 
     Public Sub New()
         Controls.Add(flpButtons)
-        flpButtons.Controls.AddRange(New Control() {btnEnable, btnDisable, chkEnableOptions, chkEscrow, btnHold, btnReject, chkBarcode, btnCashbox, btnEmpty, btnReplenish, btnSetLevels, btnHopperOptions})
+        flpButtons.Controls.AddRange(New Control() {btnEnable, btnDisable, chkEnableOptions, chkEscrow, btnHold, btnReject, chkBarcode, btnCashbox, btnEmpty, btnReplenish, btnSetLevels, btnHopperOptions, btnSetRoutes, btnMoreRcCommands})
         EnableEscrowCommands(False)
         EnableEscrowMode(False)
         EnableBarcodeMode(False)
@@ -126,23 +128,28 @@ Public Class RunCommandsControl
     End Sub
 
     ''' <summary>
-    ''' The hopper's levels and routes as the user sets them in SHSetLevelDialog, one
-    ''' UpdateLevelAndRoute per channel.
+    ''' The levels and routes as the user sets them in SHSetLevelDialog (NV4000SetLevelDialog on an
+    ''' NV4000), one UpdateLevelAndRoute per channel.
     ''' </summary>
     Private Sub btnSetLevels_Click(sender As Object, e As EventArgs) Handles btnSetLevels.Click
-        Using frm As New SHSetLevelDialog
+        Dim device = VMGlobals.gDeviceSystem.AttachedDevice
+        Using frm As Form = If(ZALTARO_BLL.CommonMethods.IsNV4000(device.DeviceCode), CType(New NV4000SetLevelDialog, Form), New SHSetLevelDialog)
             If frm.ShowDialog(Me) <> DialogResult.OK Then Return
-            Dim dataset = VMGlobals.gDeviceSystem.AttachedDevice.Device.DeviceDataset
-            For i As Integer = 0 To frm.DenominationLevels.Count - 1
-                With frm.DenominationLevels(i)
+            Dim dataset = device.Device.DeviceDataset
+            Dim levels As List(Of DenominationLevel) = CObj(frm).DenominationLevels
+            For i As Integer = 0 To levels.Count - 1
+                With levels(i)
                     RaiseEvent UpdateLevelAndRoute(Me, New ChannelCommandUpdatePayoutEventArgs(.Country, CInt(dataset.ChannelValues(i)), .Level, If(.Route = "Cashbox", RunChannelRoute.Cashbox, RunChannelRoute.Payout)))
                 End With
             Next
         End Using
     End Sub
 
-    Private Sub btnHopperOptions_Click(sender As Object, e As EventArgs) Handles btnHopperOptions.Click
-        Using frm As New SetHopperOption
+    ''' <summary>
+    ''' The dialogs that send their own changes: hopper options, NV4000 routes, RC commands.
+    ''' </summary>
+    Private Sub OnDialogButtonClick(sender As Object, e As EventArgs) Handles btnHopperOptions.Click, btnSetRoutes.Click, btnMoreRcCommands.Click
+        Using frm As Form = If(sender Is btnHopperOptions, New SetHopperOption, If(sender Is btnSetRoutes, CType(New NV4000SetRouteDialog, Form), New MoreRcCommandsDialog))
             frm.ShowDialog(Me)
         End Using
     End Sub

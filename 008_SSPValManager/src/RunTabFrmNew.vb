@@ -95,7 +95,9 @@ Public Class RunTabFrmNew
         _commandsControl.EnableCashboxButton(ZALTARO_BLL.CommonMethods.IsTEBS(code))
         _commandsControl.EnableEscrowMode(Not ZALTARO_BLL.CommonMethods.IsCoinSystem(code))
         _replenishControl.EnableReplenish(isRC)
-        _commandsControl.btnSetLevels.Visible = ZALTARO_BLL.CommonMethods.IsCoinSystem(code)
+        _commandsControl.btnSetLevels.Visible = ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse isNV4000
+        _commandsControl.btnSetRoutes.Visible = isNV4000
+        _commandsControl.btnMoreRcCommands.Visible = isRC
         _commandsControl.btnHopperOptions.Visible = ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse ZALTARO_BLL.CommonMethods.IsCoinValidator(code)
     End Sub
 
