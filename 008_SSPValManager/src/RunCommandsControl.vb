@@ -30,11 +30,14 @@ Public Class RunCommandsControl
     Friend WithEvents btnHopperOptions As New Button With {.Text = "Set Hopper Options", .Width = 140, .Visible = False}
     Friend WithEvents btnSetRoutes As New Button With {.Text = "Set Routes", .Width = 140, .Visible = False}
     Friend WithEvents btnMoreRcCommands As New Button With {.Text = "More RC Commands", .Width = 140, .Visible = False}
+    Friend WithEvents btnLateralLevels As New Button With {.Text = "Lateral Levels", .Width = 140, .Visible = False}
+    Friend WithEvents btnPayInRoutes As New Button With {.Text = "PayIn Routes", .Width = 140, .Visible = False}
+    Friend WithEvents btnTwinMode As New Button With {.Text = "Twin Mode", .Width = 140, .Visible = False}
     Private _cashboxLocked As Boolean = True
 
     Public Sub New()
         Controls.Add(flpButtons)
-        flpButtons.Controls.AddRange(New Control() {btnEnable, btnDisable, chkEnableOptions, chkEscrow, btnHold, btnReject, chkBarcode, btnCashbox, btnEmpty, btnReplenish, btnSetLevels, btnHopperOptions, btnSetRoutes, btnMoreRcCommands})
+        flpButtons.Controls.AddRange(New Control() {btnEnable, btnDisable, chkEnableOptions, chkEscrow, btnHold, btnReject, chkBarcode, btnCashbox, btnEmpty, btnReplenish, btnSetLevels, btnHopperOptions, btnSetRoutes, btnMoreRcCommands, btnLateralLevels, btnPayInRoutes, btnTwinMode})
         EnableEscrowCommands(False)
         EnableEscrowMode(False)
         EnableBarcodeMode(False)
@@ -139,18 +142,44 @@ Public Class RunCommandsControl
             Dim levels As List(Of DenominationLevel) = CObj(frm).DenominationLevels
             For i As Integer = 0 To levels.Count - 1
                 With levels(i)
-                    RaiseEvent UpdateLevelAndRoute(Me, New ChannelCommandUpdatePayoutEventArgs(.Country, CInt(dataset.ChannelValues(i)), .Level, If(.Route = "Cashbox", RunChannelRoute.Cashbox, RunChannelRoute.Payout)))
+                    RaiseEvent UpdateLevelAndRoute(Me, New ChannelCommandUpdatePayoutEventArgs(.Country, CInt(dataset.ChannelValues(i)), .Level, RouteOf(.Route)))
                 End With
             Next
         End Using
     End Sub
 
     ''' <summary>
-    ''' The dialogs that send their own changes: hopper options, NV4000 routes, RC commands.
+    ''' "Recycler 1" to "Recycler 4", "Cashbox" or "Payout" as the route the device is sent.
     ''' </summary>
-    Private Sub OnDialogButtonClick(sender As Object, e As EventArgs) Handles btnHopperOptions.Click, btnSetRoutes.Click, btnMoreRcCommands.Click
-        Using frm As Form = If(sender Is btnHopperOptions, New SetHopperOption, If(sender Is btnSetRoutes, CType(New NV4000SetRouteDialog, Form), New MoreRcCommandsDialog))
-            frm.ShowDialog(Me)
+    Private Shared Function RouteOf(name As String) As RunChannelRoute
+        If name.StartsWith("Recycler") Then Return CType(RunChannelRoute.Recycler1 + CInt(name.Substring(name.Length - 1)) - 1, RunChannelRoute)
+        Return If(name = "Cashbox", RunChannelRoute.Cashbox, RunChannelRoute.Payout)
+    End Function
+
+    ''' <summary>
+    ''' The NV4000 routes set in NV4000SetRouteDialog, one UpdateLevelAndRoute per channel with a
+    ''' route ticked: the first of its recyclers (the fastest) or the cashbox; the level stays.
+    ''' </summary>
+    Private Sub btnSetRoutes_Click(sender As Object, e As EventArgs) Handles btnSetRoutes.Click
+        Dim device = VMGlobals.gDeviceSystem.AttachedDevice.Device
+        Using frm As New NV4000SetRouteDialog
+            If frm.ShowDialog(Me) <> DialogResult.OK Then Return
+            Dim routes = frm.DenominationMultiRoutes
+            For i As Integer = 0 To routes.Count - 1
+                Dim route As String = routes(i).RouteList.FirstOrDefault(Function(r) r <> "")
+                If route IsNot Nothing Then RaiseEvent UpdateLevelAndRoute(Me, New ChannelCommandUpdatePayoutEventArgs(routes(i).Country, CInt(device.DeviceDataset.ChannelValues(i)), device.StoredLevel(i), RouteOf(route)))
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The dialogs that send their own changes: hopper options, RC commands, twin mode. The twin
+    ''' coin system's pay-in routes and lateral levels are read again when their dialogs return.
+    ''' </summary>
+    Private Sub OnDialogButtonClick(sender As Object, e As EventArgs) Handles btnHopperOptions.Click, btnMoreRcCommands.Click, btnLateralLevels.Click, btnPayInRoutes.Click, btnTwinMode.Click
+        Using frm As Form = If(sender Is btnHopperOptions, New SetHopperOption, If(sender Is btnMoreRcCommands, CType(New MoreRcCommandsDialog, Form),
+                               If(sender Is btnLateralLevels, CType(New SetLateralLevel, Form), If(sender Is btnPayInRoutes, CType(New SetPayInRoute, Form), New SetTwinMode))))
+            If frm.ShowDialog(Me) = DialogResult.OK AndAlso (sender Is btnLateralLevels OrElse sender Is btnPayInRoutes) Then CType(ParentForm, RunTabFrmNew).UpdateTwinChannels()
         End Using
     End Sub
 

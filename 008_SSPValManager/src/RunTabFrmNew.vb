@@ -60,7 +60,7 @@ Public Class RunTabFrmNew
 
         If ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse ZALTARO_BLL.CommonMethods.IsCoinValidator(code) Then
             ' The twin coin system has pay-in routes and lateral levels of its own.
-            _channelControl = If(_device.DeviceName.Contains("SCS"), CType(New ChannelDataTwinSCS(highestChannel), IRunTabChannelData), New ChannelDataControlHopper(highestChannel))
+            _channelControl = If(_device.Device.DeviceType = SharedEnums.REQUEST_CODE.TWIN_COIN_SYSTEM, CType(New ChannelDataTwinSCS(highestChannel), IRunTabChannelData), New ChannelDataControlHopper(highestChannel))
             _sessionControl = New SessionControlHopper
         Else
             _channelControl = New ChannelDataControlNote(isPayout, highestChannel)
@@ -85,7 +85,12 @@ Public Class RunTabFrmNew
         flpRunControls.Controls.AddRange(New Control() {CType(_payoutControl, Control), CType(_sessionControl, Control), _recyclerControl, _replenishControl})
         pnlCommands.Controls.Add(_commandsControl)
 
-        If isNV4000 Then _recyclerControl.CreateLabels(RecyclerLabels)
+        If isNV4000 Then
+            ' The device reads its routes at the start only for the other payout kinds.
+            _device.Device.GetRoutes()
+            _recyclerControl.CreateLabels(RecyclerLabels)
+            UpdateNV4000Counters()
+        End If
         _sessionControl.CreateLabels(If(ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse ZALTARO_BLL.CommonMethods.IsCoinValidator(code),
             New List(Of String) From {RunTabSessionStatsConsts.TextCoinIn, RunTabSessionStatsConsts.TextCoinOut, RunTabSessionStatsConsts.TextCoinsRejected, RunTabSessionStatsConsts.TextCoinsCashbox},
             New List(Of String) From {RunTabSessionStatsConsts.TextTotalStacked, RunTabSessionStatsConsts.TextTotalRejected, RunTabSessionStatsConsts.TextTotalDispensed, RunTabSessionStatsConsts.TextTotalStored}))
@@ -98,6 +103,9 @@ Public Class RunTabFrmNew
         _commandsControl.btnSetLevels.Visible = ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse isNV4000
         _commandsControl.btnSetRoutes.Visible = isNV4000
         _commandsControl.btnMoreRcCommands.Visible = isRC
+        _commandsControl.btnLateralLevels.Visible = TypeOf _channelControl Is ChannelDataTwinSCS
+        _commandsControl.btnPayInRoutes.Visible = _commandsControl.btnLateralLevels.Visible
+        _commandsControl.btnTwinMode.Visible = _commandsControl.btnLateralLevels.Visible
         _commandsControl.btnHopperOptions.Visible = ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse ZALTARO_BLL.CommonMethods.IsCoinValidator(code)
     End Sub
 
@@ -316,7 +324,7 @@ Public Class RunTabFrmNew
     ''' Reads the NV4000 recyclers' note counts again into the recycler control.
     ''' </summary>
     Public Sub UpdateNV4000Counters()
-        If Not _recyclerControl.Visible Then Return
+        If Not ZALTARO_BLL.CommonMethods.IsNV4000(_device.DeviceCode) Then Return
         Dim counts = VMGlobals.gDeviceSystem.NV4000_Recycler_Note_Count_Info(_device.Device)
         If counts Is Nothing Then Return
         Dim index As Integer = 0
@@ -326,6 +334,16 @@ Public Class RunTabFrmNew
             index += 1
         Next
         OnUI(Sub() _recyclerControl.UpdateDisplay())
+    End Sub
+
+    ''' <summary>
+    ''' Reads the twin coin system's pay-in routes and lateral levels again into the channel control.
+    ''' </summary>
+    Public Sub UpdateTwinChannels()
+        SendRequest(Sub()
+                        _channelControl.UpdateDisplay_After_GetPayInRoute()
+                        _channelControl.UpdateDisplay_After_GetDenominationLateralLevel()
+                    End Sub)
     End Sub
 
     ''' <summary>
@@ -345,13 +363,14 @@ Public Class RunTabFrmNew
     End Sub
 
     ''' <summary>
-    ''' Reads the device's stored levels again and shows them in the channel and session controls.
-    ''' Returns how many more are stored than before.
+    ''' Reads the device's stored levels again and shows them in the channel and session controls
+    ''' and the NV4000 recycler control. Returns how many more are stored than before.
     ''' </summary>
     Public Function UpdateCounters() As Integer
         Dim channels = Enumerable.Range(0, _device.Device.DeviceDataset.HighestChannel)
         Dim before As Integer = channels.Sum(Function(i) _device.Device.StoredLevel(i))
         _device.Device.GetStoredLevels()
+        UpdateNV4000Counters()
         For Each i In channels
             _channelControl.SetStoredLevel(i, _device.Device.StoredLevel(i))
         Next

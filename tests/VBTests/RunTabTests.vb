@@ -203,4 +203,51 @@ Public Class RunTabTests
         WithDialog(Of SetHopperOption)(Sub() commands.btnHopperOptions.PerformClick(), Sub(frm) frm.Close())
     End Sub
 
+    Private ReadOnly Property StandInLog As String
+        Get
+            Return IO.File.ReadAllText("/tmp/ssp-standin/" & device.Link.Replace("/", "_") & "/log")
+        End Get
+    End Property
+
+    <Fact>
+    Public Sub Nv4000RoutesToItsRecyclersAndSetsTheCassetteRouteAndLevel()
+        Connect("payout", "--unit 19 --modules 2")
+        Dim commands = Find(Of RunCommandsControl)()
+        Dim recyclers = Find(Of RecyclerControlNV4000)()
+        Assert.Equal("0", recyclers.SessionData("Recycler 2"))
+        WithDialog(Of NV4000SetRouteDialog)(Sub() commands.btnSetRoutes.PerformClick(),
+                                            Sub(frm)
+                                                frm.DenominationMultiRoutes(0).ChangeRoutes(New List(Of String) From {"", "Recycler 2", "", "", ""})
+                                                frm.btnSetRoutes.PerformClick()
+                                            End Sub)
+        WaitFor(Function() StandInLog.Contains("3B 12 F4 01"), "the recycler route was not sent")
+        device.Send("note 1")
+        WaitFor(Function() recyclers.SessionData("Recycler 2") = "1", "the note is not counted in recycler 2")
+
+        ' More RC Commands closes itself and opens the RC route (then RC level) dialog.
+        WithDialog(Of SetRCRouteDialog)(Sub() WithDialog(Of MoreRcCommandsDialog)(Sub() commands.btnMoreRcCommands.PerformClick(), Sub(frm) frm.btnSet_RC_Route.PerformClick()),
+                                        Sub(frm) frm.btnSet.PerformClick())
+        WithDialog(Of SetRCLevelDialog)(Sub() WithDialog(Of MoreRcCommandsDialog)(Sub() commands.btnMoreRcCommands.PerformClick(), Sub(frm) frm.btnSet_RC_Level.PerformClick()),
+                                        Sub(frm)
+                                            frm.txtRCLevel.Text = "50"
+                                            frm.btnSet.PerformClick()
+                                        End Sub)
+        device.Send("state")
+        WaitFor(Function() StandInLog.Contains("500:1/0r22") AndAlso StandInLog.Contains("rc level 50"), "the cassette route and level were not set")
+    End Sub
+
+    <Fact>
+    Public Sub AJamShowsTheRecoveryNoticeAndItsRestartResetsTheDevice()
+        Connect("payout")
+        WithDialog(Of NotificationBox)(Sub()
+                                           device.Send("jam")
+                                           WaitFor(Function() Text.RegularExpressions.Regex.IsMatch(StandInLog, "\.\d{3} (enc )?01 -> F0"), "no reset was sent")
+                                       End Sub,
+                                       Sub(frm)
+                                           Dim notice = Assert.IsType(Of UCNotifyRunJamRecovery)(frm._contents)
+                                           notice.chkBoxRestart.Checked = True
+                                           notice.btnStay.PerformClick()
+                                       End Sub)
+    End Sub
+
 End Class

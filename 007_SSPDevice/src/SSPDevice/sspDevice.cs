@@ -2012,6 +2012,12 @@ namespace SSPDevice
                         this.mDeviceCode = DEVICE_CODE.TEBS_PAYOUT;
                         break;
                     }
+                    if ((int)rCode == (int)SharedEnums.REQUEST_CODE.NV4000)
+                    {
+                        this.mDeviceName = "NV4000";
+                        this.mDeviceCode = DEVICE_CODE.NV4000;
+                        break;
+                    }
 
                     this.mDeviceName = "NV200";
                     // mSeperatePayoutDevice comes from the setup request and changes both the name

@@ -1,7 +1,9 @@
 // Stand-in SSP device (stubs/device): not a device and not a rebuild of one. It answers, as ONE device
 // chosen at start (note validator, note payout/recycler or coin hopper), the SSP commands that the
 // project's own code sends, on its end of a socat pty pair, from state it keeps. Unknown commands get
-// F2. Control lines on stdin or on the --control FIFO insert notes and coins: "note 3", "coin 100".
+// F2. Control lines on stdin or on the --control FIFO insert notes and coins: "note 3", "coin 100",
+// or report a jam: "jam". With --modules N a note recycler has N recycler modules (NV4000 module
+// information 0x73): a note routed to recycler k (route 16 + k) is stored in module k.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -28,7 +30,7 @@ namespace SSPDeviceStandIn
         public byte Code, Unit, Address, MaxProtocol = 7;
         public uint Serial = 12345678, RealMultiplier = 100;
         public ulong DefaultFixedKey = 0x0123456701234567;
-        public int Capacity;
+        public int Capacity, Modules, RcLevel;
         public bool Verbose;
         public List<Denom> Denoms = new List<Denom>();
         public List<int> Store = new List<int>();   // denomination index per stored note or coin; last is the top
@@ -286,6 +288,7 @@ namespace SSPDeviceStandIn
                     case 0x46: return PayDenominations(p);
                     case 0x34:                                                         // level u16, value, country: adds (0 clears)
                     {
+                        if (p.Length == 3 && Modules > 0) { RcLevel = BitConverter.ToUInt16(p, 0); return Ok; }  // level u16, 0: the replenishment cassette's
                         if (p.Length < 6) return R(0xF3);
                         int i = Find(p, 2); if (i < 0) return R(0xF4);
                         int add = BitConverter.ToUInt16(p, 0);
@@ -308,6 +311,8 @@ namespace SSPDeviceStandIn
             if (HasStore && !IsHopper)
                 switch (c[0])
                 {
+                    case 0x73 when Modules > 0:                                        // module information: n, per module type, count u16, 6 bytes
+                        return OkWith(new[] { (byte)Modules }.Concat(Enumerable.Range(17, Modules).SelectMany(r => new byte[] { 0 }.Concat(U16(Store.Count(s => Denoms[s].Route == r))).Concat(new byte[6]))));
                     case 0x41: return OkWith(new[] { (byte)Store.Count }.Concat(Enumerable.Reverse(Store).SelectMany(i => BitConverter.GetBytes(Denoms[i].Value))));
                     case 0x42:
                     case 0x43:
@@ -542,7 +547,7 @@ namespace SSPDeviceStandIn
                     }
                     var d = Denoms[ch - 1];
                     Event(0xEF, 0); Event(0xEF, (byte)ch); Event(0xEE, (byte)ch, 0xCC);
-                    bool store = HasStore && d.Route == 0 && payoutEnabled && Store.Count < Capacity;
+                    bool store = HasStore && (d.Route == 0 || d.Route > 16 && d.Route <= 16 + Modules) && payoutEnabled && Store.Count < Capacity;
                     if (store) { Store.Add(ch - 1); Event(0xDB); } else { d.Cashbox++; Event(0xEB); }
                     return "note " + d.Value + " " + d.Country + (store ? " stored" : " stacked");
                 case "coin" when w.Length > 1 && uint.TryParse(w[1], out uint v):
@@ -552,11 +557,12 @@ namespace SSPDeviceStandIn
                     Event(0xDF, BitConverter.GetBytes(v).Concat(Encoding.ASCII.GetBytes(Denoms[i].Country)).ToArray());
                     if (Denoms[i].Route == 0 && Store.Count < Capacity) Store.Add(i); else Denoms[i].Cashbox++;
                     return "coin " + v + " " + Denoms[i].Country;
+                case "jam": Event(0xE9); return "unsafe jam";
                 case "state":
                     return Kind + (enabled ? " enabled" : " disabled") + ", protocol " + protocol + ", key " + (aesKey != null ? "set" : "none") + ", levels " +
-                        string.Join(" ", Denoms.Select((x, k) => x.Value + ":" + Level(k) + "/" + x.Cashbox + (x.Route == 0 ? "" : "c")));
+                        string.Join(" ", Denoms.Select((x, k) => x.Value + ":" + Level(k) + "/" + x.Cashbox + (x.Route == 0 ? "" : x.Route == 1 ? "c" : "r" + x.Route))) + (Modules > 0 ? ", rc level " + RcLevel : "");
                 default:
-                    return "unknown control line (note N | coin VALUE [CCY] | state | quit)";
+                    return "unknown control line (note N | coin VALUE [CCY] | jam | state | quit)";
             }
         }
 
@@ -587,7 +593,7 @@ namespace SSPDeviceStandIn
             {
                 Console.Error.WriteLine("usage: SSPDeviceStandIn.exe --port PTY --kind nv200|nv11|payout|hopper [--control FIFO] [--config FILE]\n" +
                     "  [--code N] [--unit N] [--firmware S] [--dataset S] [--country CCY] [--channels v1,v2..] [--levels n1,n2..]\n" +
-                    "  [--routes r1,r2..] [--serial N] [--key HEX] [--address N] [--protocol N] [--capacity N] [--verbose 1]");
+                    "  [--routes r1,r2..] [--serial N] [--key HEX] [--address N] [--protocol N] [--capacity N] [--modules N] [--verbose 1]");
                 return 2;
             }
             var dev = new Device
@@ -599,6 +605,7 @@ namespace SSPDeviceStandIn
                 Dataset = Get("dataset", def[3]),
                 Country = Get("country", "EUR"),
                 Capacity = (int)Num(Get("capacity", def[5])),
+                Modules = (int)Num(Get("modules", "0")),
                 Serial = (uint)Num(Get("serial", "12345678")),
                 Address = (byte)Num(Get("address", "0")),
                 MaxProtocol = (byte)Num(Get("protocol", "7")),
