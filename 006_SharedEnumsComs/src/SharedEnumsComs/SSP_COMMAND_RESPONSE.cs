@@ -15,4 +15,6 @@ public enum SSP_COMMAND_RESPONSE : byte
 	TIME_OUT = 1,
 	PORT_ERROR = 2,
 	PORT_CLOSED = 3,
+	// a reply that carries warning information; the options tab counts it as read
+	SSP_RESPONSE_WITH_WARNING_INFO = 4,
 }

@@ -63,7 +63,8 @@ Public Class OptionsTabFunctions
     Public Sub ReloadOptionsFromDevice()
         Dim gioRsp As SharedEnumsComs.SSP_COMMAND_RESPONSE
         gioRsp = VMGlobals.gDeviceSystem.AttachedDevice.Device.GetDeviceInfo()
-        If gioRsp = SSP_COMMAND_RESPONSE.OK Then
+        ' A response carrying warning info still counts as a successful read.
+        If gioRsp = SSP_COMMAND_RESPONSE.OK OrElse gioRsp = SharedEnumsComs.SSP_COMMAND_RESPONSE.SSP_RESPONSE_WITH_WARNING_INFO Then
             ReloadOptions()
         Else
             OnDeviceIncorrectReply(VMGlobals.gDeviceSystem.AttachedDevice.Device.SSPCommand.GenericResponse)
