@@ -27,7 +27,13 @@ Partial Class LibraryParent
         Me.tabSSPData = New System.Windows.Forms.TabPage()
         Me.tabFileData = New System.Windows.Forms.TabPage()
         Me.TabsFileData = New System.Windows.Forms.TabControl()
+        Me.toolLibrary = New System.Windows.Forms.ToolStrip()
+        Me.btnOpenFile = New System.Windows.Forms.ToolStripSplitButton()
+        Me.btnSaveFile = New System.Windows.Forms.ToolStripButton()
+        Me.btnReadDevice = New System.Windows.Forms.ToolStripButton()
+        Me.btnProgramDevice = New System.Windows.Forms.ToolStripButton()
         Me.TabsFileData.SuspendLayout()
+        Me.toolLibrary.SuspendLayout()
         Me.SuspendLayout()
         '
         'tabMDBData
@@ -93,18 +99,54 @@ Partial Class LibraryParent
         Me.TabsFileData.Size = New System.Drawing.Size(661, 446)
         Me.TabsFileData.TabIndex = 45
         '
+        'toolLibrary
+        '
+        Me.toolLibrary.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
+        Me.toolLibrary.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btnOpenFile, Me.btnSaveFile, Me.btnReadDevice, Me.btnProgramDevice})
+        Me.toolLibrary.Name = "toolLibrary"
+        '
+        'btnOpenFile
+        '
+        Me.btnOpenFile.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.btnOpenFile.Name = "btnOpenFile"
+        Me.btnOpenFile.Text = "Open File..."
+        '
+        'btnSaveFile
+        '
+        Me.btnSaveFile.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.btnSaveFile.Enabled = False
+        Me.btnSaveFile.Name = "btnSaveFile"
+        Me.btnSaveFile.Text = "Save As..."
+        '
+        'btnReadDevice
+        '
+        Me.btnReadDevice.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.btnReadDevice.Name = "btnReadDevice"
+        Me.btnReadDevice.Text = "Read Device Dataset"
+        '
+        'btnProgramDevice
+        '
+        Me.btnProgramDevice.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.btnProgramDevice.Enabled = False
+        Me.btnProgramDevice.Name = "btnProgramDevice"
+        Me.btnProgramDevice.Text = "Program Device"
+        '
         'LibraryParent
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 16.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(661, 446)
         Me.Controls.Add(Me.TabsFileData)
+        Me.Controls.Add(Me.toolLibrary)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Margin = New System.Windows.Forms.Padding(4)
         Me.Name = "LibraryParent"
         Me.Text = "LibraryParent"
         Me.TabsFileData.ResumeLayout(False)
+        Me.toolLibrary.ResumeLayout(False)
+        Me.toolLibrary.PerformLayout()
         Me.ResumeLayout(False)
+        Me.PerformLayout()
 
     End Sub
 
@@ -113,4 +155,9 @@ Partial Class LibraryParent
     Friend WithEvents tabSSPData As TabPage
     Friend WithEvents tabFileData As TabPage
     Friend WithEvents TabsFileData As TabControl
+    Friend WithEvents toolLibrary As ToolStrip
+    Friend WithEvents btnOpenFile As ToolStripSplitButton
+    Friend WithEvents btnSaveFile As ToolStripButton
+    Friend WithEvents btnReadDevice As ToolStripButton
+    Friend WithEvents btnProgramDevice As ToolStripButton
 End Class

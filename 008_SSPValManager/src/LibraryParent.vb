@@ -324,4 +324,211 @@ Public Partial Class LibraryParent
         _fileData.SetInformText(text)
         _fileData.ShowInformText()
     End Sub
+#Region "Library jobs"
+
+    Private _library As New ZALTARO_BLL.FirmwareLibrary
+    Private _history As New ZALTARO_BLL.DownloadHistory("DownloadHistory.vmf")
+
+    Private Sub btnOpenFile_ButtonClick(sender As Object, e As EventArgs) Handles btnOpenFile.ButtonClick
+        Using dialog As New OpenFileDialog With {.Filter = "Firmware and dataset files (*.bv1;*.cf1;*.vmfw;*.fg4)|*.bv1;*.cf1;*.vmfw;*.fg4|All files (*.*)|*.*"}
+            If dialog.ShowDialog(Me) = DialogResult.OK Then OpenFile(dialog.FileName)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Lists the files last programmed (DownloadHistory), then the library's files.
+    ''' </summary>
+    Private Sub btnOpenFile_DropDownOpening(sender As Object, e As EventArgs) Handles btnOpenFile.DropDownOpening
+        btnOpenFile.DropDownItems.Clear()
+        _library.LoadLibraryFiles()
+        For Each filePath As String In _history.FilePaths.Concat(_library.LibraryFiles.Select(Function(f) f.FileLocation)).Distinct()
+            btnOpenFile.DropDownItems.Add(filePath, Nothing, Sub() OpenFile(filePath))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Shows a .bv1, .cf1 or .vmfw file, or the firmware picked from an .fg4 file, in the pages and
+    ''' adds it to the library. A file the parser rejects is reported on the file page instead.
+    ''' </summary>
+    Public Function OpenFile(filePath As String) As Boolean
+        Dim item As ZALTARO_Interface.FirmwareLibraryItem
+        If IO.Path.GetExtension(filePath) = ".fg4" Then
+            Using extract As New ExtractFG4(filePath)
+                If extract.ShowDialog(Me) <> DialogResult.OK Then Return False
+                item = extract.FirmwareItem
+            End Using
+        Else
+            item = New ZALTARO_Interface.FirmwareLibraryItem(filePath)
+            item.GenerateFile()
+        End If
+
+        ' Coin validator and Spectral files stop the parser early by design; any other False is a
+        ' file it could not read.
+        Dim parsed As New ZALTARO_BLL.UpdateFile(item.FileLocation)
+        Dim code As SharedEnums.DEVICE_CODE = CType(parsed.DeviceCode, SharedEnums.DEVICE_CODE)
+        ' Focus leaves the pages before they change: their boxes hand their text on when left, and
+        ' Mono's TabControl fails to remove a page that holds the focus.
+        TabsFileData.SelectedTab = tabFileData
+        ActiveControl = TabsFileData
+        If Not parsed.FileCreated OrElse Not (parsed.LoadDataFromTempFile() OrElse ZALTARO_BLL.CommonMethods.IsCoinValidator(code) OrElse ZALTARO_BLL.CommonMethods.IsSPECTRAL(code)) Then
+            ShowNoFileUI()
+            UpdateFile = Nothing
+            _fileData.DisplayAsNotice(String.Format("{0} is not a firmware or dataset file that can be read.", IO.Path.GetFileName(filePath)))
+            UpdateButtons()
+            Return False
+        End If
+
+        _library.AddLibraryFile(filePath)
+        UseDatasetOnDevice = False
+        SetupLibraryFileData(item)
+        AllowChildModify(True)
+        UpdateButtons()
+        Return True
+    End Function
+
+    Private Sub btnSaveFile_Click(sender As Object, e As EventArgs) Handles btnSaveFile.Click
+        Dim folder As String = If(String.IsNullOrEmpty(_libraryItem.FGMasterFileLocation), _libraryItem.FileLocation, _libraryItem.FGMasterFileLocation)
+        Using dialog As New SaveFileDialog With {.Filter = "Firmware and dataset files (*.bv1;*.cf1)|*.bv1;*.cf1", .FileName = UpdateFile.CreateFileName(), .InitialDirectory = IO.Path.GetDirectoryName(folder)}
+            If dialog.ShowDialog(Me) = DialogResult.OK Then SaveFile(dialog.FileName)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Writes the open file with the changes made in the pages (checksums rewritten) and shows the
+    ''' written file.
+    ''' </summary>
+    Public Function SaveFile(filePath As String) As Boolean
+        If Not UpdateFile.CommitToFile(filePath) Then
+            SetInformText(String.Format("Unable to save {0}.", filePath))
+            Return False
+        End If
+        Return OpenFile(filePath)
+    End Function
+
+    Private Sub btnReadDevice_Click(sender As Object, e As EventArgs) Handles btnReadDevice.Click
+        ReadDeviceDataset()
+    End Sub
+
+    ''' <summary>
+    ''' Reads the connected device's dataset through the device system's requests; the pages show
+    ''' it once the read has ended. The tabs stay locked meanwhile.
+    ''' </summary>
+    Public Sub ReadDeviceDataset()
+        Dim device As ZALTARO_BLL.AttachedSSPDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice
+        If device Is Nothing Then
+            SetInformText("Connect a device to read its dataset.")
+            Return
+        End If
+        SetInformText("Reading the dataset from the device...")
+        SetBusy(True)
+        ZALTARO_Interface.VMGlobals.gDeviceSystem.AddNewSystemRequest(Name, Sub()
+                                                                               Dim dataset As New ZALTARO_BLL.OnDeviceDataset(device)
+                                                                               Dim read As Boolean = False
+                                                                               Try
+                                                                                   read = dataset.GetDeviceDataset()
+                                                                                   If read Then dataset.ParseData()
+                                                                               Catch ex As Exception
+                                                                                   read = False
+                                                                               End Try
+                                                                               Invoke(Sub() ShowDeviceDataset(device, If(read, dataset, Nothing)))
+                                                                           End Sub)
+    End Sub
+
+    Private Sub ShowDeviceDataset(device As ZALTARO_BLL.AttachedSSPDevice, dataset As ZALTARO_BLL.OnDeviceDataset)
+        SetBusy(False)
+        If dataset Is Nothing Then
+            SetInformText("Unable to read the dataset from the device.")
+            Return
+        End If
+        Dim item As New ZALTARO_Interface.FirmwareLibraryItem With {
+            .ValidatorCode = device.DeviceCode, .ValidatorName = device.DeviceName, .FileNameShort = "Dataset on the device",
+            .FileLocation = device.PortName, .FirmwareVersion = device.Device.FirmwareVersion, .DatasetFull = device.Device.DatasetVersion,
+            .Interfaces = String.Join(", ", device.Device.Interfaces),
+            .Currencies = String.Join(", ", dataset.ChannelData.Select(Function(c) c.Country).Distinct())}
+        UpdateFile = Nothing
+        UseDatasetOnDevice = True
+        RefreshData(item, dataset)
+        AllowChildModify(True)
+        UpdateButtons()
+    End Sub
+
+    Private Sub btnProgramDevice_Click(sender As Object, e As EventArgs) Handles btnProgramDevice.Click
+        ProgramDevice()
+    End Sub
+
+    ''' <summary>
+    ''' Programs the connected device with the open file, or with the dataset read from it as the
+    ''' pages have changed it, showing the progress. The device restarts after a successful run, so
+    ''' it is then removed from the main window.
+    ''' </summary>
+    Public Function ProgramDevice() As Boolean
+        Dim system As ZALTARO_BLL.SSPDeviceSystem = ZALTARO_Interface.VMGlobals.gDeviceSystem
+        Dim device As ZALTARO_BLL.AttachedSSPDevice = system.AttachedDevice
+        If device Is Nothing Then
+            SetInformText("Connect a device to program it.")
+            Return False
+        End If
+        Dim data As Byte() = If(UseDatasetOnDevice, DeviceDataset.GenerateUpdateFile(), UpdateFile.GetAsDownloadFile())
+        Dim program As New ZALTARO_BLL.ProgramDevice(device)
+        Dim progress As New DownloadProgress(If(UseDatasetOnDevice, device.DeviceName, _libraryItem.FileNameShort)) With {.Dock = DockStyle.Fill}
+
+        Using host As New Form With {.Text = "Program Device", .ClientSize = progress.Size, .FormBorderStyle = FormBorderStyle.FixedDialog, .ControlBox = False, .StartPosition = FormStartPosition.CenterParent},
+              poll As New Timer With {.Interval = 250}
+            host.Controls.Add(progress)
+            AddHandler progress.ButtonPressed, Sub(sender, e) If Not program.IsBusy Then host.Close()
+            AddHandler poll.Tick, Sub(sender, e)
+                                      ' RAM blocks are 128 bytes, update blocks 4096; each stage counts from 0.
+                                      Dim blockSize As Integer = If(program.ProgramStatus.Status = DOWNLOAD_STATUS.RAM_FILE_UPDATE, 128, 4096)
+                                      Dim percent As Integer = If(program.MaxBlock > 0, Math.Min(99, program.CurrentBlock * 100 \ program.MaxBlock), 0)
+                                      If program.IsBusy Then
+                                          progress.UpdateDownloadProgress(program.CurrentBlock * blockSize, program.MaxBlock * blockSize, percent)
+                                          Return
+                                      End If
+                                      poll.Stop()
+                                      If program.DidProgramSucceed Then
+                                          progress.UpdateDownloadProgress(data.Length, data.Length, 100)
+                                      Else
+                                          progress.UpdateDownloadProgress(program.CurrentBlock * blockSize, program.MaxBlock * blockSize, percent)
+                                          progress.UpdateUIComplete()
+                                      End If
+                                  End Sub
+            ' Nothing else may talk to the device while it takes the update.
+            system.StopDeviceAliveTimer()
+            system.StopDeviceRequestTimer()
+            SetBusy(True)
+            program.StartProgram(AppDomain.CurrentDomain.BaseDirectory, data)
+            poll.Start()
+            host.ShowDialog(Me)
+            SetBusy(False)
+        End Using
+
+        If program.DidProgramSucceed Then
+            If Not UseDatasetOnDevice Then _history.AddFilePath(If(String.IsNullOrEmpty(_libraryItem.FGMasterFileLocation), _libraryItem.FileLocation, _libraryItem.FGMasterFileLocation))
+            Dim main As MainFrm = TryCast(Application.OpenForms("MainFrm"), MainFrm)
+            If main IsNot Nothing Then main.btnRemoveDevices_Click(Me, EventArgs.Empty) Else system.EndSystem()
+            SetInformText("The device has been programmed and restarts. Connect to it again to use it.")
+        Else
+            system.StartDeviceAliveTimer()
+            system.StartDeviceRequestTimer()
+            SetInformText(ZALTARO_BLL.CommonMethods.GetDownloadStatusMessage(CType(program.ProgramStatus.Status, SharedEnums.DOWNLOAD_STATUS_ENUM)))
+        End If
+        Return program.DidProgramSucceed
+    End Function
+
+    ''' <summary>
+    ''' Locks this form's tab and the main window's tab (Tag "R") while the device is busy.
+    ''' </summary>
+    Private Sub SetBusy(busy As Boolean)
+        Dim tag As String = If(busy, "R", "")
+        If TabsFileData.SelectedTab IsNot Nothing Then TabsFileData.SelectedTab.Tag = tag
+        If TypeOf Parent Is TabPage Then Parent.Tag = tag
+        toolLibrary.Enabled = Not busy
+    End Sub
+
+    Private Sub UpdateButtons()
+        btnSaveFile.Enabled = Not UseDatasetOnDevice AndAlso UpdateFile IsNot Nothing
+        btnProgramDevice.Enabled = UseDatasetOnDevice OrElse UpdateFile IsNot Nothing
+    End Sub
+
+#End Region
 End Class

@@ -178,7 +178,7 @@ Public Class ccTalkData
             Dim cctString As String = channelData.GetCCTString
             ' A currency string starting with Chr(0) or a space marks an unused channel, so no row
             ' is made for it.
-            If Not (cctString.StartsWith(Chr(0)) Or cctString.StartsWith(" ")) Then
+            If Not (cctString.StartsWith(Chr(0), StringComparison.Ordinal) Or cctString.StartsWith(" ")) Then
                 Dim dataRow As New DataGridViewRow
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = String.Format("Channel {0}", channelData.Channel)})
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = channelData.CCTDenomination})
@@ -219,7 +219,7 @@ Public Class ccTalkData
 
         ' The file data has 16 channels, indexed from 0 and shown to the user numbered from 1.
         For channel As Integer = 0 To 15
-            If Not (_modifyFile.ccTalkCurrencyStrings(channel).StartsWith(Chr(0)) Or _modifyFile.ccTalkCurrencyStrings(channel).StartsWith(" ")) Then
+            If Not (_modifyFile.ccTalkCurrencyStrings(channel).StartsWith(Chr(0), StringComparison.Ordinal) Or _modifyFile.ccTalkCurrencyStrings(channel).StartsWith(" ")) Then
                 Dim dataRow As New DataGridViewRow
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = "Channel " & channel + 1})
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = _modifyFile.ccTalkCurrencyStrings(channel)})
@@ -260,7 +260,7 @@ Public Class ccTalkData
         Next
 
         For countryPos As Integer = 0 To _modifyFile.ccTalkCountries.Length - 1
-            If Not (_modifyFile.ccTalkCountries(countryPos).StartsWith(Chr(0)) Or _modifyFile.ccTalkCountries(countryPos).StartsWith(" ")) Then
+            If Not (_modifyFile.ccTalkCountries(countryPos).StartsWith(Chr(0), StringComparison.Ordinal) Or _modifyFile.ccTalkCountries(countryPos).StartsWith(" ")) Then
                 Dim dataRow As New DataGridViewRow
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = _modifyFile.ccTalkCountries(countryPos)})
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = _modifyFile.ccTalkDenominationMultis(countryPos)})
@@ -281,7 +281,7 @@ Public Class ccTalkData
         dgvccTalkSettings.Rows.Clear()
 
         For channel As Integer = 0 To 15
-            If Not (_updateFile.ccTalkCurrencyStrings(channel).StartsWith(Chr(0)) Or _updateFile.ccTalkCurrencyStrings(channel).StartsWith(" ")) Then
+            If Not (_updateFile.ccTalkCurrencyStrings(channel).StartsWith(Chr(0), StringComparison.Ordinal) Or _updateFile.ccTalkCurrencyStrings(channel).StartsWith(" ")) Then
                 Dim dataRow As New DataGridViewRow
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = "Channel " & channel + 1})
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = _updateFile.ccTalkCurrencyStrings(channel)})
@@ -316,7 +316,7 @@ Public Class ccTalkData
         Next
 
         For countryPos As Integer = 0 To _updateFile.ccTalkCountries.Length - 1
-            If Not (_updateFile.ccTalkCountries(countryPos).StartsWith(Chr(0)) Or _updateFile.ccTalkCountries(countryPos).StartsWith(" ")) Then
+            If Not (_updateFile.ccTalkCountries(countryPos).StartsWith(Chr(0), StringComparison.Ordinal) Or _updateFile.ccTalkCountries(countryPos).StartsWith(" ")) Then
                 Dim dataRow As New DataGridViewRow
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = _updateFile.ccTalkCountries(countryPos)})
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = _updateFile.ccTalkDenominationMultis(countryPos)})
@@ -351,7 +351,7 @@ Public Class ccTalkData
         End If
 
         For channel As Integer = 0 To 15
-            If Not (updateOrModify.ccTalkCurrencyStrings(channel).StartsWith(Chr(0)) Or updateOrModify.ccTalkCurrencyStrings(channel).StartsWith(" ")) Then
+            If Not (updateOrModify.ccTalkCurrencyStrings(channel).StartsWith(Chr(0), StringComparison.Ordinal) Or updateOrModify.ccTalkCurrencyStrings(channel).StartsWith(" ")) Then
                 Dim dataRow As New DataGridViewRow
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = "Channel " & channel + 1})
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = updateOrModify.ccTalkCurrencyStrings(channel)})

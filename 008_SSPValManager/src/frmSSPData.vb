@@ -848,6 +848,10 @@ Public Class frmSSPData
             Else
                 Me.ModifyFile.ChangeChannelPulses(tempCell.OwningRow.Tag, CUShort(tempCell.Value))
             End If
+        ElseIf e.ColumnIndex = 5 Then
+            ' Mono's combo box editor never marks the cell dirty, so the choice is handed on here
+            ' too; handing it on twice changes nothing.
+            Me.ChangeInhibitComboSelection(e.RowIndex)
         End If
 
     End Sub

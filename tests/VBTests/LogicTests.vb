@@ -12,7 +12,7 @@ Public Class LogicFileTests
     ''' A small .bv1 (NV200, code 0x10): firmware "NV02001234567890" issue 1.23, EUR, 3 channels of
     ''' 5, 10 and 20 with multiplier 100, channel 2 inhibited, interfaces SSP and CC2.
     ''' </summary>
-    Private Shared Function BuildBv1() As Byte()
+    Friend Shared Function BuildBv1() As Byte()
         Dim f(D + QT + 5 + 3 * REC - 1) As Byte
         Encoding.ASCII.GetBytes("ITL").CopyTo(f, 0)
         f(5) = &H10
@@ -199,10 +199,6 @@ Public Class LogicDeviceTests
                      dataset.ChannelData.Select(Function(c) c.Denomination * dataset.DatasetData.SSPMultiplier).ToArray())
         Assert.Equal("EUR", dataset.ChannelData(6).Country)
 
-        ' The stand-in's dataset has no ccTalk strings; a device's always has one per channel.
-        For Each ch In dataset.ChannelData
-            ch.CCTCountry = "EU" : ch.CCTDenomination = CUShort(ch.Channel) : ch.CCTIssue = "A"
-        Next
         Assert.True(dataset.ChangeChannelInhibit(2, True))
         Dim image As Byte() = dataset.GenerateUpdateFile()
         Dim ramLength As Integer = BitConverter.ToInt32(image.Skip(7).Take(4).Reverse().ToArray(), 0)
@@ -211,7 +207,7 @@ Public Class LogicDeviceTests
         Dim config As Integer = 128 + ramLength + 4096
         Assert.Equal(CByte(1), image(config + 24))
         Assert.Equal(CByte(255), image(config + 58 + 1))
-        Assert.Equal("EU0002A", Encoding.ASCII.GetString(image, config + 106 + 7, 7))
+        Assert.Equal("EU0010A", Encoding.ASCII.GetString(image, config + 106 + 7, 7))
         Dim size As Integer = BitConverter.ToUInt16(image, config + 1)
         Assert.Equal(BitConverter.GetBytes(ChecksumTools.CalculateChecksum(image, CUInt(config + 5), CUInt(size - 5))), image.Skip(config + 3).Take(2).ToArray())
     End Sub

@@ -3230,7 +3230,9 @@ namespace SSPDevice
                     {
                         for (num9 = 0; num9 < 0x80; num9++)
                         {
-                            byte temp3 = this.mDownloadfileData[num3];
+                            // Update data that ends inside its last block is sent padded with
+                            // zeros to the whole block.
+                            byte temp3 = num3 < this.mDownloadfileData.Length ? this.mDownloadfileData[num3] : (byte)0;
                             y[num9] = temp3;
                             num3++;
                             num2 = (byte)(y[num9] ^ num2);

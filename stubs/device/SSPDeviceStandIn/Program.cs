@@ -225,7 +225,9 @@ namespace SSPDeviceStandIn
             byte[] p = c.Skip(1).ToArray();
             if (programArmed && c.Length == 128)
             {
-                programArmed = false; header = c; ramLength = BE(c, 7); xor = 0; chunk.Clear();
+                programArmed = false;
+                if (c[5] != Code) { Log("download header refused: it is for device code " + c[5]); return R(0xF5); }
+                header = c; ramLength = BE(c, 7); xor = 0; chunk.Clear();
                 mode = Mode.Ram; lastByte = DateTime.UtcNow;
                 Log("download header accepted, RAM " + ramLength + " bytes");
                 return Ok;
@@ -516,6 +518,12 @@ namespace SSPDeviceStandIn
             memory[38] = (byte)(mult >> 16); memory[39] = (byte)(mult >> 8); memory[40] = (byte)mult;
             memory[41] = (byte)n;
             for (int i = 0; i < n && i < 16; i++) memory[42 + i] = (byte)(Denoms[i].Value / mult);
+            memory[89] = (byte)n; memory[90] = 1;                                     // ccTalk: highest channel, one country
+            string cc = Country.Substring(0, 2);
+            Encoding.ASCII.GetBytes(cc).CopyTo(memory, 91);
+            U16((int)RealMultiplier).CopyTo(memory, 97); memory[103] = 2;             // its multiplier and decimal places
+            for (int i = 0; i < n && i < 16; i++)                                     // per channel: country, 4-digit value, issue
+                Encoding.ASCII.GetBytes(cc + (Denoms[i].Value / RealMultiplier).ToString("D4") + "A").CopyTo(memory, 106 + i * 7);
             memory[236] = 100; memory[237] = 100; memory[238] = 1;
             U16(0x80).CopyTo(memory, face + 1);
             memory[face + 19] = (byte)n;
