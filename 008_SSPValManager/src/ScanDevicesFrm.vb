@@ -94,6 +94,13 @@ Public Class ScanDevicesFrm
         If Not _isFinishedScanning AndAlso e.CloseReason = CloseReason.UserClosing Then
             VMGlobals.gDeviceSystem.ForceComPortCloseOnConnectingDevice()
         End If
+
+        ' The device system outlives this dialog: unhook so a later scan does not write to it.
+        RemoveHandler VMGlobals.gDeviceSystem.Inform_CouldNotOpenPort, AddressOf Scan_CouldNotOpenPort
+        RemoveHandler VMGlobals.gDeviceSystem.Inform_EncryptionTestFail, AddressOf Scan_EncryptionTestFail
+        RemoveHandler VMGlobals.gDeviceSystem.Inform_SuccessfulConnection, AddressOf Scan_SuccessfulConnection
+        RemoveHandler VMGlobals.gDeviceSystem.Inform_TestConnectionFail, AddressOf Scan_TestConnectionFail
+        RemoveHandler VMGlobals.gDeviceSystem.Inform_UnsupportedDevice, AddressOf Scan_UnsupportedDevice
     End Sub
 
     Public Function GetPorts() As List(Of String)

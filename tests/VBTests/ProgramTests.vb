@@ -60,7 +60,7 @@ Public Class ProgramTests
 End Class
 
 ' 008 with the stand-in device (stubs/device): a scan from the main window connects and the tabs
-' for the device appear; removing the device takes them away again.
+' for the device appear; removing the device takes them away again, and a new scan brings them back.
 <Collection("Program")>
 Public Class ProgramDeviceTests
     Implements IDisposable
@@ -108,6 +108,10 @@ Public Class ProgramDeviceTests
             Assert.Equal({"Library"}, titles())
             Assert.Null(SSPValManager.ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice)
             Assert.True(main.btnScanDevices.Enabled)
+
+            ' A second scan in the same session finds the device again.
+            main.btnScanDevices.PerformClick()
+            Assert.Equal({"Run", "Options", "Commands", "Library"}, titles())
         End Using
     End Sub
 
