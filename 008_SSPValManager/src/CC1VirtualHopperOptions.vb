@@ -282,8 +282,11 @@ Public Class CC1VirtualHopperOptions
       End If
    End Sub
 
+   ''' <summary>
+   ''' Writes one EEPROM page, as ReadEEData reads it: 0x30, 5, EEPROM, WRITE_DATA, the page, the data.
+   ''' </summary>
    Private Sub WriteEEData(page As Byte, data As Byte())
-      Dim response = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SendEXPCommand_MULTDIM(SharedEnumsComs.SSP_EXP_COMMAND.WRITE_DATA, SharedEnumsComs.SSP_EXP_COMMAND.WRITE_EE_MEMORY, data, False)
+      Dim response = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SendEXPCommand_MULTDIM(SharedEnumsComs.SSP_EXP_COMMAND.EEPROM, SharedEnumsComs.SSP_EXP_COMMAND.WRITE_DATA, {page}.Concat(data).ToArray(), False)
       Dim result As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())
       result = If(response Is Nothing, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()), CType(response, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())))
       Dim commandResult As SharedEnumsComs.SSP_COMMAND_RESPONSE = result.Key
@@ -568,12 +571,12 @@ Public Class CC1VirtualHopperOptions
       Dim device = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
       Dim data(-1) As Byte
       ' A response other than CMD_OK returns an empty array, which callers index into directly.
-      Dim response = device.ReadDataEXP(SharedEnumsComs.SSP_EXP_COMMAND.EEPROM, 23)
+      Dim response = device.ReadDataEXP(SharedEnumsComs.SSP_EXP_COMMAND.EEPROM, page)
       Dim readCc1QR As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())
       readCc1QR = If(response Is Nothing, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()), CType(response, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())))
       If readCc1QR.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
-         Array.Resize(data, device.SSPCommand.ResponseDataLength)
-         Array.Copy(device.SSPCommand.ResponseData, data, device.SSPCommand.ResponseDataLength)
+         ' The reply's data comes with the response code (the device's own command is not the one sent).
+         data = readCc1QR.Value
       End If
       Return data
    End Function

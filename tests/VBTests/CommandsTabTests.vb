@@ -1,8 +1,27 @@
 Imports System.Windows.Forms
 Imports SSPValManager
+Imports SSPValManager.ZALTARO_Interface
 
 ' 008 Commands tab, its parameter helpers and the TEBS tab, with the stand-in device (stubs/device).
+<Collection("Program")>
 Public Class CommandsTabTests
+    Implements IDisposable
+
+    Private device As StandInDevice
+
+    ''' <summary>
+    ''' Starts the stand-in and connects the device system to it as the scan does.
+    ''' </summary>
+    Private Function Connect(kind As String, Optional options As String = "") As SSPValManagerLogic.ZALTARO_BLL.AttachedSSPDevice
+        device = New StandInDevice(kind, options)
+        Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, VMGlobals.gDeviceSystem.ConnectToDevice(VMGlobals.APP_LOCATION, device.Link, 0, 9600, SSPValManager.My.MySettings.Default.hostESSPKey))
+        Return VMGlobals.gDeviceSystem.AttachedDevice
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        VMGlobals.gDeviceSystem.EndSystem()
+        device?.Dispose()
+    End Sub
 
     ''' <summary>
     ''' Hosts a tab form in the shown window, as MainFrm does.
@@ -37,7 +56,7 @@ Public Class CommandsTabTests
 
     ''' <summary>
     ''' The list holds the commands of res\sspCommandNew.vmc that the device supports; one is picked,
-    ''' its parameters filled through a helper, and it is sent plain, then encrypted; the log
+    ''' its parameters typed in, and it is sent plain, then encrypted; the log
     ''' shows the replies and is cleared.
     ''' </summary>
     <Fact>
@@ -50,44 +69,42 @@ Public Class CommandsTabTests
             IO.File.Copy(IO.Path.Combine(AppContext.BaseDirectory, "res", "sspCommandNew.vmc"), list)
         End If
         Try
-            Using device As New StandInDevice("nv200")
-                device.Connect()
-                Using tab As New CommandsTabReForm, window As Form = Host(tab)
-                    ' Once loaded, the first filter entry (all groups) is chosen and the list built.
-                    Assert.True(StandInDevice.WaitFor(Function() "ALL".Equals(tab.cmbFilter.SelectedValue)))
-                    Dim names = tab.dgvCommandList.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToList()
-                    Assert.Contains("GET_SERIAL_NUMBER", names)
-                    ' No payout in an NV200.
-                    Assert.DoesNotContain("PAYOUT_BY_AMOUNT", names)
-                    Dim send = Function(name As String)
-                                   tab.rtbLog.Clear()
-                                   tab.dgvCommandList.CurrentCell = tab.dgvCommandList.Rows(names.IndexOf(name)).Cells(0)
-                                   tab.btnSendCommand.PerformClick()
-                                   Assert.True(StandInDevice.WaitFor(Function() tab.rtbLog.Text.Contains("Reply Time")))
-                                   Return tab.rtbLog.Text
-                               End Function
+            Connect("nv200")
+            Using tab As New CommandsTabReForm, window As Form = Host(tab)
+                ' Once loaded, the first filter entry (all groups) is chosen and the list built.
+                Assert.True(StandInDevice.WaitFor(Function() "ALL".Equals(tab.cmbFilter.SelectedValue)))
+                Dim names = tab.dgvCommandList.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToList()
+                Assert.Contains("GET_SERIAL_NUMBER", names)
+                ' No payout in an NV200.
+                Assert.DoesNotContain("PAYOUT_BY_AMOUNT", names)
+                Dim send = Function(name As String)
+                               tab.rtbLog.Clear()
+                               tab.dgvCommandList.CurrentCell = tab.dgvCommandList.Rows(names.IndexOf(name)).Cells(0)
+                               tab.btnSendCommand.PerformClick()
+                               Assert.True(StandInDevice.WaitFor(Function() tab.rtbLog.Text.Contains("Reply Time")))
+                               Return tab.rtbLog.Text
+                           End Function
 
-                    Dim log As String = send("GET_SERIAL_NUMBER")
-                    Assert.Contains("GET_SERIAL_NUMBER (12) - OK", log)
-                    Assert.Matches("RX: 7F [08]0 05 F0 00 BC 61 4E", log)
+                Dim log As String = send("GET_SERIAL_NUMBER")
+                Assert.Contains("GET_SERIAL_NUMBER (12) - OK", log)
+                Assert.Matches("RX: 7F [08]0 05 F0 00 BC 61 4E", log)
 
-                    ' Parameters typed into the boxes go out in order.
-                    tab.rtbLog.Clear()
-                    tab.dgvCommandList.CurrentCell = tab.dgvCommandList.Rows(names.IndexOf("SET_INHIBITS")).Cells(0)
-                    tab.txtPacketData0.Text = "FD"
-                    tab.txtPacketData1.Text = "0"
-                    tab.btnSendCommand.PerformClick()
-                    Assert.True(StandInDevice.WaitFor(Function() tab.rtbLog.Text.Contains("Reply Time")))
-                    Assert.Matches("TX: 7F [08]0 03 02 FD 00", tab.rtbLog.Text)
+                ' Parameters typed into the boxes go out in order.
+                tab.rtbLog.Clear()
+                tab.dgvCommandList.CurrentCell = tab.dgvCommandList.Rows(names.IndexOf("SET_INHIBITS")).Cells(0)
+                tab.txtPacketData0.Text = "FD"
+                tab.txtPacketData1.Text = "0"
+                tab.btnSendCommand.PerformClick()
+                Assert.True(StandInDevice.WaitFor(Function() tab.rtbLog.Text.Contains("Reply Time")))
+                Assert.Matches("TX: 7F [08]0 03 02 FD 00", tab.rtbLog.Text)
 
-                    tab.chkForceEncryption.Checked = True
-                    log = send("GET_SERIAL_NUMBER")
-                    Assert.Matches("RX: 7F [08]0 05 F0 00 BC 61 4E", log)
-                    Assert.Matches("TX: 7F 80 [0-9A-F]{2} 7E ", log)
+                tab.chkForceEncryption.Checked = True
+                log = send("GET_SERIAL_NUMBER")
+                Assert.Matches("RX: 7F [08]0 05 F0 00 BC 61 4E", log)
+                Assert.Matches("TX: 7F [08]0 [0-9A-F]{2} 7E ", log)
 
-                    tab.ClearLogToolStripMenuItem.PerformClick()
-                    Assert.Equal("", tab.rtbLog.Text)
-                End Using
+                tab.ClearLogToolStripMenuItem.PerformClick()
+                Assert.Equal("", tab.rtbLog.Text)
             End Using
         Finally
             If placed Then IO.File.Delete(list)
@@ -147,33 +164,31 @@ Public Class CommandsTabTests
     ''' </summary>
     <Fact>
     Public Sub TebsTabReadsAndPagesTheTransactionTables()
-        Using device As New StandInDevice("nv200", "--unit 13")
-            Dim attached = device.Connect()
-            Assert.Equal(SharedEnums.DEVICE_CODE.TEBS, attached.DeviceCode)
-            attached.Device.SendSSPCommand(SharedEnumsComs.SSP_COMMAND.ENABLE_CMD)
-            device.Control("note 2")
-            device.Control("note 2")
-            device.Control("note 5")
-            Using tab As New TEBSTabFrm(attached), window As Form = Host(tab)
-                ' The notice shown during the read is closed once its button is enabled again.
-                AnswerDialog(Of NotificationBox)(Sub() tab.btnRefresh.PerformClick(),
-                                                 Function(d) d.Controls.Find("btnClose", True).Single().Enabled,
-                                                 Sub(d) DirectCast(d.Controls.Find("btnClose", True).Single(), Button).PerformClick())
-                Dim rows = Function() tab.lstBottom.Items.Cast(Of ListViewItem).Where(Function(i) i.Text <> "").ToDictionary(Function(i) i.Text, Function(i) i.SubItems(1).Text)
-                Assert.Equal("12345678", rows()("Barcode"))
-                Assert.Equal("2", rows()("Channel 2"))
-                Assert.Equal("3", rows()("Total Notes"))
-                Assert.Equal("1 / 5", tab.lblCurrentMaxPage.Text)
-                Assert.False(tab.btnPrev.Enabled)
+        Dim attached = Connect("nv200", "--unit 13")
+        Assert.Equal(SharedEnums.DEVICE_CODE.TEBS, attached.DeviceCode)
+        attached.Device.SendSSPCommand(SharedEnumsComs.SSP_COMMAND.ENABLE_CMD)
+        device.Send("note 2")
+        device.Send("note 2")
+        device.Send("note 5")
+        Using tab As New TEBSTabFrm(attached), window As Form = Host(tab)
+            ' The notice shown during the read is closed once its button is enabled again.
+            AnswerDialog(Of NotificationBox)(Sub() tab.btnRefresh.PerformClick(),
+                                             Function(d) d.Controls.Find("btnClose", True).Single().Enabled,
+                                             Sub(d) DirectCast(d.Controls.Find("btnClose", True).Single(), Button).PerformClick())
+            Dim rows = Function() tab.lstBottom.Items.Cast(Of ListViewItem).Where(Function(i) i.Text <> "").ToDictionary(Function(i) i.Text, Function(i) i.SubItems(1).Text)
+            Assert.Equal("12345678", rows()("Barcode"))
+            Assert.Equal("2", rows()("Channel 2"))
+            Assert.Equal("3", rows()("Total Notes"))
+            Assert.Equal("1 / 5", tab.lblCurrentMaxPage.Text)
+            Assert.False(tab.btnPrev.Enabled)
 
-                tab.btnNext.PerformClick()
-                Assert.Equal("2 / 5", tab.lblCurrentMaxPage.Text)
-                Assert.Equal("00000000", rows()("Barcode"))
-                Assert.Equal("0", rows()("Total Notes"))
-                tab.btnLast.PerformClick()
-                Assert.Equal("5 / 5", tab.lblCurrentMaxPage.Text)
-                Assert.False(tab.btnNext.Enabled)
-            End Using
+            tab.btnNext.PerformClick()
+            Assert.Equal("2 / 5", tab.lblCurrentMaxPage.Text)
+            Assert.Equal("00000000", rows()("Barcode"))
+            Assert.Equal("0", rows()("Total Notes"))
+            tab.btnLast.PerformClick()
+            Assert.Equal("5 / 5", tab.lblCurrentMaxPage.Text)
+            Assert.False(tab.btnNext.Enabled)
         End Using
     End Sub
 

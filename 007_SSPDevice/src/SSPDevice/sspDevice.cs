@@ -2012,6 +2012,12 @@ namespace SSPDevice
                         this.mDeviceCode = DEVICE_CODE.TEBS_PAYOUT;
                         break;
                     }
+                    if ((int)rCode == (int)SharedEnums.REQUEST_CODE.NV4000)
+                    {
+                        this.mDeviceName = "NV4000";
+                        this.mDeviceCode = DEVICE_CODE.NV4000;
+                        break;
+                    }
 
                     this.mDeviceName = "NV200";
                     // mSeperatePayoutDevice comes from the setup request and changes both the name
@@ -3230,7 +3236,9 @@ namespace SSPDevice
                     {
                         for (num9 = 0; num9 < 0x80; num9++)
                         {
-                            byte temp3 = this.mDownloadfileData[num3];
+                            // Update data that ends inside its last block is sent padded with
+                            // zeros to the whole block.
+                            byte temp3 = num3 < this.mDownloadfileData.Length ? this.mDownloadfileData[num3] : (byte)0;
                             y[num9] = temp3;
                             num3++;
                             num2 = (byte)(y[num9] ^ num2);
