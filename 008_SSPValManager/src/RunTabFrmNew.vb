@@ -104,8 +104,8 @@ Public Class RunTabFrmNew
         _commandsControl.btnSetRoutes.Visible = isNV4000
         _commandsControl.btnMoreRcCommands.Visible = isRC
         _commandsControl.btnLateralLevels.Visible = TypeOf _channelControl Is ChannelDataTwinSCS
-        _commandsControl.btnPayInRoutes.Visible = _commandsControl.btnLateralLevels.Visible
-        _commandsControl.btnTwinMode.Visible = _commandsControl.btnLateralLevels.Visible
+        _commandsControl.btnPayInRoutes.Visible = TypeOf _channelControl Is ChannelDataTwinSCS
+        _commandsControl.btnTwinMode.Visible = TypeOf _channelControl Is ChannelDataTwinSCS
         _commandsControl.btnHopperOptions.Visible = ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse ZALTARO_BLL.CommonMethods.IsCoinValidator(code)
     End Sub
 

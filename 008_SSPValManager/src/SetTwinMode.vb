@@ -25,7 +25,7 @@ Public Class SetTwinMode
 
             mycmnd = VMGlobals.gDeviceSystem.AttachedDevice.Device
 
-            Dim response As Generic.KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte())
+            Dim response As Generic.KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())
             response = mycmnd.SendSSPCommand(SSP_COMMAND.EXPANSION, outBuf)
 
             '   Check device received command OK
@@ -129,7 +129,7 @@ Public Class SetTwinMode
 
             mycmnd = VMGlobals.gDeviceSystem.AttachedDevice.Device
 
-            Dim response As Generic.KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte())
+            Dim response As Generic.KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())
             response = mycmnd.SendSSPCommand(SSP_COMMAND.EXPANSION, outBuf)
 
             '   Check device received command OK

@@ -2,11 +2,11 @@
 # Starts the stand-in SSP device (stubs/device) in the background: a socat pty pair whose program
 # end is LINK (default /dev/ttyUSB9, which Mono's SerialPort.GetPortNames lists) and the stand-in on
 # the other end. Returns once the device is ready. Stop it with stop-device.sh LINK.
-# Usage: start-device.sh nv200|nv11|payout|hopper [LINK] [stand-in options, e.g. --key HEX --levels 5,5]
+# Usage: start-device.sh nv200|nv11|payout|hopper|twin [LINK] [stand-in options, e.g. --key HEX --levels 5,5]
 # Control lines ("note 3", "coin 100", "state") go to the FIFO printed as CONTROL; the log is LOG.
 set -euo pipefail
 here="$(cd "$(dirname "$0")" && pwd)"
-kind="${1:?usage: start-device.sh nv200|nv11|payout|hopper [LINK] [options]}"
+kind="${1:?usage: start-device.sh nv200|nv11|payout|hopper|twin [LINK] [options]}"
 link="${2:-/dev/ttyUSB9}"
 shift $(( $# < 2 ? $# : 2 ))
 state="/tmp/ssp-standin/$(printf %s "$link" | tr / _)"

@@ -237,6 +237,31 @@ Public Class RunTabTests
     End Sub
 
     <Fact>
+    Public Sub TwinCoinSystemShowsPayInRoutesAndLateralLevelsAndSetsTheTwinMode()
+        Connect("twin", "--payin 0,1")
+        Dim twin = Find(Of ChannelDataTwinSCS)()
+        Assert.NotNull(twin)
+        ' Slot k shows channel k + 1: label 3 is its pay-in route, label 4 its lateral level.
+        Dim slots = CType(GetType(ChannelDataTwinSCS).GetField("_channelDataBottomHalf", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(twin), Dictionary(Of Integer, List(Of Control)))
+        Assert.Equal({"Master", "Slave"}, {slots(0)(3).Text, slots(1)(3).Text})
+        device.Send("coin 2")
+        WaitFor(Function() Stat(RunTabSessionStatsConsts.TextCoinIn) = 1, "the coin was not counted")
+        run.UpdateTwinChannels()
+        WaitFor(Function() slots(1)(4).Text = "1" AndAlso slots(0)(4).Text = "0", "the lateral level was not read")
+
+        Dim commands = Find(Of RunCommandsControl)()
+        WithDialog(Of SetTwinMode)(Sub() commands.btnTwinMode.PerformClick(),
+                                   Sub(frm)
+                                       WaitFor(Function() frm.datagridviewTwinMode.Rows.Count = 4, "the twin modes were not listed")
+                                       frm.datagridviewTwinMode.ClearSelection()
+                                       frm.datagridviewTwinMode.Rows(2).Selected = True
+                                       GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.datagridviewTwinMode, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                                       frm.btnSet.PerformClick()
+                                   End Sub)
+        WaitFor(Function() StandInLog.Contains("twin mode 2"), "the twin mode chosen was not sent")
+    End Sub
+
+    <Fact>
     Public Sub AJamShowsTheRecoveryNoticeAndItsRestartResetsTheDevice()
         Connect("payout")
         WithDialog(Of NotificationBox)(Sub()

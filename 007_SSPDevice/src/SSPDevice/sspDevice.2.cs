@@ -348,7 +348,7 @@ namespace SharedEnums
 namespace SSPDevice
 {
     /// <summary>
-    /// Numbering has gaps (no 5, 11 or 12), so values cannot be treated as a dense index.
+    /// Numbering has gaps (no 11 or 12), so values cannot be treated as a dense index.
     /// </summary>
     public enum REQUEST_CODE
     {
@@ -357,6 +357,7 @@ namespace SSPDevice
         SINGLE_COIN_HOPPER = 2,
         SMART_HOPPER = 3,
         BULK_COIN = 4,
+        TWIN_COIN_SYSTEM = 5,
         SMART_PAYOUT = 6,
         NOTE_FLOAT = 7,
         NVR280 = 8,

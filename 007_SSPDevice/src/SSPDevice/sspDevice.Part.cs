@@ -181,7 +181,7 @@ namespace SSPDevice
             this.mDataset.FirmwareIssue = this.mFirmwareIssue;
             string country = Encoding.ASCII.GetString(d, 5, 3);
             this.mDataset.CountryCode = country;
-            if ((REQUEST_CODE)d[0] == REQUEST_CODE.SMART_HOPPER || (REQUEST_CODE)d[0] == REQUEST_CODE.SMART_COIN_SYSTEM)
+            if ((REQUEST_CODE)d[0] == REQUEST_CODE.SMART_HOPPER || (REQUEST_CODE)d[0] == REQUEST_CODE.SMART_COIN_SYSTEM || (REQUEST_CODE)d[0] == REQUEST_CODE.TWIN_COIN_SYSTEM)
             {
                 byte protocol = d[8];
                 channels = d[9];

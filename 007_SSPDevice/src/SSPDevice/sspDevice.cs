@@ -2130,6 +2130,10 @@ namespace SSPDevice
                         case REQUEST_CODE.SMART_COIN_SYSTEM:
                             mDeviceName = "SMART Coin System";
                             break;
+
+                        case REQUEST_CODE.TWIN_COIN_SYSTEM:
+                            mDeviceName = "Twin SMART Coin System";
+                            break;
                     }
                     break;
 
@@ -2467,6 +2471,7 @@ namespace SSPDevice
                             case REQUEST_CODE.SMART_PAYOUT:
                             case REQUEST_CODE.NOTE_FLOAT:
                             case REQUEST_CODE.SMART_COIN_SYSTEM:
+                            case REQUEST_CODE.TWIN_COIN_SYSTEM:
                             case REQUEST_CODE.TEBS_PAYOUT:
                                 if ((sSP_COMMAND_RESPONSE = this.GetStoredLevels()) != SSP_COMMAND_RESPONSE.OK)
                                 {
@@ -5938,6 +5943,12 @@ namespace SSPDevice
                             mNotePayinSupport = true;
                             mTicketPayInSupport = true;
                             mTicketSupport = true;
+                            break;
+
+                        case REQUEST_CODE.TWIN_COIN_SYSTEM:
+                            mDeviceType = "Twin SMART Coin System";
+                            mCoinPayinSupport = true;
+                            mCoinPayoutSupport = true;
                             break;
 
                         case REQUEST_CODE.SMART_COIN_SYSTEM:

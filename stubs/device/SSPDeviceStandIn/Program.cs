@@ -1,5 +1,5 @@
 // Stand-in SSP device (stubs/device): not a device and not a rebuild of one. It answers, as ONE device
-// chosen at start (note validator, note payout/recycler or coin hopper), the SSP commands that the
+// chosen at start (note validator, note payout/recycler, coin hopper or twin coin system), the SSP commands that the
 // project's own code sends, on its end of a socat pty pair, from state it keeps. Unknown commands get
 // F2. Control lines on stdin or on the --control FIFO insert notes and coins: "note 3", "coin 100",
 // or report a jam: "jam". With --modules N a note recycler has N recycler modules (NV4000 module
@@ -22,6 +22,8 @@ namespace SSPDeviceStandIn
         public byte Route;      // 0 payout store, 1 cashbox
         public int Cashbox;
         public bool Inhibited;  // coin inhibit of a hopper
+        public byte PayIn;      // twin: pay-in route, 0 master, 1 slave
+        public int Lateral;     // twin: coins paid in to the slave
     }
 
     class Device
@@ -43,14 +45,14 @@ namespace SSPDeviceStandIn
         ulong fixedKey, generator, modulus;
         byte[] aesKey, memory;
         uint count;
-        byte protocol = 6, lastReject;
+        byte protocol = 6, lastReject, twinMode = 1;
         bool enabled, payoutEnabled = true, coinMechEnabled = true, programArmed, resetPending;
         ushort inhibits = 0xFFFF;
         byte[] options = new byte[2], bezel = new byte[5];
         readonly Queue<byte[]> events = new Queue<byte[]>();
         readonly Dictionary<string, byte[]> pages = new Dictionary<string, byte[]>();
 
-        bool IsHopper => Unit == 3;
+        bool IsHopper => Unit == 3 || Unit == 5;   // SMART hopper or twin coin system
         bool HasStore => Capacity > 0;
 
         public void Start()
@@ -480,6 +482,12 @@ namespace SSPDeviceStandIn
                     fixedKey = BitConverter.ToUInt64(p.Skip(3).Take(8).Reverse().ToArray(), 0); Log("fixed key set"); return Ok;
                 case 0x81 when sub == 0x0D && p.Length >= 6:                            // hopper interface name
                     Array.Copy(p, 3, Page("68:"), 9, 3); return Ok;
+                case 0x86 when Unit == 5 && p.Length >= 9:                              // twin: pay-in route, lateral level of value u32, country
+                case 0x89 when Unit == 5 && p.Length >= 9:
+                    int ti = Find(p, 2);
+                    return ti < 0 ? R(0xF4) : t == 0x86 ? R(0xF0, Denoms[ti].PayIn) : OkWith(U16(Denoms[ti].Lateral));
+                case 0x88 when Unit == 5: return R(0xF0, twinMode);                    // twin mode read, 0x87 mode: set
+                case 0x87 when Unit == 5 && p.Length >= 3: twinMode = sub; Log("twin mode " + sub); return Ok;
                 case 0x85 when p.Length >= 3:                                           // MDB note float channel option
                     Page("85:")[0] = sub; return Ok;
             }
@@ -564,7 +572,8 @@ namespace SSPDeviceStandIn
                     int i = Find(v, w.Length > 2 ? w[2] : Country);
                     if (!enabled || !coinMechEnabled || i < 0 || Denoms[i].Inhibited) { Event(0xBA); return "coin rejected"; }
                     Event(0xDF, BitConverter.GetBytes(v).Concat(Encoding.ASCII.GetBytes(Denoms[i].Country)).ToArray());
-                    if (Denoms[i].Route == 0 && Store.Count < Capacity) Store.Add(i); else Denoms[i].Cashbox++;
+                    if (Denoms[i].PayIn == 1) Denoms[i].Lateral++;
+                    else if (Denoms[i].Route == 0 && Store.Count < Capacity) Store.Add(i); else Denoms[i].Cashbox++;
                     return "coin " + v + " " + Denoms[i].Country;
                 case "jam": Event(0xE9); return "unsafe jam";
                 case "state":
@@ -587,6 +596,7 @@ namespace SSPDeviceStandIn
             ["nv11"] = new[] { "37", "7", "NV00114141498000", "EUR01610", "500,1000,2000,5000,10000,20000,50000", "30" },
             ["payout"] = new[] { "16", "6", "SP02004141498000", "EUR01610", "500,1000,2000,5000,10000,20000,50000", "80" },
             ["hopper"] = new[] { "39", "3", "SH04004141498000", "EUR00100", "1,2,5,10,20,50,100,200", "1000" },
+            ["twin"] = new[] { "39", "5", "SH04004141498000", "EUR00100", "1,2,5,10,20,50,100,200", "1000" },
         };
 
         static int Main(string[] args)
@@ -600,9 +610,9 @@ namespace SSPDeviceStandIn
             string kind = Get("kind", "nv200");
             if (!Kinds.TryGetValue(kind, out string[] def) || !o.ContainsKey("port"))
             {
-                Console.Error.WriteLine("usage: SSPDeviceStandIn.exe --port PTY --kind nv200|nv11|payout|hopper [--control FIFO] [--config FILE]\n" +
+                Console.Error.WriteLine("usage: SSPDeviceStandIn.exe --port PTY --kind nv200|nv11|payout|hopper|twin [--control FIFO] [--config FILE]\n" +
                     "  [--code N] [--unit N] [--firmware S] [--dataset S] [--country CCY] [--channels v1,v2..] [--levels n1,n2..]\n" +
-                    "  [--routes r1,r2..] [--serial N] [--key HEX] [--address N] [--protocol N] [--capacity N] [--modules N] [--interface CC1] [--verbose 1]");
+                    "  [--routes r1,r2..] [--payin r1,r2..] [--serial N] [--key HEX] [--address N] [--protocol N] [--capacity N] [--modules N] [--interface CC1] [--verbose 1]");
                 return 2;
             }
             var dev = new Device
@@ -618,7 +628,7 @@ namespace SSPDeviceStandIn
                 Serial = (uint)Num(Get("serial", "12345678")),
                 Address = (byte)Num(Get("address", "0")),
                 MaxProtocol = (byte)Num(Get("protocol", "7")),
-                RealMultiplier = kind == "hopper" ? 1u : 100u,
+                RealMultiplier = kind == "hopper" || kind == "twin" ? 1u : 100u,
                 Verbose = Get("verbose", "0") == "1",
             };
             if (o.TryGetValue("key", out string key)) dev.DefaultFixedKey = Convert.ToUInt64(key, 16);
@@ -626,9 +636,10 @@ namespace SSPDeviceStandIn
             uint[] values = Get("channels", def[4]).Split(',').Select(x => (uint)Num(x)).ToArray();
             string[] levels = Get("levels", "").Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
             string[] routes = Get("routes", kind == "nv11" ? "0" + string.Concat(Enumerable.Repeat(",1", values.Length - 1)) : "").Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
+            string[] payin = Get("payin", "").Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
             for (int i = 0; i < values.Length; i++)
             {
-                dev.Denoms.Add(new Denom { Value = values[i], Country = dev.Country, Route = (byte)(i < routes.Length ? Num(routes[i]) : 0) });
+                dev.Denoms.Add(new Denom { Value = values[i], Country = dev.Country, Route = (byte)(i < routes.Length ? Num(routes[i]) : 0), PayIn = (byte)(i < payin.Length ? Num(payin[i]) : 0) });
                 for (int k = 0; i < levels.Length && k < Num(levels[i]); k++) dev.Store.Add(i);
             }
             dev.Start();
