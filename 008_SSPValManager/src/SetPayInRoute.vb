@@ -39,10 +39,10 @@ Public Class SetPayInRoute
       Dim tResponse = CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, DeviceCMD).SendSSPCommand(SSP_COMMAND.GET_ROUTE, tDatas)
       ' A Nothing response becomes an empty pair, so the key check below still runs.
       Dim tResponseKvp = If(tResponse Is Nothing,
-                            New KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()),
-                            CType(tResponse, KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte())))
+                            New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()),
+                            CType(tResponse, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())))
 
-      If tResponseKvp.Key = SSP_COMMAND_RESPONSE.OK Then
+      If tResponseKvp.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
         ' The first response byte is the route (0 Master, 1 Slave); -1 remains when the call
         ' fails.
         tReturnRoute = CInt(tResponseKvp.Value(0))
