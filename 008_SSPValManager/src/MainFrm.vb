@@ -166,8 +166,8 @@ Public Class MainFrm
         Dim info As New InfoDialog With {.Text = "Device Information", .Caption = "No device attached"}
         Dim device As ZALTARO_BLL.AttachedSSPDevice = VMGlobals.gDeviceSystem.AttachedDevice
         If device IsNot Nothing Then
-            info.Caption = String.Format("{0}{1}Serial: {2}{1}Firmware: {3}{1}Dataset: {4}{1}Port/Address: {5}/{6}", device.DeviceName, vbCrLf,
-                                         device.SerialNumber, device.Device.FirmwareVersion, device.Device.DatasetVersion, device.PortName, device.SSPAddress)
+            info.Caption = String.Format("{0}{1}Serial: {2}{1}Firmware: {3}{1}Dataset: {4}", device.DeviceName, vbCrLf,
+                                         device.SerialNumber, device.Device.FirmwareVersion, device.Device.DatasetVersion)
             info.ChangeValIcon(device.DeviceName)
             info.ValidatorImage.Visible = True
         End If
