@@ -25,6 +25,18 @@ Public Class MainFrm
         UpdateDeviceControls()
     End Sub
 
+    ''' <summary>
+    ''' Configure's "Check For Updates On Start Up"; a location that can't be read is only logged.
+    ''' </summary>
+    Private Sub MainFrm_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        If Not My.Settings.chkAutoUpdate Then Return
+        Try
+            VersionParse.Check4IntUpdate(Me)
+        Catch ex As Exception
+            SharedUtils.Shared.ExceptionHandling.LogException(ex, Nothing)
+        End Try
+    End Sub
+
     Private Sub MainFrm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         VMGlobals.gDeviceSystem.EndSystem()
     End Sub

@@ -30,23 +30,25 @@ Public Class VersionParse
     End Function
 
     ''' <summary>
-    ''' Asks the update server at My.Settings.downloadLinkLocation for the latest version. When it
-    ''' is newer than this program, offers to download it into My Documents, showing the progress,
-    ''' and returns True; False when no newer version was found.
+    ''' Asks the update location at My.Settings.downloadLinkLocation (a folder URL) for the latest
+    ''' version, in its "version.txt". When that is newer than this program, offers to download the
+    ''' file whose URL its "link.txt" holds into My Documents, showing the progress, and returns
+    ''' True; False when no newer version was found.
     ''' </summary>
     Public Shared Function Check4IntUpdate(ByVal owner As Form) As Boolean
         If String.IsNullOrEmpty(My.Settings.downloadLinkLocation) Then Return False
+        Dim location As String = My.Settings.downloadLinkLocation.TrimEnd("/"c) & "/"
         Dim updater As New PrileLia With {.CurrentVersion = fileVersion}
-        updater.CheckForUpdates(My.Settings.downloadLinkLocation)
+        updater.CheckForUpdates(location & "version.txt")
         If Not updater.IsUpdateAvailable Then Return False
 
         If MessageBox.Show(owner, String.Format("Version {0} is available. Download it now?", updater.ServerVersion), "Validator Manager Update", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
-            Dim progress As New DownloadProgress(updater.GetUpdateFileName(My.Settings.downloadLinkLocation)) With {.Dock = DockStyle.Fill}
+            Dim progress As New DownloadProgress(updater.GetUpdateFileName(location & "link.txt")) With {.Dock = DockStyle.Fill}
             Dim host As New Form With {.Text = "Validator Manager Update", .ClientSize = progress.Size, .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterParent}
             host.Controls.Add(progress)
             AddHandler updater.DownloadProgressChanged, Sub(sender, e) progress.UpdateDownloadProgress(CInt(e.BytesReceived), CInt(e.TotalBytesToReceive), e.ProgressPercentage)
             AddHandler progress.ButtonPressed, Sub(sender, e) host.Close()
-            updater.DoDownload(My.Settings.downloadLinkLocation, Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments))
+            updater.DoDownload(location & "link.txt", Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments))
             host.ShowDialog(owner)
         End If
         Return True

@@ -39,7 +39,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(), _
-         Global.System.Configuration.DefaultSettingValueAttribute("")> _
+         Global.System.Configuration.DefaultSettingValueAttribute("file:///tmp/ssp-update/")> _
         Public Property downloadLinkLocation() As String
             Get
                 Return CType(Me("downloadLinkLocation"), String)

@@ -1,0 +1,149 @@
+Imports System.Windows.Forms
+Imports SSPValManager
+Imports SSPValManager.ZALTARO_Interface
+
+' 008's Configure dialog, update check (VersionParse over PrileLia, file:// update location) and
+' contact report (Contact_Form, Contact_DeviceDetails, PDF).
+Public Class ConfigureTests
+    Implements IDisposable
+
+    Private ReadOnly Settings As SSPValManager.My.MySettings = SSPValManager.My.MySettings.Default
+
+    Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "ssp-configure-" & Guid.NewGuid().ToString("N"))
+    Private link As String
+
+    Public Sub New()
+        IO.Directory.CreateDirectory(dir)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Settings.Reload()
+        If link IsNot Nothing Then
+            VMGlobals.gDeviceSystem.EndSystem()
+            RunDeviceScript("stop-device.sh", link)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Runs action while each modal form that opens is handed to answer once, when the
+    ''' application is next idle; returns the forms in the order they opened.
+    ''' </summary>
+    Private Shared Function Answering(action As Action, answer As Action(Of Form)) As List(Of Form)
+        Dim seen As New List(Of Form)
+        Dim onIdle As EventHandler = Sub()
+                                         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Not seen.Contains(x)).ToList()
+                                             seen.Add(f)
+                                             answer(f)
+                                         Next
+                                     End Sub
+        AddHandler Application.Idle, onIdle
+        Try
+            action()
+        Finally
+            RemoveHandler Application.Idle, onIdle
+        End Try
+        Return seen
+    End Function
+
+    Private Shared Function Find(Of T As Control)(parent As Control, Optional text As String = Nothing) As T
+        For Each c As Control In parent.Controls
+            If TypeOf c Is T AndAlso (text Is Nothing OrElse c.Text.Replace("&", "") = text) Then Return DirectCast(c, T)
+            Dim inner = Find(Of T)(c, text)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub OkSavesTheSettingsAndRefusesABadAddressOrLink()
+        Dim logDir As String = IO.Path.Combine(dir, "logs")
+        Using frm As New ConfigureFrm
+            frm.Show()
+            Application.DoEvents()
+            frm.txtNewAddress.Text = "300"
+            Dim shown = Answering(Sub() frm.btnAddAddress.PerformClick(), Sub(f) f.Close())
+            Assert.Single(shown)
+            frm.txtNewAddress.Text = "5"
+            frm.btnAddAddress.PerformClick()
+            frm.txtHostKey7.Text = "0A"
+            frm.chkEnableComsLog.Checked = True
+            frm.lblLogFilePath.Text = logDir
+            frm.chkAutoUpdate.Checked = True
+
+            frm.txtDownloadLinkLocation.Text = "not a link"
+            shown = Answering(Sub() frm.btnOK.PerformClick(), Sub(f) f.Close())
+            Assert.Single(shown)
+            Assert.False(frm.IsDisposed)
+            Assert.Equal("file:///tmp/ssp-update/", Settings.downloadLinkLocation)
+
+            frm.txtDownloadLinkLocation.Text = New Uri(dir).AbsoluteUri
+            frm.btnOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(frm.IsDisposed)
+        End Using
+        Assert.Equal("0,5,16", Settings.defaultAddresses)
+        Assert.Equal("674523016745230A", Settings.hostESSPKey)
+        Assert.True(Settings.chkAutoUpdate)
+        Assert.Equal(New Uri(dir).AbsoluteUri, Settings.downloadLinkLocation)
+        Assert.True(VMGlobals.gDeviceSystem.UseComsLog)
+        Assert.Equal(logDir, VMGlobals.gDeviceSystem.ComsLogFilePath)
+    End Sub
+
+    <Fact>
+    Public Sub UpdateCheckFindsNothingNewerOrDownloadsTheNewerVersion()
+        Dim current As String = Application.ProductVersion
+        Dim payload As String = IO.Path.Combine(dir, "release", "SSPValManager-new.exe")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(payload))
+        IO.File.WriteAllBytes(payload, Enumerable.Range(0, 300000).Select(Function(i) CByte(i Mod 251)).ToArray())
+        IO.File.WriteAllText(IO.Path.Combine(dir, "link.txt"), New Uri(payload).AbsoluteUri)
+        Settings.downloadLinkLocation = New Uri(dir).AbsoluteUri
+
+        IO.File.WriteAllText(IO.Path.Combine(dir, "version.txt"), current)
+        Assert.False(VersionParse.Check4IntUpdate(Nothing))
+
+        IO.File.WriteAllText(IO.Path.Combine(dir, "version.txt"), current & ".1")
+        Dim target As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "SSPValManager-new.exe")
+        Dim cwd As String = IO.Directory.GetCurrentDirectory()
+        Dim result As Boolean
+        Dim shown As List(Of Form)
+        Try
+            shown = Answering(Sub() result = VersionParse.Check4IntUpdate(Nothing), Sub(f) Find(Of Button)(f, "Yes").PerformClick())
+        Finally
+            IO.Directory.SetCurrentDirectory(cwd)
+        End Try
+        Assert.True(result)
+        Assert.Equal("Validator Manager Update", shown.Single().Text)
+        Assert.Equal(IO.File.ReadAllBytes(payload), IO.File.ReadAllBytes(target))
+        IO.File.Delete(target)
+    End Sub
+
+    <Fact>
+    Public Sub ContactReportNamesTheConnectedDevice()
+        link = IO.Path.Combine(IO.Path.GetTempPath(), "ssp-contact-" & Guid.NewGuid().ToString("N"))
+        RunDeviceScript("start-device.sh", "nv200 " & link)
+        Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, VMGlobals.gDeviceSystem.ConnectToDevice(VMGlobals.APP_LOCATION, link, 0, 9600, Settings.hostESSPKey))
+        Dim serial As String = VMGlobals.gDeviceSystem.AttachedDevice.SerialNumber.ToString()
+        Dim pdfPath As String = IO.Path.Combine(dir, "report.pdf")
+        Settings.dontShowTermsAgain = 1
+        Using frm As New Contact_Form
+            frm.Show()
+            Application.DoEvents()
+            Dim shown = Answering(Sub() Contact_Form.Device_Frm.btnReport.PerformClick(),
+                                  Sub(f)
+                                      Dim name = Find(Of ComboBox)(f, "")
+                                      If name Is Nothing Then
+                                          f.Close()
+                                      Else
+                                          name.Text = pdfPath
+                                          Find(Of Button)(f, "Save").PerformClick()
+                                      End If
+                                  End Sub)
+            Assert.Equal(2, shown.Count)
+        End Using
+        Dim reader As New iTextSharp.text.pdf.PdfReader(pdfPath)
+        Dim page As String = Text.Encoding.ASCII.GetString(reader.GetPageContent(1))
+        Assert.Contains("(" & serial & ")", page)
+        Assert.Contains("(" & VMGlobals.gDeviceSystem.AttachedDevice.DeviceName & ")", page)
+    End Sub
+
+End Class
