@@ -87,6 +87,7 @@ Public Class ConfigureTests
         Assert.Equal(New Uri(dir).AbsoluteUri, Settings.downloadLinkLocation)
         Assert.True(VMGlobals.gDeviceSystem.UseComsLog)
         Assert.Equal(logDir, VMGlobals.gDeviceSystem.ComsLogFilePath)
+        VMGlobals.gDeviceSystem.UseComsLog = False
     End Sub
 
     <Fact>
