@@ -48,7 +48,8 @@ Public Class VersionParse
             host.Controls.Add(progress)
             AddHandler updater.DownloadProgressChanged, Sub(sender, e) progress.UpdateDownloadProgress(CInt(e.BytesReceived), CInt(e.TotalBytesToReceive), e.ProgressPercentage)
             AddHandler progress.ButtonPressed, Sub(sender, e) host.Close()
-            updater.DoDownload(location & "link.txt", Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments))
+            ' The download starts once the dialog shows, so its end can't come before the dialog.
+            AddHandler host.Shown, Sub() updater.DoDownload(location & "link.txt", Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments))
             host.ShowDialog(owner)
         End If
         Return True

@@ -10,7 +10,7 @@ Public Class ConfigureTests
     Private ReadOnly Settings As SSPValManager.My.MySettings = SSPValManager.My.MySettings.Default
 
     Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "ssp-configure-" & Guid.NewGuid().ToString("N"))
-    Private link As String
+    Private device As StandInDevice
 
     Public Sub New()
         IO.Directory.CreateDirectory(dir)
@@ -18,9 +18,9 @@ Public Class ConfigureTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Settings.Reload()
-        If link IsNot Nothing Then
+        If device IsNot Nothing Then
             VMGlobals.gDeviceSystem.EndSystem()
-            RunDeviceScript("stop-device.sh", link)
+            device.Dispose()
         End If
     End Sub
 
@@ -92,7 +92,8 @@ Public Class ConfigureTests
 
     <Fact>
     Public Sub UpdateCheckFindsNothingNewerOrDownloadsTheNewerVersion()
-        Dim current As String = Application.ProductVersion
+        ' The program's own version, which Application.ProductVersion gives inside it.
+        Dim current As String = GetType(VersionParse).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyInformationalVersionAttribute), False).Cast(Of Reflection.AssemblyInformationalVersionAttribute)().Single().InformationalVersion
         Dim payload As String = IO.Path.Combine(dir, "release", "SSPValManager-new.exe")
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(payload))
         IO.File.WriteAllBytes(payload, Enumerable.Range(0, 300000).Select(Function(i) CByte(i Mod 251)).ToArray())
@@ -108,21 +109,22 @@ Public Class ConfigureTests
         Dim result As Boolean
         Dim shown As List(Of Form)
         Try
-            shown = Answering(Sub() result = VersionParse.Check4IntUpdate(Nothing), Sub(f) Find(Of Button)(f, "Yes").PerformClick())
+            shown = Answering(Sub() result = VersionParse.Check4IntUpdate(Nothing), Sub(f) If Find(Of Button)(f, "Yes") IsNot Nothing Then Find(Of Button)(f, "Yes").PerformClick())
         Finally
             IO.Directory.SetCurrentDirectory(cwd)
         End Try
         Assert.True(result)
-        Assert.Equal("Validator Manager Update", shown.Single().Text)
+        ' The offer, then the progress dialog, which closes itself at 100%.
+        Assert.Equal(2, shown.Count)
+        Assert.True(Find(Of DownloadProgress)(shown(1)).UpdateComplete)
         Assert.Equal(IO.File.ReadAllBytes(payload), IO.File.ReadAllBytes(target))
         IO.File.Delete(target)
     End Sub
 
     <Fact>
     Public Sub ContactReportNamesTheConnectedDevice()
-        link = IO.Path.Combine(IO.Path.GetTempPath(), "ssp-contact-" & Guid.NewGuid().ToString("N"))
-        RunDeviceScript("start-device.sh", "nv200 " & link)
-        Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, VMGlobals.gDeviceSystem.ConnectToDevice(VMGlobals.APP_LOCATION, link, 0, 9600, Settings.hostESSPKey))
+        device = New StandInDevice("nv200")
+        Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, VMGlobals.gDeviceSystem.ConnectToDevice(VMGlobals.APP_LOCATION, device.Link, 0, 9600, Settings.hostESSPKey))
         Dim serial As String = VMGlobals.gDeviceSystem.AttachedDevice.SerialNumber.ToString()
         Dim pdfPath As String = IO.Path.Combine(dir, "report.pdf")
         Settings.dontShowTermsAgain = 1
