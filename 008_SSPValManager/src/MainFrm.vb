@@ -26,9 +26,11 @@ Public Class MainFrm
     End Sub
 
     ''' <summary>
-    ''' Configure's "Check For Updates On Start Up"; a location that can't be read is only logged.
+    ''' Configure's "Check Device On Start Up" scans for a device, and "Check For Updates On Start
+    ''' Up" checks for an update; a location that can't be read is only logged.
     ''' </summary>
     Private Sub MainFrm_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        If My.Settings.chkAutoDetect Then btnScanDevices.PerformClick()
         If Not My.Settings.chkAutoUpdate Then Return
         Try
             VersionParse.Check4IntUpdate(Me)

@@ -59,7 +59,7 @@ Public Class ProgramTests
 
 End Class
 
-' 008 with the stand-in device (stubs/device): a scan from the main window connects and the tabs
+' 008 with the stand-in device (stubs/device): a scan at start connects and the tabs
 ' for the device appear; removing the device takes them away again, and a new scan brings them back.
 <Collection("Program")>
 Public Class ProgramDeviceTests
@@ -92,14 +92,16 @@ Public Class ProgramDeviceTests
             .lastConnectedPort = link
             .lastConnectedAddress = "0"
             .lastConnectedBaud = "9600"
+            .chkAutoDetect = True
         End With
         Using main As New MainFrm
+            ' "Check Device On Start Up" scans as the window is shown.
             main.Show()
             Application.DoEvents()
+            SSPValManager.My.MySettings.Default.chkAutoDetect = False
             Dim tabs = main.Controls.OfType(Of TabControl).Single()
             Dim titles = Function() tabs.TabPages.Cast(Of TabPage).Select(Function(p) p.Text).ToArray()
 
-            main.btnScanDevices.PerformClick()
             Assert.Equal({"Run", "Options", "Commands", "Library"}, titles())
             Assert.IsType(Of RunTabFrmNew)(Application.OpenForms("RunTabFrmNew"))
             Assert.False(main.btnScanDevices.Enabled)

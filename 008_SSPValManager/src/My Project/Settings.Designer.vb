@@ -116,7 +116,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(), _
-         Global.System.Configuration.DefaultSettingValueAttribute("True")> _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")> _
         Public Property chkAutoDetect() As Boolean
             Get
                 Return CType(Me("chkAutoDetect"), Boolean)
