@@ -150,34 +150,22 @@ End Class
 Public Class LogicDeviceTests
     Implements IDisposable
 
-    Private Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../.."))
     Private Const GoodKey As String = "6745230167452301"
-    Private ReadOnly link As String = Path.Combine(Path.GetTempPath(), "ssp-logic-" & Guid.NewGuid().ToString("N"))
+    Private standIn As StandInDevice
     Private ReadOnly system As New SSPDeviceSystem With {.ComsLogFilePath = Path.Combine(Path.GetTempPath(), "logic-log-" & Guid.NewGuid().ToString("N"))}
 
-    Private Shared Sub Run(script As String, args As String)
-        Dim start As New ProcessStartInfo("bash", Path.Combine(Root, "stubs/device", script) & " " & args) With {
-            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        start.EnvironmentVariables.Remove("LD_PRELOAD")
-        Using p As Process = Process.Start(start)
-            Dim output As String = p.StandardOutput.ReadToEnd() & p.StandardError.ReadToEnd()
-            p.WaitForExit()
-            Assert.True(p.ExitCode = 0, output)
-        End Using
-    End Sub
-
     Private Function Connect(key As String) As SharedEnums.DEVICECONNECT_FAILREASON
-        Return system.ConnectToDevice(AppContext.BaseDirectory, link, 0, 9600, key)
+        Return system.ConnectToDevice(AppContext.BaseDirectory, standIn.Link, 0, 9600, key)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         system.EndSystem()
-        Run("stop-device.sh", link)
+        standIn?.Dispose()
     End Sub
 
     <Fact>
     Public Sub ConnectsWithTheKeyAndWithoutEncryptionOnAWrongKey()
-        Run("start-device.sh", "nv200 " & link)
+        standIn = New StandInDevice("nv200")
         Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, Connect(GoodKey))
         Assert.Equal(SharedEnums.DEVICE_CODE.NV200, system.AttachedDevice.DeviceCode)
         Assert.True(system.AttachedDevice.HasPassedEncryption)
@@ -190,7 +178,7 @@ Public Class LogicDeviceTests
 
     <Fact>
     Public Sub ReadsTheDatasetAndBuildsAnUpdateImage()
-        Run("start-device.sh", "nv200 " & link)
+        standIn = New StandInDevice("nv200")
         Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, Connect(GoodKey))
         Dim dataset As New OnDeviceDataset(system.AttachedDevice)
         Assert.True(dataset.GetDeviceDataset())
@@ -214,7 +202,7 @@ Public Class LogicDeviceTests
 
     <Fact>
     Public Sub SetsAndReadsHopperOptions()
-        Run("start-device.sh", "hopper " & link)
+        standIn = New StandInDevice("hopper")
         Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, Connect(GoodKey))
         Dim device As DLLDevice.SSPDevice = system.AttachedDevice.Device
         Dim options(12) As Byte
@@ -229,7 +217,7 @@ Public Class LogicDeviceTests
 
     <Fact>
     Public Sub ProgramsAnUpdateFile()
-        Run("start-device.sh", "nv200 " & link)
+        standIn = New StandInDevice("nv200")
         Assert.Equal(SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, Connect(GoodKey))
 
         ' Header, one 128-byte RAM block (the res image) and one 4096-byte update block.

@@ -65,31 +65,19 @@ End Class
 Public Class ProgramDeviceTests
     Implements IDisposable
 
-    Private Shared ReadOnly Root As String = IO.Path.GetFullPath(IO.Path.Combine(AppContext.BaseDirectory, "../../../.."))
-    Private ReadOnly link As String = IO.Path.Combine(IO.Path.GetTempPath(), "ssp-program-" & Guid.NewGuid().ToString("N"))
-
-    Private Shared Sub Run(script As String, args As String)
-        Dim start As New ProcessStartInfo("bash", IO.Path.Combine(Root, "stubs/device", script) & " " & args) With {
-            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        start.EnvironmentVariables.Remove("LD_PRELOAD")
-        Using p As Process = Process.Start(start)
-            Dim output As String = p.StandardOutput.ReadToEnd() & p.StandardError.ReadToEnd()
-            p.WaitForExit()
-            Assert.True(p.ExitCode = 0, output)
-        End Using
-    End Sub
+    Private standIn As StandInDevice
 
     Public Sub Dispose() Implements IDisposable.Dispose
         SSPValManager.ZALTARO_Interface.VMGlobals.gDeviceSystem.EndSystem()
-        Run("stop-device.sh", link)
+        standIn?.Dispose()
     End Sub
 
     <Fact>
     Public Sub ScanSetsUpTheDeviceTabsAndRemoveResetsThem()
-        Run("start-device.sh", "nv200 " & link)
+        standIn = New StandInDevice("nv200")
         ' The scan tries the last connected port, address and baud first.
         With SSPValManager.My.MySettings.Default
-            .lastConnectedPort = link
+            .lastConnectedPort = standIn.Link
             .lastConnectedAddress = "0"
             .lastConnectedBaud = "9600"
             .chkAutoDetect = True
