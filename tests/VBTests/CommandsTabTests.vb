@@ -73,7 +73,7 @@ Public Class CommandsTabTests
             Using tab As New CommandsTabReForm, window As Form = Host(tab)
                 ' Once loaded, the first filter entry (all groups) is chosen and the list built.
                 Assert.True(StandInDevice.WaitFor(Function() "ALL".Equals(tab.cmbFilter.SelectedValue)))
-                StandInDevice.WaitFor(Function() False, 1)
+                Assert.True(StandInDevice.WaitFor(Function() tab.dgvCommandList.Rows.Count > 0))
                 Dim names = tab.dgvCommandList.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToList()
                 Assert.Contains("GET_SERIAL_NUMBER", names)
                 ' No payout in an NV200.
