@@ -73,9 +73,16 @@ Public Class CommandsTabTests
             Using tab As New CommandsTabReForm, window As Form = Host(tab)
                 ' Once loaded, the first filter entry (all groups) is chosen and the list built.
                 Assert.True(StandInDevice.WaitFor(Function() "ALL".Equals(tab.cmbFilter.SelectedValue)))
-                Assert.True(StandInDevice.WaitFor(Function() tab.dgvCommandList.Rows.Count > 0))
-                Dim names = tab.dgvCommandList.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToList()
-                Assert.Contains("GET_SERIAL_NUMBER", names)
+                ' The list fills from a pool thread: read it once it holds the command and stands still.
+                Dim names As List(Of String) = Nothing
+                Assert.True(StandInDevice.WaitFor(Function()
+                                                      Try
+                                                          names = tab.dgvCommandList.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToList()
+                                                          Return names.Contains("GET_SERIAL_NUMBER")
+                                                      Catch ex As InvalidOperationException
+                                                          Return False
+                                                      End Try
+                                                  End Function))
                 ' No payout in an NV200.
                 Assert.DoesNotContain("PAYOUT_BY_AMOUNT", names)
                 Dim send = Function(name As String)
