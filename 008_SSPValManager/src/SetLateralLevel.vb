@@ -70,8 +70,8 @@ Public Class SetLateralLevel
          Console.WriteLine("countryBytes(2) " & countryBytes(2).ToString)
 
 
-         ' send SAPPHIRE_PC_COMMAND.GET_DENOMINATION_LEVEL command
-         Dim cmdResp As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = CType(CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SendSSPCommand(SharedEnumsComs.SSP_COMMAND.GET_DENOMINATION_LEVEL, cmdData), KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()))
+         ' send the expansion command GetDenominationLateralLevel (0x89)
+         Dim cmdResp As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = CType(CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SendSSPCommand(SharedEnumsComs.SSP_COMMAND.EXPANSION, cmdData), KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()))
 
          ' if command successful
          If (cmdResp.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK) Then

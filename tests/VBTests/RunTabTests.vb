@@ -250,6 +250,17 @@ Public Class RunTabTests
         WaitFor(Function() slots(1)(4).Text = "1" AndAlso slots(0)(4).Text = "0", "the lateral level was not read")
 
         Dim commands = Find(Of RunCommandsControl)()
+        ' The two dialogs read the same values as the channel control, then close on Set.
+        WithDialog(Of SetPayInRoute)(Sub() commands.btnPayInRoutes.PerformClick(),
+                                     Sub(frm)
+                                         Assert.Equal({"Master", "Slave"}, frm.DenominationLevels.Take(2).Select(Function(l) l.PayInRoute))
+                                         frm.btnSetLevels.PerformClick()
+                                     End Sub)
+        WithDialog(Of SetLateralLevel)(Sub() commands.btnLateralLevels.PerformClick(),
+                                       Sub(frm)
+                                           Assert.Equal({"0", "1"}, frm.DenominationLateralLevels.Take(2).Select(Function(l) l.alf))
+                                           frm.btnSetLevels.PerformClick()
+                                       End Sub)
         WithDialog(Of SetTwinMode)(Sub() commands.btnTwinMode.PerformClick(),
                                    Sub(frm)
                                        WaitFor(Function() frm.datagridviewTwinMode.Rows.Count = 4, "the twin modes were not listed")
