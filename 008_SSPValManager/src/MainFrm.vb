@@ -139,6 +139,8 @@ Public Class MainFrm
         If ZALTARO_BLL.CommonMethods.IsTEBS(device.DeviceCode) Then
             _deviceTabs.Add(AddTab("TEBS", New TEBSTabFrm(device), 3))
         End If
+        ' Mono keeps showing the page that stood at 0 before the inserts unless the index changes.
+        tabsMain.SelectedIndex = tabsMain.TabCount - 1
         tabsMain.SelectedIndex = 0
         UpdateDeviceControls()
     End Sub

@@ -109,7 +109,7 @@ Partial Class SetLateralLevel
         '
         'dgvcolRoute
         '
-        Me.dgvcolRoute.DataPropertyName = "DenominationLateralLevel"
+        Me.dgvcolRoute.DataPropertyName = "alf"
         Me.dgvcolRoute.HeaderText = "Lateral Level"
         Me.dgvcolRoute.Name = "dgvcolRoute"
         Me.dgvcolRoute.ReadOnly = True

@@ -250,15 +250,15 @@ Public Class RunTabTests
         WaitFor(Function() slots(1)(4).Text = "1" AndAlso slots(0)(4).Text = "0", "the lateral level was not read")
 
         Dim commands = Find(Of RunCommandsControl)()
-        ' The two dialogs read the same values as the channel control, then close on Set.
+        ' The two dialogs show the same values as the channel control, then close on Set.
         WithDialog(Of SetPayInRoute)(Sub() commands.btnPayInRoutes.PerformClick(),
                                      Sub(frm)
-                                         Assert.Equal({"Master", "Slave"}, frm.DenominationLevels.Take(2).Select(Function(l) l.PayInRoute))
+                                         Assert.Equal({"Master", "Slave"}, frm.dgvLevels.Rows.Cast(Of DataGridViewRow).Take(2).Select(Function(r) r.Cells("dgvcolRoute").Value))
                                          frm.btnSetLevels.PerformClick()
                                      End Sub)
         WithDialog(Of SetLateralLevel)(Sub() commands.btnLateralLevels.PerformClick(),
                                        Sub(frm)
-                                           Assert.Equal({"0", "1"}, frm.DenominationLateralLevels.Take(2).Select(Function(l) l.alf))
+                                           Assert.Equal({"0", "1"}, frm.dgvLevels.Rows.Cast(Of DataGridViewRow).Take(2).Select(Function(r) r.Cells("dgvcolRoute").Value))
                                            frm.btnSetLevels.PerformClick()
                                        End Sub)
         WithDialog(Of SetTwinMode)(Sub() commands.btnTwinMode.PerformClick(),
