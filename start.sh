@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Starts SSPValManager (008's built exe) under Mono with the stand-ins: every stubs/*/ci-start.sh
 # (as .ci/run does) and a stand-in SSP device (stubs/device) on /dev/ttyUSB9, or $SSP_DEVICE_LINK.
-# Usage: ./start.sh [nv200|nv11|payout|hopper|none] [stand-in options, e.g. --key HEX --levels 5,5]
+# Usage: ./start.sh [nv200|nv11|payout|hopper|twin|none] [stand-in options, e.g. --key HEX --levels 5,5]
 # Insert a note or coin meanwhile: echo "note 3" > CONTROL (the path start-device.sh prints).
 set -euo pipefail
 cd "$(dirname "$0")"
