@@ -165,7 +165,7 @@ namespace DLLDevice
         /// </summary>
         public ValueType PayoutAmount(uint value, string country, PAYOUT_MODE payMode)
         {
-            return SendSSPCommand_ENCRYPT(SSP_COMMAND.PAYOUT_BY_AMOUNT, ValueCountry(new byte[0], value, country, (byte)payMode));
+            return SendSSPCommand_ENCRYPT(SSP_COMMAND.PAYOUT_BY_AMOUNT, ValueData(new byte[0], value, country, (byte)payMode));
         }
 
         /// <summary>
@@ -174,7 +174,7 @@ namespace DLLDevice
         public ValueType PayoutDenomination(uint value, ushort count, string country, PAYOUT_MODE payMode)
         {
             byte[] prefix = new byte[] { 1, (byte)count, (byte)(count >> 8) };
-            return SendSSPCommand_ENCRYPT(SSP_COMMAND.PAYOUT_BY_DENOMINATION, ValueCountry(prefix, value, country, (byte)payMode));
+            return SendSSPCommand_ENCRYPT(SSP_COMMAND.PAYOUT_BY_DENOMINATION, ValueData(prefix, value, country, (byte)payMode));
         }
 
         /// <summary>
@@ -182,16 +182,7 @@ namespace DLLDevice
         /// </summary>
         public ValueType SetRoute(global::SSPDevice.PAYOUT_ROUTE route, uint value, string country)
         {
-            return SendSSPCommand(SSP_COMMAND.SET_ROUTE, ValueCountry(new byte[] { (byte)route }, value, country));
-        }
-
-        private static byte[] ValueCountry(byte[] prefix, uint value, string country, params byte[] suffix)
-        {
-            List<byte> data = new List<byte>(prefix);
-            data.AddRange(BitConverter.GetBytes(value));
-            data.AddRange(System.Text.Encoding.ASCII.GetBytes((country ?? "").PadRight(3).Substring(0, 3)));
-            data.AddRange(suffix);
-            return data.ToArray();
+            return SendSSPCommand(SSP_COMMAND.SET_ROUTE, ValueData(new byte[] { (byte)route }, value, country));
         }
 
         /// <summary>

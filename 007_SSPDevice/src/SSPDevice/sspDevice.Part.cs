@@ -1,5 +1,5 @@
 using System;
-using System.IO.Ports;
+using System.Linq;
 using System.Text;
 using System.Timers;
 using ObteDor;
@@ -53,18 +53,13 @@ namespace SSPDevice
             return true;
         }
 
-        private bool SendPlain(byte header, string name, params byte[] parameters)
+        private SSP_COMMAND_RESPONSE Send(byte header, string name, params byte[] parameters)
         {
             this.msspCommand.CommandHeader = header;
             this.msspCommand.CommandName = name;
             this.msspCommand.ParameterLength = (byte)parameters.Length;
             Array.Copy(parameters, this.msspCommand.ParameterData, parameters.Length);
-            return this.msspComms.SendCommand(this.msspCommand);
-        }
-
-        private SSP_COMMAND_RESPONSE Send(byte header, string name, params byte[] parameters)
-        {
-            return SendPlain(header, name, parameters) ? this.msspCommand.GenericResponse : SSP_COMMAND_RESPONSE.FAIL;
+            return this.msspComms.SendCommand(this.msspCommand) ? this.msspCommand.GenericResponse : SSP_COMMAND_RESPONSE.FAIL;
         }
 
         /// <summary>
@@ -76,12 +71,13 @@ namespace SSPDevice
             return ValueData(prefix, (uint)this.mDataset.get_ChannelValues(channel), this.mDataset[channel]);
         }
 
-        private static byte[] ValueData(byte[] prefix, uint value, string country)
+        private protected static byte[] ValueData(byte[] prefix, uint value, string country, params byte[] suffix)
         {
-            byte[] data = new byte[prefix.Length + 7];
+            byte[] data = new byte[prefix.Length + 7 + suffix.Length];
             Array.Copy(prefix, data, prefix.Length);
             BitConverter.GetBytes(value).CopyTo(data, prefix.Length);
             Encoding.ASCII.GetBytes((country ?? "").PadRight(3).Substring(0, 3)).CopyTo(data, prefix.Length + 4);
+            suffix.CopyTo(data, prefix.Length + 7);
             return data;
         }
 
@@ -441,16 +437,16 @@ namespace SSPDevice
                 case NEW_REQUEST.PAYOUT_ENABLE: return Send(0x5C, "ENABLE PAYOUT DEVICE");
                 case NEW_REQUEST.PAYOUT_DISABLE: return Send(0x5B, "DISABLE PAYOUT DEVICE");
                 case NEW_REQUEST.DISPENSE:
-                    result = Send(0x33, "PAYOUT AMOUNT", ValueData(new byte[0], rq.Value[0], rq.Country[0]).Concat((byte)rq.PayMode));
+                    result = Send(0x33, "PAYOUT AMOUNT", ValueData(new byte[0], rq.Value[0], rq.Country[0], (byte)rq.PayMode));
                     break;
                 case NEW_REQUEST.DISPENSE_DENOM:
                 {
                     byte[] data = new byte[] { (byte)rq.NumberOfSubRequests };
                     for (int i = 0; i < rq.NumberOfSubRequests; i++)
                     {
-                        data = data.Concat(ValueData(BitConverter.GetBytes(rq.Level[i]), rq.Value[i], rq.Country[i]));
+                        data = data.Concat(ValueData(BitConverter.GetBytes(rq.Level[i]), rq.Value[i], rq.Country[i])).ToArray();
                     }
-                    result = Send(0x46, "PAYOUT BY DENOMINATION", data.Concat((byte)rq.PayMode));
+                    result = Send(0x46, "PAYOUT BY DENOMINATION", data.Concat(new[] { (byte)rq.PayMode }).ToArray());
                     break;
                 }
                 case NEW_REQUEST.DISPENSE_NF: return Send(0x42, "PAYOUT NOTE");
@@ -483,7 +479,7 @@ namespace SSPDevice
                     return result;
                 case NEW_REQUEST.SEND_CUSTOM_SSP_MESSAGE:
                     byte[] message = rq.MessageBytes ?? new byte[0];
-                    result = message.Length == 0 ? SSP_COMMAND_RESPONSE.FAIL : Send(message[0], "CUSTOM", message.Skip(1));
+                    result = message.Length == 0 ? SSP_COMMAND_RESPONSE.FAIL : Send(message[0], "CUSTOM", message.Skip(1).ToArray());
                     break;
                 case NEW_REQUEST.EMPTY: return Send(0x3F, "EMPTY ALL");
                 case NEW_REQUEST.SMART_EMPTY: return Send(0x52, "SMART EMPTY");
@@ -505,33 +501,6 @@ namespace SSPDevice
                 rq.PayResponse = (PAYOUT_RESPONSE)rq.MessageReplyBytes[0];
             }
             return result;
-        }
-
-        /// <summary>
-        /// The serial ports this machine offers (Mono lists /dev/ttyS*, /dev/ttyUSB* and
-        /// /dev/ttyACM*).
-        /// </summary>
-        internal static string[] GetPortNames()
-        {
-            return SerialPort.GetPortNames();
-        }
-    }
-
-    internal static class ByteArrayExtensions
-    {
-        internal static byte[] Concat(this byte[] first, params byte[] second)
-        {
-            byte[] all = new byte[first.Length + second.Length];
-            first.CopyTo(all, 0);
-            second.CopyTo(all, first.Length);
-            return all;
-        }
-
-        internal static byte[] Skip(this byte[] data, int count)
-        {
-            byte[] rest = new byte[Math.Max(0, data.Length - count)];
-            Array.Copy(data, count, rest, 0, rest.Length);
-            return rest;
         }
     }
 }

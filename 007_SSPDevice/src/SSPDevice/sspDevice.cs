@@ -4196,7 +4196,7 @@ namespace SSPDevice
             string[] strArray1;
             // The serial ports this machine knows about, by device name: ttyACM is a USB device of
             // its own, ttyUSB a USB serial converter (TTL) and ttyS a serial port.
-            strArray1 = GetPortNames();
+            strArray1 = SerialPort.GetPortNames();
             num2 = 0;
             if (0 < strArray1.Length)
             {
