@@ -302,42 +302,6 @@ Namespace Devart.Data.MySql
 
     Public Class MySqlDataAdapter
         Inherits DbDataAdapter
-
-        Public Shadows Property SelectCommand As MySqlCommand
-            Get
-                Return CType(MyBase.SelectCommand, MySqlCommand)
-            End Get
-            Set(value As MySqlCommand)
-                MyBase.SelectCommand = value
-            End Set
-        End Property
-
-        Public Shadows Property InsertCommand As MySqlCommand
-            Get
-                Return CType(MyBase.InsertCommand, MySqlCommand)
-            End Get
-            Set(value As MySqlCommand)
-                MyBase.InsertCommand = value
-            End Set
-        End Property
-
-        Public Shadows Property UpdateCommand As MySqlCommand
-            Get
-                Return CType(MyBase.UpdateCommand, MySqlCommand)
-            End Get
-            Set(value As MySqlCommand)
-                MyBase.UpdateCommand = value
-            End Set
-        End Property
-
-        Public Shadows Property DeleteCommand As MySqlCommand
-            Get
-                Return CType(MyBase.DeleteCommand, MySqlCommand)
-            End Get
-            Set(value As MySqlCommand)
-                MyBase.DeleteCommand = value
-            End Set
-        End Property
     End Class
 
 End Namespace

@@ -39,7 +39,6 @@ Public Class Utils
     ''' </summary>
     Public Shared Function GetEnumDescription(ByVal enumIndex As UInteger, ByVal [enum] As System.Type) As String
         Try
-            Dim enumType As System.Type = System.Enum.GetUnderlyingType([enum])
             Dim eIndexreturn As String = System.Enum.GetName([enum], enumIndex)
             Return eIndexreturn
         Catch ex As Exception
@@ -77,7 +76,7 @@ Public Class Utils
     ''' program's own folder when that is empty). createFolder makes the folder if it is missing.
     ''' </summary>
     Public Shared Function GetAPPDataFilePath(ByVal hostAppFolder As String, ByVal fileName As String, ByVal createFolder As Boolean) As String
-        If String.IsNullOrEmpty(hostAppFolder) Then hostAppFolder = AppDomain.CurrentDomain.BaseDirectory
+        If String.IsNullOrEmpty(hostAppFolder) Then hostAppFolder = SharedConstants.HOST_APP_LOCATION
         Dim folder As String = Path.Combine(hostAppFolder, "AppData")
         If createFolder Then Directory.CreateDirectory(folder)
         Return Path.Combine(folder, fileName)
