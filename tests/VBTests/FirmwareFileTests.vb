@@ -162,11 +162,7 @@ Public Class FirmwareFileTests
     Public Sub ReadsTheDeviceDatasetAndProgramsItBack()
         Connect("nv200")
         library.ReadDeviceDataset()
-        Dim deadline As Date = Now.AddSeconds(30)
-        While Not library.toolLibrary.Enabled AndAlso Now < deadline
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
+        StandInDevice.WaitFor(Function() library.toolLibrary.Enabled, 30)
         Assert.Equal({"File Information", "SSP/Pulse", "ccTalk", "MDB"}, Titles())
         Assert.Equal({"500", "1000", "2000", "5000", "10000", "20000", "50000"},
                      Page(Of frmSSPData)().dgvSSPChans.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)).ToArray())

@@ -22,7 +22,7 @@ Public Class RunTabTests
         host.Controls.Add(run)
         run.Show()
         host.Show()
-        DebugText = Function() run.lblDevice.Text & " " & String.Join(",", Find(Of IRunTabSessionStats)().SessionData) & vbLf & IO.File.ReadAllText("/tmp/ssp-standin/" & device.Link.Replace("/", "_") & "/log")
+        DebugText = Function() run.lblDevice.Text & " " & String.Join(",", Find(Of IRunTabSessionStats)().SessionData) & vbLf & device.Log
         WaitFor(Function() Find(Of RunCommandsControl)().btnDisable.Enabled, "the run loop did not start")
     End Sub
 
@@ -45,13 +45,8 @@ Public Class RunTabTests
     ' Added to a failure: the run tab's header and session stats and the stand-in's log.
     Private Shared DebugText As Func(Of String) = Function() ""
 
-    Private Shared Sub WaitFor(done As Func(Of Boolean), what As String, Optional ms As Integer = 6000)
-        Dim watch = Stopwatch.StartNew()
-        While Not done()
-            If watch.ElapsedMilliseconds > ms Then Assert.Fail(what & ": " & DebugText())
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
+    Private Shared Sub WaitFor(done As Func(Of Boolean), what As String)
+        If Not StandInDevice.WaitFor(done, 6) Then Assert.Fail(what & ": " & DebugText())
     End Sub
 
     Private Function Stat(name As String) As Integer
@@ -203,12 +198,6 @@ Public Class RunTabTests
         WithDialog(Of SetHopperOption)(Sub() commands.btnHopperOptions.PerformClick(), Sub(frm) frm.Close())
     End Sub
 
-    Private ReadOnly Property StandInLog As String
-        Get
-            Return IO.File.ReadAllText("/tmp/ssp-standin/" & device.Link.Replace("/", "_") & "/log")
-        End Get
-    End Property
-
     <Fact>
     Public Sub Nv4000RoutesToItsRecyclersAndSetsTheCassetteRouteAndLevel()
         Connect("payout", "--unit 19 --modules 2")
@@ -220,7 +209,7 @@ Public Class RunTabTests
                                                 frm.DenominationMultiRoutes(0).ChangeRoutes(New List(Of String) From {"", "Recycler 2", "", "", ""})
                                                 frm.btnSetRoutes.PerformClick()
                                             End Sub)
-        WaitFor(Function() StandInLog.Contains("3B 12 F4 01"), "the recycler route was not sent")
+        WaitFor(Function() device.Log.Contains("3B 12 F4 01"), "the recycler route was not sent")
         device.Send("note 1")
         WaitFor(Function() recyclers.SessionData("Recycler 2") = "1", "the note is not counted in recycler 2")
 
@@ -233,7 +222,7 @@ Public Class RunTabTests
                                             frm.btnSet.PerformClick()
                                         End Sub)
         device.Send("state")
-        WaitFor(Function() StandInLog.Contains("500:1/0r22") AndAlso StandInLog.Contains("rc level 50"), "the cassette route and level were not set")
+        WaitFor(Function() device.Log.Contains("500:1/0r22") AndAlso device.Log.Contains("rc level 50"), "the cassette route and level were not set")
     End Sub
 
     <Fact>
@@ -269,7 +258,7 @@ Public Class RunTabTests
                                        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.datagridviewTwinMode, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
                                        frm.btnSet.PerformClick()
                                    End Sub)
-        WaitFor(Function() StandInLog.Contains("twin mode 2"), "the twin mode chosen was not sent")
+        WaitFor(Function() device.Log.Contains("twin mode 2"), "the twin mode chosen was not sent")
     End Sub
 
     <Fact>
@@ -277,7 +266,7 @@ Public Class RunTabTests
         Connect("payout")
         WithDialog(Of NotificationBox)(Sub()
                                            device.Send("jam")
-                                           WaitFor(Function() Text.RegularExpressions.Regex.IsMatch(StandInLog, "\.\d{3} (enc )?01 -> F0"), "no reset was sent")
+                                           WaitFor(Function() Text.RegularExpressions.Regex.IsMatch(device.Log, "\.\d{3} (enc )?01 -> F0"), "no reset was sent")
                                        End Sub,
                                        Sub(frm)
                                            Dim notice = Assert.IsType(Of UCNotifyRunJamRecovery)(frm._contents)
