@@ -146,7 +146,9 @@ public class DeviceStandInTests : IDisposable
         Assert.True(p.ExitCode == 0, output);
         device = new DLLDevice.SSPDevice(AppContext.BaseDirectory) { BaudRate = 9600, SSPAddress = 0 };
         Assert.True(device.OpenPort(link));
-        return System.Text.RegularExpressions.Regex.Match(output, @"CONTROL=(\S+)").Groups[1].Value;
+        // The FIFO's path as start-device.sh makes it: under Mono the script's redirected output
+        // now and then comes back empty.
+        return "/tmp/ssp-standin/" + link.Replace("/", "_") + "/ctl";
     }
 
     public void Dispose()
