@@ -57,8 +57,9 @@ Public Class RunTabFrmNew
         Dim isPayout As Boolean = ZALTARO_BLL.CommonMethods.IsPayout(code)
         Dim isNV4000 As Boolean = ZALTARO_BLL.CommonMethods.IsNV4000(code)
         Dim isRC As Boolean = _device.Device.isRCConnected
+        Dim isCoin As Boolean = ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse ZALTARO_BLL.CommonMethods.IsCoinValidator(code)
 
-        If ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse ZALTARO_BLL.CommonMethods.IsCoinValidator(code) Then
+        If isCoin Then
             ' The twin coin system has pay-in routes and lateral levels of its own.
             _channelControl = If(_device.Device.DeviceType = SharedEnums.REQUEST_CODE.TWIN_COIN_SYSTEM, CType(New ChannelDataTwinSCS(highestChannel), IRunTabChannelData), New ChannelDataControlHopper(highestChannel))
             _sessionControl = New SessionControlHopper
@@ -91,11 +92,11 @@ Public Class RunTabFrmNew
             _recyclerControl.CreateLabels(RecyclerLabels)
             UpdateNV4000Counters()
         End If
-        _sessionControl.CreateLabels(If(ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse ZALTARO_BLL.CommonMethods.IsCoinValidator(code),
+        _sessionControl.CreateLabels(If(isCoin,
             New List(Of String) From {RunTabSessionStatsConsts.TextCoinIn, RunTabSessionStatsConsts.TextCoinOut, RunTabSessionStatsConsts.TextCoinsRejected, RunTabSessionStatsConsts.TextCoinsCashbox},
             New List(Of String) From {RunTabSessionStatsConsts.TextTotalStacked, RunTabSessionStatsConsts.TextTotalRejected, RunTabSessionStatsConsts.TextTotalDispensed, RunTabSessionStatsConsts.TextTotalStored}))
 
-        FillChannels()
+        FillChannels(isRC)
         _commandsControl.EnableEmptyPayout(isPayout)
         _commandsControl.EnableCashboxButton(ZALTARO_BLL.CommonMethods.IsTEBS(code))
         _commandsControl.EnableEscrowMode(Not ZALTARO_BLL.CommonMethods.IsCoinSystem(code))
@@ -103,18 +104,18 @@ Public Class RunTabFrmNew
         _commandsControl.btnSetLevels.Visible = ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse isNV4000
         _commandsControl.btnSetRoutes.Visible = isNV4000
         _commandsControl.btnMoreRcCommands.Visible = isRC
-        _commandsControl.btnLateralLevels.Visible = TypeOf _channelControl Is ChannelDataTwinSCS
-        _commandsControl.btnPayInRoutes.Visible = TypeOf _channelControl Is ChannelDataTwinSCS
-        _commandsControl.btnTwinMode.Visible = TypeOf _channelControl Is ChannelDataTwinSCS
-        _commandsControl.btnHopperOptions.Visible = ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse ZALTARO_BLL.CommonMethods.IsCoinValidator(code)
+        Dim isTwin As Boolean = TypeOf _channelControl Is ChannelDataTwinSCS
+        _commandsControl.btnLateralLevels.Visible = isTwin
+        _commandsControl.btnPayInRoutes.Visible = isTwin
+        _commandsControl.btnTwinMode.Visible = isTwin
+        _commandsControl.btnHopperOptions.Visible = isCoin
     End Sub
 
     ''' <summary>
     ''' One entry per channel of the dataset, with its route and stored level as the device keeps
     ''' them; the payout control gets the "CCC value" list of the channels.
     ''' </summary>
-    Private Sub FillChannels()
-        Dim payoutValues As New List(Of String)
+    Private Sub FillChannels(isRC As Boolean)
         Dim enabledMask As UInteger = _device.InhibitedChannels
         With _device.Device.DeviceDataset
             For i As Integer = 0 To .HighestChannel - 1
@@ -124,10 +125,9 @@ Public Class RunTabFrmNew
                 _channelControl.AddNewChannelData(i + 1, country, value, True, route)
                 _channelControl.UpdateInhibitStatus(i, (enabledMask And (1UI << i)) <> 0)
                 _channelControl.SetStoredLevel(i, _device.Device.StoredLevel(i))
-                payoutValues.Add(country & " " & ISOCurrency.CurrencyInfo.FormatDenomination(country, value))
             Next
         End With
-        _payoutControl.SetPayoutValues(payoutValues.Distinct.ToList, _device.Device.isRCConnected)
+        _payoutControl.SetPayoutValues(PayoutValues(), isRC)
         ' The channel filter's items read "CCC ch first-last": the country, then its channels.
         Dim dataset = _device.Device.DeviceDataset
         _channelControl.SetFilterCountries(Enumerable.Range(0, dataset.HighestChannel).GroupBy(Function(i) dataset.ChannelCodes(i)).Select(Function(g) String.Format("{0} ch {1}-{2}", g.Key, g.Min() + 1, g.Max() + 1)).ToList())
@@ -350,17 +350,21 @@ Public Class RunTabFrmNew
     ''' Gives the RC payout control the device's values again after its routes or levels changed.
     ''' </summary>
     Public Sub RefreshRCPayoutControl()
-        Dim payoutValues As New List(Of String)
-        With _device.Device.DeviceDataset
-            For i As Integer = 0 To .HighestChannel - 1
-                payoutValues.Add(.ChannelCodes(i) & " " & ISOCurrency.CurrencyInfo.FormatDenomination(.ChannelCodes(i), CInt(.ChannelValues(i))))
-            Next
-        End With
+        Dim values As List(Of String) = PayoutValues()
         OnUI(Sub()
                  Dim rcControl = TryCast(_payoutControl, PayoutControlRC)
-                 If rcControl IsNot Nothing Then rcControl.SetPayoutValues(payoutValues.Distinct.ToList, True)
+                 If rcControl IsNot Nothing Then rcControl.SetPayoutValues(values, True)
              End Sub)
     End Sub
+
+    ''' <summary>
+    ''' The payout controls' "CCC value" list: each country and value of the dataset once.
+    ''' </summary>
+    Private Function PayoutValues() As List(Of String)
+        With _device.Device.DeviceDataset
+            Return Enumerable.Range(0, .HighestChannel).Select(Function(i) .ChannelCodes(i) & " " & ISOCurrency.CurrencyInfo.FormatDenomination(.ChannelCodes(i), CInt(.ChannelValues(i)))).Distinct.ToList
+        End With
+    End Function
 
     ''' <summary>
     ''' Reads the device's stored levels again and shows them in the channel and session controls
