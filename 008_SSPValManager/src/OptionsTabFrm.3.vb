@@ -657,7 +657,7 @@ Partial Public Class OptionsTabFrm
     ''' </summary>
     Private Sub btnGetColour_Click(sender As Object, e As EventArgs) Handles btn_Current.Click
         If Not CommonMethods.HasBezel(VMGlobals.gDeviceSystem.AttachedDevice.DeviceCode) Then Return
-        Dim selected As BezelType = If(rdoBezelDisabled.Checked, BezelType.Disabled, BezelType.Enabled)
+        Dim selected As BezelType = SelectedBezelType()
         VMGlobals.gDeviceSystem.AddNewSystemRequest("OptionsTab", Sub() ShowDeviceBezel(_currentBezels, selected))
     End Sub
 
@@ -701,7 +701,7 @@ Partial Public Class OptionsTabFrm
         prevRadio = SelectedBezelType()
         Dim bz = _currentBezels.GetBezel(prevRadio)
         chkFlashMode.Enabled = (prevRadio = BezelType.Enabled)
-        SetBezelColourOnUI(bz.Colour, bz.Mode, prevRadio, True)
+        SetBezelColourOnUI(bz.Colour, , , True)
     End Sub
 
     ''' <summary>
@@ -720,11 +720,11 @@ Partial Public Class OptionsTabFrm
         End If
         isBezRainb = chkRestoreRainbow.Checked
         If chkRestoreDefault.Checked Then
-            SetBezelColourOnUI(New ZALTARO_Interface.BezelColour(), , SelectedBezelType(), True)
+            SetBezelColourOnUI(New ZALTARO_Interface.BezelColour(), , , True)
         ElseIf isBezRainb Then
-            SetBezelColourOnUI(ZALTARO_Interface.BezelColour.GetDefaultRainbow(VMGlobals.gDeviceSystem.AttachedDevice.DeviceCode), BezelMode.Rainbow, SelectedBezelType(), True)
+            SetBezelColourOnUI(ZALTARO_Interface.BezelColour.GetDefaultRainbow(VMGlobals.gDeviceSystem.AttachedDevice.DeviceCode), , , True)
         Else
-            SetBezelColourOnUI(prevBezColour, If(chkFlashMode.Checked, BezelMode.Flashing, BezelMode.Solid), SelectedBezelType(), True)
+            SetBezelColourOnUI(prevBezColour, , , True)
         End If
     End Sub
 
