@@ -37,24 +37,6 @@ Public Class CommandsTabTests
     End Function
 
     ''' <summary>
-    ''' Runs open, a call that shows a modal dialog of type T, and meanwhile answer on that dialog
-    ''' once ready says so.
-    ''' </summary>
-    Private Shared Sub AnswerDialog(Of T As Form)(open As Action, ready As Func(Of T, Boolean), answer As Action(Of T))
-        Using closer As New Timer With {.Interval = 100}
-            AddHandler closer.Tick, Sub()
-                                        Dim dialog As T = Application.OpenForms.OfType(Of T).FirstOrDefault()
-                                        If dialog IsNot Nothing AndAlso ready(dialog) Then
-                                            closer.Stop()
-                                            answer(dialog)
-                                        End If
-                                    End Sub
-            closer.Start()
-            open()
-        End Using
-    End Sub
-
-    ''' <summary>
     ''' The list holds the commands of res\sspCommandNew.vmc that the device supports; one is picked,
     ''' its parameters typed in, and it is sent plain, then encrypted; the log
     ''' shows the replies and is cleared.
@@ -180,9 +162,9 @@ Public Class CommandsTabTests
         device.Send("note 5")
         Using tab As New TEBSTabFrm(attached), window As Form = Host(tab)
             ' The notice shown during the read is closed once its button is enabled again.
-            AnswerDialog(Of NotificationBox)(Sub() tab.btnRefresh.PerformClick(),
-                                             Function(d) d.Controls.Find("btnClose", True).Single().Enabled,
-                                             Sub(d) DirectCast(d.Controls.Find("btnClose", True).Single(), Button).PerformClick())
+            StandInDevice.WithDialog(Of NotificationBox)(Sub() tab.btnRefresh.PerformClick(),
+                                                         Sub(d) DirectCast(d.Controls.Find("btnClose", True).Single(), Button).PerformClick(),
+                                                         Function(d) d.Controls.Find("btnClose", True).Single().Enabled)
             Dim rows = Function() tab.lstBottom.Items.Cast(Of ListViewItem).Where(Function(i) i.Text <> "").ToDictionary(Function(i) i.Text, Function(i) i.SubItems(1).Text)
             Assert.Equal("12345678", rows()("Barcode"))
             Assert.Equal("2", rows()("Channel 2"))

@@ -142,17 +142,12 @@ Public Class FirmwareFileTests
         Dim p As String = Write("pack.fg4", fg4.Concat(files(0)).Concat(files(1)).ToArray())
 
         ' The picker is modal: a timer picks the second firmware once it is listed.
-        Using picker As New Timer With {.Interval = 200}
-            AddHandler picker.Tick, Sub()
-                                        Dim extract = Application.OpenForms.OfType(Of ExtractFG4)().FirstOrDefault()
-                                        If extract Is Nothing OrElse extract.dgvIFSelector.Rows.Count < 2 Then Return
-                                        picker.Stop()
-                                        extract.dgvIFSelector.Rows(1).Selected = True
-                                        extract.btnSelect.PerformClick()
-                                    End Sub
-            picker.Start()
-            Assert.True(library.OpenFile(p))
-        End Using
+        StandInDevice.WithDialog(Of ExtractFG4)(Sub() Assert.True(library.OpenFile(p)),
+                                                Sub(extract)
+                                                    extract.dgvIFSelector.Rows(1).Selected = True
+                                                    extract.btnSelect.PerformClick()
+                                                End Sub,
+                                                Function(extract) extract.dgvIFSelector.Rows.Count >= 2)
         Dim details = Page(Of FileDataUI)()
         Assert.Equal("NV02009999999000", details.lblFirmwareVersionValue.Text)
         Assert.Equal("pack.fg4", details.lblFilenameText.Text)

@@ -148,36 +148,13 @@ Public Class RunTabTests
         WaitFor(Function() Levels.Take(2).SequenceEqual({0, 0}), "the payout was not emptied")
 
         ' The replenish dialog is modal: it is filled and sent from a timer while it is open.
-        Using filler As New Timer With {.Interval = 100}
-            AddHandler filler.Tick, Sub()
-                                        Dim frm = Application.OpenForms.OfType(Of ReplenishFrm).FirstOrDefault()
-                                        If frm Is Nothing Then Return
-                                        frm.txtReplenish.Text = "2"
-                                        frm.btnExecuteReplenishCommand.PerformClick()
-                                    End Sub
-            filler.Start()
-            commands.btnReplenish.PerformClick()
-        End Using
+        StandInDevice.WithDialog(Of ReplenishFrm)(Sub() commands.btnReplenish.PerformClick(),
+                                                  Sub(frm)
+                                                      frm.txtReplenish.Text = "2"
+                                                      frm.btnExecuteReplenishCommand.PerformClick()
+                                                  End Sub)
         WaitFor(Function() Levels.Take(2).Sum() = 2, "the notes were not replenished from the cashbox")
         Assert.True(commands.btnReplenish.Enabled)
-    End Sub
-
-    ''' <summary>
-    ''' Runs the action while a timer hands each open dialog of type T to the given sub.
-    ''' </summary>
-    Private Shared Sub WithDialog(Of T As Form)(action As Action, use As Action(Of T))
-        Dim seen As Boolean = False
-        Using watcher As New Timer With {.Interval = 100}
-            AddHandler watcher.Tick, Sub()
-                                         Dim frm = Application.OpenForms.OfType(Of T).FirstOrDefault()
-                                         If frm Is Nothing OrElse seen Then Return
-                                         seen = True
-                                         use(frm)
-                                     End Sub
-            watcher.Start()
-            action()
-        End Using
-        Assert.True(seen, GetType(T).Name & " was not shown")
     End Sub
 
     <Fact>
@@ -187,15 +164,15 @@ Public Class RunTabTests
         WaitFor(Function() Stat(RunTabSessionStatsConsts.TextCoinIn) = 1 AndAlso Levels(6) = 1, "the coin was not counted")
 
         Dim commands = Find(Of RunCommandsControl)()
-        WithDialog(Of SHSetLevelDialog)(Sub() commands.btnSetLevels.PerformClick(),
-                                        Sub(frm)
-                                            frm.DenominationLevels(0).ChangeLevel(5)
-                                            frm.DenominationLevels(1).ChangeRoute("Cashbox")
-                                            frm.btnSetLevels.PerformClick()
-                                        End Sub)
+        StandInDevice.WithDialog(Of SHSetLevelDialog)(Sub() commands.btnSetLevels.PerformClick(),
+                                                      Sub(frm)
+                                                          frm.DenominationLevels(0).ChangeLevel(5)
+                                                          frm.DenominationLevels(1).ChangeRoute("Cashbox")
+                                                          frm.btnSetLevels.PerformClick()
+                                                      End Sub)
         WaitFor(Function() Levels(0) = 5 AndAlso Levels(6) = 1, "the level set was not sent")
         WaitFor(Function() VMGlobals.gDeviceSystem.AttachedDevice.Device.Route(1) = "Cashbox", "the route set was not sent")
-        WithDialog(Of SetHopperOption)(Sub() commands.btnHopperOptions.PerformClick(), Sub(frm) frm.Close())
+        StandInDevice.WithDialog(Of SetHopperOption)(Sub() commands.btnHopperOptions.PerformClick(), Sub(frm) frm.Close())
     End Sub
 
     <Fact>
@@ -204,23 +181,23 @@ Public Class RunTabTests
         Dim commands = Find(Of RunCommandsControl)()
         Dim recyclers = Find(Of RecyclerControlNV4000)()
         Assert.Equal("0", recyclers.SessionData("Recycler 2"))
-        WithDialog(Of NV4000SetRouteDialog)(Sub() commands.btnSetRoutes.PerformClick(),
-                                            Sub(frm)
-                                                frm.DenominationMultiRoutes(0).ChangeRoutes(New List(Of String) From {"", "Recycler 2", "", "", ""})
-                                                frm.btnSetRoutes.PerformClick()
-                                            End Sub)
+        StandInDevice.WithDialog(Of NV4000SetRouteDialog)(Sub() commands.btnSetRoutes.PerformClick(),
+                                                          Sub(frm)
+                                                              frm.DenominationMultiRoutes(0).ChangeRoutes(New List(Of String) From {"", "Recycler 2", "", "", ""})
+                                                              frm.btnSetRoutes.PerformClick()
+                                                          End Sub)
         WaitFor(Function() device.Log.Contains("3B 12 F4 01"), "the recycler route was not sent")
         device.Send("note 1")
         WaitFor(Function() recyclers.SessionData("Recycler 2") = "1", "the note is not counted in recycler 2")
 
         ' More RC Commands closes itself and opens the RC route (then RC level) dialog.
-        WithDialog(Of SetRCRouteDialog)(Sub() WithDialog(Of MoreRcCommandsDialog)(Sub() commands.btnMoreRcCommands.PerformClick(), Sub(frm) frm.btnSet_RC_Route.PerformClick()),
-                                        Sub(frm) frm.btnSet.PerformClick())
-        WithDialog(Of SetRCLevelDialog)(Sub() WithDialog(Of MoreRcCommandsDialog)(Sub() commands.btnMoreRcCommands.PerformClick(), Sub(frm) frm.btnSet_RC_Level.PerformClick()),
-                                        Sub(frm)
-                                            frm.txtRCLevel.Text = "50"
-                                            frm.btnSet.PerformClick()
-                                        End Sub)
+        StandInDevice.WithDialog(Of SetRCRouteDialog)(Sub() StandInDevice.WithDialog(Of MoreRcCommandsDialog)(Sub() commands.btnMoreRcCommands.PerformClick(), Sub(frm) frm.btnSet_RC_Route.PerformClick()),
+                                                      Sub(frm) frm.btnSet.PerformClick())
+        StandInDevice.WithDialog(Of SetRCLevelDialog)(Sub() StandInDevice.WithDialog(Of MoreRcCommandsDialog)(Sub() commands.btnMoreRcCommands.PerformClick(), Sub(frm) frm.btnSet_RC_Level.PerformClick()),
+                                                      Sub(frm)
+                                                          frm.txtRCLevel.Text = "50"
+                                                          frm.btnSet.PerformClick()
+                                                      End Sub)
         device.Send("state")
         WaitFor(Function() device.Log.Contains("500:1/0r22") AndAlso device.Log.Contains("rc level 50"), "the cassette route and level were not set")
     End Sub
@@ -240,39 +217,39 @@ Public Class RunTabTests
 
         Dim commands = Find(Of RunCommandsControl)()
         ' The two dialogs show the same values as the channel control, then close on Set.
-        WithDialog(Of SetPayInRoute)(Sub() commands.btnPayInRoutes.PerformClick(),
-                                     Sub(frm)
-                                         Assert.Equal({"Master", "Slave"}, frm.dgvLevels.Rows.Cast(Of DataGridViewRow).Take(2).Select(Function(r) r.Cells("dgvcolRoute").Value))
-                                         frm.btnSetLevels.PerformClick()
-                                     End Sub)
-        WithDialog(Of SetLateralLevel)(Sub() commands.btnLateralLevels.PerformClick(),
-                                       Sub(frm)
-                                           Assert.Equal({"0", "1"}, frm.dgvLevels.Rows.Cast(Of DataGridViewRow).Take(2).Select(Function(r) r.Cells("dgvcolRoute").Value))
-                                           frm.btnSetLevels.PerformClick()
-                                       End Sub)
-        WithDialog(Of SetTwinMode)(Sub() commands.btnTwinMode.PerformClick(),
-                                   Sub(frm)
-                                       WaitFor(Function() frm.datagridviewTwinMode.Rows.Count = 4, "the twin modes were not listed")
-                                       frm.datagridviewTwinMode.ClearSelection()
-                                       frm.datagridviewTwinMode.Rows(2).Selected = True
-                                       GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.datagridviewTwinMode, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
-                                       frm.btnSet.PerformClick()
-                                   End Sub)
+        StandInDevice.WithDialog(Of SetPayInRoute)(Sub() commands.btnPayInRoutes.PerformClick(),
+                                                   Sub(frm)
+                                                       Assert.Equal({"Master", "Slave"}, frm.dgvLevels.Rows.Cast(Of DataGridViewRow).Take(2).Select(Function(r) r.Cells("dgvcolRoute").Value))
+                                                       frm.btnSetLevels.PerformClick()
+                                                   End Sub)
+        StandInDevice.WithDialog(Of SetLateralLevel)(Sub() commands.btnLateralLevels.PerformClick(),
+                                                     Sub(frm)
+                                                         Assert.Equal({"0", "1"}, frm.dgvLevels.Rows.Cast(Of DataGridViewRow).Take(2).Select(Function(r) r.Cells("dgvcolRoute").Value))
+                                                         frm.btnSetLevels.PerformClick()
+                                                     End Sub)
+        StandInDevice.WithDialog(Of SetTwinMode)(Sub() commands.btnTwinMode.PerformClick(),
+                                                 Sub(frm)
+                                                     WaitFor(Function() frm.datagridviewTwinMode.Rows.Count = 4, "the twin modes were not listed")
+                                                     frm.datagridviewTwinMode.ClearSelection()
+                                                     frm.datagridviewTwinMode.Rows(2).Selected = True
+                                                     GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.datagridviewTwinMode, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                                                     frm.btnSet.PerformClick()
+                                                 End Sub)
         WaitFor(Function() device.Log.Contains("twin mode 2"), "the twin mode chosen was not sent")
     End Sub
 
     <Fact>
     Public Sub AJamShowsTheRecoveryNoticeAndItsRestartResetsTheDevice()
         Connect("payout")
-        WithDialog(Of NotificationBox)(Sub()
-                                           device.Send("jam")
-                                           WaitFor(Function() Text.RegularExpressions.Regex.IsMatch(device.Log, "\.\d{3} (enc )?01 -> F0"), "no reset was sent")
-                                       End Sub,
-                                       Sub(frm)
-                                           Dim notice = Assert.IsType(Of UCNotifyRunJamRecovery)(frm._contents)
-                                           notice.chkBoxRestart.Checked = True
-                                           notice.btnStay.PerformClick()
-                                       End Sub)
+        StandInDevice.WithDialog(Of NotificationBox)(Sub()
+                                                         device.Send("jam")
+                                                         WaitFor(Function() Text.RegularExpressions.Regex.IsMatch(device.Log, "\.\d{3} (enc )?01 -> F0"), "no reset was sent")
+                                                     End Sub,
+                                                     Sub(frm)
+                                                         Dim notice = Assert.IsType(Of UCNotifyRunJamRecovery)(frm._contents)
+                                                         notice.chkBoxRestart.Checked = True
+                                                         notice.btnStay.PerformClick()
+                                                     End Sub)
     End Sub
 
 End Class

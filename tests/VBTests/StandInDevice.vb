@@ -30,6 +30,25 @@ Public Class StandInDevice
         End Get
     End Property
 
+    ''' <summary>
+    ''' Runs the action, which shows a modal dialog of type T, while a timer hands that dialog to
+    ''' use once, when ready (if given) says so; fails when it was not shown.
+    ''' </summary>
+    Public Shared Sub WithDialog(Of T As Windows.Forms.Form)(action As Action, use As Action(Of T), Optional ready As Func(Of T, Boolean) = Nothing)
+        Dim seen As Boolean = False
+        Using watcher As New Windows.Forms.Timer With {.Interval = 100}
+            AddHandler watcher.Tick, Sub()
+                                         Dim frm = Windows.Forms.Application.OpenForms.OfType(Of T).FirstOrDefault()
+                                         If frm Is Nothing OrElse seen OrElse (ready IsNot Nothing AndAlso Not ready(frm)) Then Return
+                                         seen = True
+                                         use(frm)
+                                     End Sub
+            watcher.Start()
+            action()
+        End Using
+        Assert.True(seen, GetType(T).Name & " was not shown")
+    End Sub
+
     ''' <summary>Pumps the message loop until the condition holds; False after the timeout.</summary>
     Public Shared Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 20) As Boolean
         Dim until = DateTime.UtcNow.AddSeconds(seconds)
