@@ -476,7 +476,15 @@ Public Partial Class LibraryParent
               poll As New Timer With {.Interval = 250}
             host.Controls.Add(progress)
             AddHandler progress.ButtonPressed, Sub(sender, e) If Not program.IsBusy Then host.Close()
+            Dim started As Boolean = False
             AddHandler poll.Tick, Sub(sender, e)
+                                      ' The download starts once the device's watch has stopped its run loop, which the
+                                      ' Run tab leaves stopped while the device is busy.
+                                      If Not started Then
+                                          If device.Device.SystemMode <> SharedEnums.SSP_SYSTEM_MODE.STOPPED Then Return
+                                          started = True
+                                          program.StartProgram(AppDomain.CurrentDomain.BaseDirectory, data)
+                                      End If
                                       ' RAM blocks are 128 bytes, update blocks 4096; each stage counts from 0.
                                       Dim blockSize As Integer = If(program.ProgramStatus.Status = DOWNLOAD_STATUS.RAM_FILE_UPDATE, 128, 4096)
                                       Dim percent As Integer = If(program.MaxBlock > 0, Math.Min(99, program.CurrentBlock * 100 \ program.MaxBlock), 0)
@@ -492,13 +500,15 @@ Public Partial Class LibraryParent
                                           progress.UpdateUIComplete()
                                       End If
                                   End Sub
-            ' Nothing else may talk to the device while it takes the update.
+            ' Nothing else may talk to the device while it takes the update: the timers stop, and the
+            ' run loop stops (above) and is started again only through the stopped request queue.
             system.StopDeviceAliveTimer()
             system.StopDeviceRequestTimer()
             SetBusy(True)
-            program.StartProgram(AppDomain.CurrentDomain.BaseDirectory, data)
+            device.IsBusy = True
             poll.Start()
             host.ShowDialog(Me)
+            device.IsBusy = False
             SetBusy(False)
         End Using
 

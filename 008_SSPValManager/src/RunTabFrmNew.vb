@@ -148,10 +148,12 @@ Public Class RunTabFrmNew
 
     ''' <summary>
     ''' The device's watch stops the loop at a tick that finds no request queued; while the user
-    ''' has not disabled the device, the run tab starts it again.
+    ''' has not disabled the device, the run tab starts it again. While the device is busy (being
+    ''' programmed, with the request queue stopped) the start waits in the queue.
     ''' </summary>
     Private Sub OnSystemTimeout(source As Object, reason As String)
-        If _running AndAlso Not IsDisposed Then StartRun()
+        If Not _running OrElse IsDisposed Then Return
+        If _device.IsBusy Then SendRequest(AddressOf StartRun) Else StartRun()
     End Sub
 
     ''' <summary>

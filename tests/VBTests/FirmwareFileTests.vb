@@ -168,19 +168,31 @@ Public Class FirmwareFileTests
         Assert.Null(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice)
     End Sub
 
+    ''' <summary>
+    ''' Scans as the main window does, so the Run tab's run loop goes on until programming starts.
+    ''' </summary>
+    Private Sub Scan()
+        If device Is Nothing Then device = New StandInDevice("nv200")
+        SSPValManager.My.MySettings.Default.lastConnectedPort = device.Link
+        main.btnScanDevices.PerformClick()
+        Dim loopRuns = Function() ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SystemMode = SharedEnums.SSP_SYSTEM_MODE.RUN
+        Assert.True(StandInDevice.WaitFor(loopRuns), "the run loop did not start")
+    End Sub
+
     <Fact>
     Public Sub ProgramsAFileAndTheStandInRefusesOneForAnotherDevice()
         Dim p As String = Write("small.bv1", Bv1())
-        Connect("nv200")
+        Scan()
         Assert.True(library.OpenFile(p))
         Assert.True(library.ProgramDevice())
         Assert.Equal({p}, New DownloadHistory("DownloadHistory.vmf").FilePaths)
 
-        Connect("nv200")
+        Scan()
         Assert.True(library.OpenFile(Write("nv11.bv1", Bv1(&H25))))
         Assert.False(library.ProgramDevice())
         Assert.StartsWith("Selected Firmware/Dataset File isn’t compatible", Page(Of FileDataUI)().lblSpecialInform.Text)
-        Assert.NotNull(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice)
+        ' After a failed programming the Run tab starts the run loop again.
+        Assert.True(StandInDevice.WaitFor(Function() ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SystemMode = SharedEnums.SSP_SYSTEM_MODE.RUN), "the run loop did not start again")
     End Sub
 
 End Class
