@@ -149,4 +149,18 @@ Public Class ConfigureTests
         Assert.Contains("(" & VMGlobals.gDeviceSystem.AttachedDevice.DeviceName & ")", page)
     End Sub
 
+    <Fact>
+    Public Sub AChangedSettingIsSavedWhenTheApplicationShutsDown()
+        Settings.Reload()
+        Dim port As String = Settings.lastConnectedPort
+        Settings.lastConnectedPort = "/dev/ttyKept"
+        GetType(ApplicationServices.WindowsFormsApplicationBase).GetMethod("OnShutdown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(SSPValManager.My.MyProject.Application, Nothing)
+        ' A new instance reads the user.config: the changed setting, and an unchanged one as it was.
+        Dim saved As New SSPValManager.My.MySettings
+        Assert.Equal("/dev/ttyKept", saved.lastConnectedPort)
+        Assert.Equal("9600,38400,115200", saved.defaultBauds)
+        Settings.lastConnectedPort = port
+        Settings.Save()
+    End Sub
+
 End Class
