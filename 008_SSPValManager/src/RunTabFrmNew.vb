@@ -54,7 +54,7 @@ Public Class RunTabFrmNew
     Private Sub CreateRunControls()
         Dim code = _device.DeviceCode
         Dim highestChannel As Integer = _device.Device.DeviceDataset.HighestChannel
-        Dim isPayout As Boolean = ZALTARO_BLL.CommonMethods.IsPayout(code)
+        Dim isPayout As Boolean = ZALTARO_BLL.CommonMethods.IsPayout(code) OrElse _device.Device.CoinPayoutSupport
         Dim isNV4000 As Boolean = ZALTARO_BLL.CommonMethods.IsNV4000(code)
         Dim isRC As Boolean = _device.Device.isRCConnected
         Dim isCoin As Boolean = ZALTARO_BLL.CommonMethods.IsCoinSystem(code) OrElse ZALTARO_BLL.CommonMethods.IsCoinValidator(code)

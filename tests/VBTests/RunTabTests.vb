@@ -158,7 +158,7 @@ Public Class RunTabTests
     End Sub
 
     <Fact>
-    Public Sub HopperCountsCoinsAndSendsTheLevelsAndRoutesSet()
+    Public Sub HopperCountsCoinsSendsTheLevelsAndRoutesSetAndPaysOut()
         Connect("hopper")
         device.Send("coin 100")
         WaitFor(Function() Stat(RunTabSessionStatsConsts.TextCoinIn) = 1 AndAlso Levels(6) = 1, "the coin was not counted")
@@ -173,6 +173,15 @@ Public Class RunTabTests
         WaitFor(Function() Levels(0) = 5 AndAlso Levels(6) = 1, "the level set was not sent")
         WaitFor(Function() VMGlobals.gDeviceSystem.AttachedDevice.Device.Route(1) = "Cashbox", "the route set was not sent")
         StandInDevice.WithDialog(Of SetHopperOption)(Sub() commands.btnHopperOptions.PerformClick(), Sub(frm) frm.Close())
+
+        ' A hopper pays coins out: 1.02 from the 1.00 coin and two 0.01 coins.
+        Dim payout = Find(Of PayoutControlStandard)()
+        payout.rdoAmount.Checked = True
+        payout.txtPayoutAmount.Text = "1.02"
+        payout.btnPayout.PerformClick()
+        WaitFor(Function() Levels(0) = 3 AndAlso Levels(6) = 0, "1.02 was not paid")
+        WaitFor(Function() Stat(RunTabSessionStatsConsts.TextCoinOut) = 3, "the paid coins were not counted")
+        Assert.True(commands.btnEmpty.Enabled)
     End Sub
 
     <Fact>
