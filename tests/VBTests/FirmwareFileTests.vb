@@ -175,9 +175,12 @@ Public Class FirmwareFileTests
         If device Is Nothing Then device = New StandInDevice("nv200")
         SSPValManager.My.MySettings.Default.lastConnectedPort = device.Link
         main.btnScanDevices.PerformClick()
-        Dim loopRuns = Function() ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SystemMode = SharedEnums.SSP_SYSTEM_MODE.RUN
-        Assert.True(StandInDevice.WaitFor(loopRuns), "the run loop did not start")
+        Assert.True(StandInDevice.WaitFor(AddressOf LoopRuns), "the run loop did not start")
     End Sub
+
+    Private Shared Function LoopRuns() As Boolean
+        Return ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SystemMode = SharedEnums.SSP_SYSTEM_MODE.RUN
+    End Function
 
     <Fact>
     Public Sub ProgramsAFileAndTheStandInRefusesOneForAnotherDevice()
@@ -192,7 +195,7 @@ Public Class FirmwareFileTests
         Assert.False(library.ProgramDevice())
         Assert.StartsWith("Selected Firmware/Dataset File isn’t compatible", Page(Of FileDataUI)().lblSpecialInform.Text)
         ' After a failed programming the Run tab starts the run loop again.
-        Assert.True(StandInDevice.WaitFor(Function() ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SystemMode = SharedEnums.SSP_SYSTEM_MODE.RUN), "the run loop did not start again")
+        Assert.True(StandInDevice.WaitFor(AddressOf LoopRuns), "the run loop did not start again")
     End Sub
 
 End Class
