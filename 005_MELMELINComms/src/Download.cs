@@ -204,7 +204,15 @@ namespace MELMELIN.Comms
         /// </summary>
         internal void DownloadThread()
         {
-            TransferFile();
+            try
+            {
+                TransferFile();
+            }
+            catch (Exception e)
+            {
+                ssp.log.Write("Download - transfer failed - " + e.Message);
+                sspDev.DownloadStatus.State = DownloadState.FILE_IO_ERROR;
+            }
 
             ssp.CloseComPort(false);
 
