@@ -280,7 +280,7 @@ namespace MELMELIN.Comms {
 				if (sspDev.CommandData[0] == SSP_CMD_SYNC) {
 					sspDev.sspSeq = SSP_SYNC_BIT;
 				}
-				if (sspDev.CommandDataLength == 0 || (sspDev.EncryptionStatus && sspDev.CommandDataLength > 247)) {
+				if (sspDev.CommandDataLength == 0 || (sspDev.EncryptionStatus && sspDev.CommandDataLength > 233)) {
 					IdenticalPacketsLogLast();
 					AddToLogFile("SendCommand Failed - invalid input data");
 					return sspDev.ResponseStatus;
@@ -669,7 +669,7 @@ namespace MELMELIN.Comms {
 						}
 					}, null);
 				} catch (Exception e) {
-					ComPortReadAsync();
+					ThreadPool.QueueUserWorkItem(state => ComPortReadAsync());
 					IdenticalPacketsLogLast();
 					AddToLogFile("ComPort read Failed - " + e.Message.Replace("\n", "").Replace("\r", ""));
 				}
