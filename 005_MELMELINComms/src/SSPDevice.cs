@@ -151,15 +151,15 @@ namespace MELMELIN.Comms
             System.Buffer.BlockCopy(this.ResponseData, 0, tmpResponseData, 0, 255);
 
             // Whatever ssp.NegotiateKeys changes in the buffers, lengths, status flags, retry
-            // level or timeout is put back below, so after the call the caller sees the state from
-            // before it and only the return value reports the outcome.
+            // level or timeout is put back below, except that a successful exchange leaves
+            // EncryptionStatus set to true.
             result = this.ssp.NegotiateKeys(this);
 
             System.Buffer.BlockCopy(tmpCommandData, 0, this.CommandData, 0, 255);
             System.Buffer.BlockCopy(tmpResponseData, 0, this.ResponseData, 0, 255);
             this.CommandDataLength = cachedCommandDataLength;
             this.ResponseDataLength = cachedResponseDataLength;
-            this.EncryptionStatus = cachedEncryptionStatus;
+            this.EncryptionStatus = result || cachedEncryptionStatus;
             this.PacketDecrypted = cachedPacketDecrypted;
             this.ResponseStatus = cachedResponseStatus;
             this.RetryLevel = cachedRetryLevel;
