@@ -694,8 +694,8 @@ namespace DLLComs
 		/// <summary>
 		/// Frames incoming bytes into mReceivedDataBuffer one byte at a time. State is kept across
 		/// calls, so one packet may arrive over several DataReceived events. It returns false only
-		/// when an SSP encrypted reply fails DecryptPacket. In that case the framing state is left
-		/// as it is.
+		/// when an SSP encrypted reply fails DecryptPacket. In that case the framing state is still
+		/// reset.
 		/// </summary>
 		[return: MarshalAs(UnmanagedType.U1)]
 		private bool ProcessResponse(byte[] data)
@@ -818,6 +818,9 @@ namespace DLLComs
 					// DecryptPacket the buffer holds the plain packet in place.
 					if (this.mReceivedDataBuffer[3] == 126 && this.DecryptPacket() == 0)
 					{
+						this.mReceivedPacketLength = 0;
+						this.CheckPacketStuffed = false;
+						this.mReceivedDataLength = 0;
 						return false;
 					}
 					// A zero length, or a length that would run past the buffer, is discarded

@@ -232,6 +232,9 @@ namespace SSPComs
 
                             if (mReceivedDataBuffer[3] == 0x7E && DecryptPacket() == 0)
                             {
+                                mReceivedPacketLength = 0;
+                                CheckPacketStuffed = false;
+                                mReceivedDataLength = 0;
                                 return false;
                             }
 
