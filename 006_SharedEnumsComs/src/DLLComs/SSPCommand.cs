@@ -31,11 +31,11 @@ namespace DLLComs
                 mCommandParameterData[j] = cmd.mCommandParameterData[j];
             }
 
-            mResponseDataLength = cmd.mCommandParameterLength;
+            mResponseDataLength = cmd.mResponseDataLength;
             mResponseData = new byte[256];
-            for (int j = 0; j < mResponseData.Length; j++)
+            for (int j = 0; j < mResponseData.Length && j < cmd.mResponseData.Length; j++)
             {
-                mResponseData[j] = cmd.mCommandParameterData[j];
+                mResponseData[j] = cmd.mResponseData[j];
             }
 
             mGenericResponse = cmd.mGenericResponse;
