@@ -52,8 +52,8 @@ namespace DLLComs
 			else if (type == "COIN")
 				retVal = "SH3;SH3_ST;SH4;BULK_COIN";
 			else if (type == "BARCODE") retVal = "NV12;NV200;NV200_ST;NV200_HS;NV200_HS_;NV201_HS";
-			else if (type == "KEY") retVal = "ALL";
-			else if (type == "COMS") retVal = "ALL";
+			else if ((type == "KEY") || (type == "ESSP")) retVal = "ALL";
+			else if ((type == "COMS") || (type == "COMMUNICATION")) retVal = "ALL";
 			else if (type == "TEBS") retVal = "TEBS;TEBS_PAYOUT";
 			else if (type == "TITO") retVal = "NV12;NV200;NV200_ST;NV200_HS;NV200_HS_;NVR280_PRINTER";
 			else if (type == "CLOCK") retVal = "NV12;NVR280_PRINTER;BULK_COIN";
