@@ -91,8 +91,8 @@ namespace SSPCommandFormat
         }
 
         /// <summary>
-        /// Besides the names matched here, the group above also accepts "ESSP" and "COMMUNICATION",
-        /// but these lists do not. With those types Split runs on null.
+        /// These lists match the same names as the group lookup above, including "ESSP" and
+        /// "COMMUNICATION".
         /// </summary>
         private string[] GetDefaultSupportedDevices(string type)
         {
@@ -122,11 +122,11 @@ namespace SSPCommandFormat
             {
                 supportedDevices = "NV9_USB;NV9_PLUS;NV9_ST;NV11;NV11_PLUS;NV11_ST;NV200;NV200_HS;NV201;NV200_ST;NV12";
             }
-            else if (type == "KEY")
+            else if ((type == "KEY") || (type == "ESSP"))
             {
                 supportedDevices = "ALL";
             }
-            else if (type == "COMS")
+            else if ((type == "COMS") || (type == "COMMUNICATION"))
             {
                 supportedDevices = "ALL";
             }
