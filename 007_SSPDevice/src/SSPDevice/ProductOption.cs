@@ -193,10 +193,10 @@ namespace DLLDevice
             mOptionTable = 1;
             mOptionOffset = 0 ;
             mOptionBit =  0 ;
-            // On and off both start as "0", so IsOn and IsOff both report true for a value of "0"
-            // until OnValue or OffValue is assigned; the field comments saying on defaults to "1"
-            // do not hold for this constructor.
-            mOnValue = mOffValue = "0";
+            // On starts as "1" and off as "0", matching the documented defaults, until OnValue or
+            // OffValue is assigned.
+            mOnValue = "1";
+            mOffValue = "0";
             // Sets the size through the property, which has the same effect as assigning the field
             // directly.
             SizeInBytes = 1;
