@@ -1256,9 +1256,11 @@ namespace SSPDevice
                 {
                     return sSP_COMMAND_RESPONSE;
                 }
-                // SMART Coin System SH4 devices and bulk coin devices use table 5. Everything else
-                // uses table 1. The read-modify-write keeps the other bytes of the page unchanged.
-                if (((this.mDeviceCode == DEVICE_CODE.SH4) && (this.mRequestCode == REQUEST_CODE.SMART_COIN_SYSTEM)) || (this.mDeviceCode == DEVICE_CODE.BULK_COIN))
+                // SH4 devices (SMART Hopper and SMART Coin System alike) and bulk coin devices use
+                // table 5, the table written to the SH4 page below and by SetLastInterface.
+                // Everything else uses table 1. The read-modify-write keeps the other bytes of the
+                // page unchanged.
+                if ((this.mBaseDeviceCode == DEVICE_CODE.SH4) || (this.mDeviceCode == DEVICE_CODE.BULK_COIN))
                 {
                     for (num3 = 0; num3 < 0x40; num3++)
                     {
@@ -1275,7 +1277,7 @@ namespace SSPDevice
                     }
                 }
 
-                if (((this.mDeviceCode == DEVICE_CODE.SH4) && (this.mRequestCode == REQUEST_CODE.SMART_COIN_SYSTEM)) || (this.mDeviceCode == DEVICE_CODE.BULK_COIN))
+                if ((this.mBaseDeviceCode == DEVICE_CODE.SH4) || (this.mDeviceCode == DEVICE_CODE.BULK_COIN))
                 {
                     num7 = 0;
                     for (num3 = 13; num3 < 19; num3++)
@@ -2617,7 +2619,7 @@ namespace SSPDevice
                                 // The device's reply key is put together least significant byte
                                 // first into mKeys[4]. It is needed before the encryption key is
                                 // built below.
-                                num9 = (ulong)(((int)this.msspCommand.ResponseData[num7]) << num3);
+                                num9 = ((ulong)this.msspCommand.ResponseData[num7]) << num3;
                                 numArray = this.mKeys;
                                 numArray[4] += num9;
                                 num7++;
