@@ -136,6 +136,22 @@ Public Class OptionsTabTests
     End Sub
 
     <Fact>
+    Public Sub HopperKeysAreWrittenToTheKeyPage()
+        Connect("hopper")
+        ' The stand-in's blank option page leaves some on/off options matching neither value.
+        For Each name In {"Hopper Full Reject", "Level Check", "Use SSP Custom Key"}
+            Row(name).Cells(1).Value = "Off"
+        Next
+        For i = 0 To 5
+            DirectCast(tab.grpCCTKeys.Controls.Find("txtUserBNVKey" & i, True).Single(), TextBox).Text = CStr(6 - i)
+        Next
+        tab.btnApplyChanges.PerformClick()
+        Assert.True(WaitForMessage("Options"), String.Join(";", messages))
+        Reload()
+        Assert.Equal("6-5-4-3-2-1", VMGlobals.gDeviceSystem.AttachedDevice.Device.NewKeys.GetCCT_CustKey())
+    End Sub
+
+    <Fact>
     Public Sub CardPinIsSentOnce()
         Connect("nv200")
         Assert.True(tab.grpCardPin.Visible)
