@@ -346,10 +346,7 @@ namespace SSPCommandFormat
                                     if (len == 0)
                                     {
                                         msspCommandData[numberOfCommands].SupportedDevices = new string[1];
-
-                                        string temp = "ALL";
-
-                                        msspCommandData[numberOfCommands].SupportedDevices[0] = temp;
+                                        msspCommandData[numberOfCommands].SupportedDevices[0] = "ALL";
                                     }
                                     else
                                     {

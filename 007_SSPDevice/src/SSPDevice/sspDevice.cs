@@ -1165,8 +1165,7 @@ namespace SSPDevice
                     }
                     else
                     {
-                        byte temp1 = this.msspCommand.ResponseData[num2 + num4];
-                        y[num2] = temp1;
+                        y[num2] = this.msspCommand.ResponseData[num2 + num4];
                     }
                 }
 
@@ -1186,8 +1185,7 @@ namespace SSPDevice
                             this.msspCommand.ResponseData[z] = 0;
                         }
                     }
-                    byte temp2 = this.msspCommand.ResponseData[z];
-                    x[t1] = temp2;
+                    x[t1] = this.msspCommand.ResponseData[z];
                     t1++;
                 }
                 mNewKeys.UserBNVKey = x;
@@ -1207,8 +1205,7 @@ namespace SSPDevice
                         }
                     }
                     
-                    byte temp1 = this.msspCommand.ResponseData[num3];
-                    y3[num5] = temp1;
+                    y3[num5] = this.msspCommand.ResponseData[num3];
                 }
                 mNewKeys.DESKey = y3;
 
@@ -1264,16 +1261,14 @@ namespace SSPDevice
                 {
                     for (num3 = 0; num3 < 0x40; num3++)
                     {
-                        byte temp1 = this.msspCommand.ResponseData[num3];
-                        this.mOptionTable5[num3] = temp1;
+                        this.mOptionTable5[num3] = this.msspCommand.ResponseData[num3];
                     }
                 }
                 else
                 {
                     for (num2 = 0; num2 < 0x40; num2++)
                     {
-                        byte temp2 = this.msspCommand.ResponseData[num2];
-                        this.mOptionTable1[num2] = temp2;
+                        this.mOptionTable1[num2] = this.msspCommand.ResponseData[num2];
                     }
                 }
 
@@ -1282,35 +1277,29 @@ namespace SSPDevice
                     num7 = 0;
                     for (num3 = 13; num3 < 19; num3++)
                     {
-                        byte temp3 = this.mNewKeys.UserBNVKey[num7];
-                        this.mOptionTable5[num3] = temp3;
+                        this.mOptionTable5[num3] = this.mNewKeys.UserBNVKey[num7];
                         num7++;
                     }
 
                     for (num4 = 0, num3 = num8; num4 < 8; num4++, num3--)
                     {
-                        byte temp4 = this.mNewKeys.DESKey[num4];
-                        this.mOptionTable5[num3] = temp4;
+                        this.mOptionTable5[num3] = this.mNewKeys.DESKey[num4];
                     }
                 }
                 else
                 {
                     for (num5 = 0; num5 < 6; num5++)
                     {
-                        byte temp6 = this.mNewKeys.DefaultBNVKey[num5];
-                        // This simplifies to num6 + num5. The default key goes to bytes 7 to 12,
-                        // and the user key to bytes 13 to 18.
-                        this.mOptionTable1[((num5 + 13) + num6) - 13] = temp6;
-                        byte temp5 = this.mNewKeys.UserBNVKey[num5];
-                        this.mOptionTable1[(num5 + 13)] = temp5;
+                        // The default key goes to bytes 7 to 12, and the user key to bytes 13 to 18.
+                        this.mOptionTable1[num6 + num5] = this.mNewKeys.DefaultBNVKey[num5];
+                        this.mOptionTable1[(num5 + 13)] = this.mNewKeys.UserBNVKey[num5];
                     }
                     // BV20 and SH3 types get no DES key written.
                     if (((this.mDeviceCode != DEVICE_CODE.BV20) && (this.mDeviceCode != DEVICE_CODE.BV20_ST)) && ((this.mDeviceCode != DEVICE_CODE.SH3) && (this.mDeviceCode != DEVICE_CODE.SH3_ST)))
                     {
                         for (num4 = 0, num3 = num8; num4 < 8; num4++, num3--)
                         {
-                            byte temp7 = this.mNewKeys.DESKey[num4];
-                            this.mOptionTable1[num3] = temp7;
+                            this.mOptionTable1[num3] = this.mNewKeys.DESKey[num4];
                         }
                     }
                 }
@@ -1331,8 +1320,7 @@ namespace SSPDevice
                     this.msspCommand.ParameterData[4] = 0x1f;
                     for (num5 = 0; num5 < 0x40; num5++)
                     {
-                        byte temp8 = this.mOptionTable5[num5];
-                        this.msspCommand.ParameterData[5 + num5] = temp8;
+                        this.msspCommand.ParameterData[5 + num5] = this.mOptionTable5[num5];
                     }
                     this.msspCommand.ParameterLength = 0x45;
                 }
@@ -1343,8 +1331,7 @@ namespace SSPDevice
                     this.msspCommand.ParameterData[2] = 0x11;
                     for (num6 = 0; num6 < 0x40; num6++)
                     {
-                        byte temp9 = this.mOptionTable1[num6];
-                        this.msspCommand.ParameterData[3 + num6] = temp9;
+                        this.msspCommand.ParameterData[3 + num6] = this.mOptionTable1[num6];
                     }
                     this.msspCommand.ParameterLength = 0x43;
                 }
@@ -2334,8 +2321,7 @@ namespace SSPDevice
                 // 16-bit. Anything else reads as zero.
                 if ((this.msspCommand.ResponseData[4] == 1) || (this.msspCommand.ResponseData[4] == 0xcc))
                 {
-                    int temp1 = (int)this.msspCommand.ResponseData[0];
-                    sens.Reading=temp1;
+                    sens.Reading = this.msspCommand.ResponseData[0];
                 }
                 else if (this.msspCommand.ResponseData[4] == 2)
                 {
@@ -2749,8 +2735,7 @@ namespace SSPDevice
                         }
                         for (index = 0; index < 50; index++)
                         {
-                            byte temp1 = this.msspCommand.ResponseData[index];
-                            this.mBankNote.ReadData[num3 + index] = temp1;
+                            this.mBankNote.ReadData[num3 + index] = this.msspCommand.ResponseData[index];
                         }
                         num3 += 50;
                     }
@@ -2802,8 +2787,7 @@ namespace SSPDevice
 
                     for (index1 = 0; index1 < this.mBankNote.ReadLength; index1++)
                     {
-                        byte temp1 = this.msspCommand.ResponseData[index1];
-                        this.mBankNote.ReadData[num4 + index1] = temp1;
+                        this.mBankNote.ReadData[num4 + index1] = this.msspCommand.ResponseData[index1];
                     }
 
                     num4 += 50;
@@ -2848,8 +2832,7 @@ namespace SSPDevice
             {
                 do
                 {
-                    byte temp1 = downloadData[index];
-                    this.mDownloadfileData[index] = temp1;
+                    this.mDownloadfileData[index] = downloadData[index];
                     index++;
                 }
                 while (index < downloadData.Length);
@@ -3057,8 +3040,7 @@ namespace SSPDevice
             do
             {
                 y = this.mDownloadfileData;
-                byte temp3 = y[index + 1];
-                this.msspCommand.ParameterData[index] = temp3;
+                this.msspCommand.ParameterData[index] = y[index + 1];
                 index++;
             }
             while (index < 0x7f);
@@ -3245,8 +3227,7 @@ namespace SSPDevice
                         {
                             // Update data that ends inside its last block is sent padded with
                             // zeros to the whole block.
-                            byte temp3 = num3 < this.mDownloadfileData.Length ? this.mDownloadfileData[num3] : (byte)0;
-                            y[num9] = temp3;
+                            y[num9] = num3 < this.mDownloadfileData.Length ? this.mDownloadfileData[num3] : (byte)0;
                             num3++;
                             num2 = (byte)(y[num9] ^ num2);
                         }
@@ -3502,8 +3483,7 @@ namespace SSPDevice
             do
             {
                 y = this.mDownloadfileData;
-                byte temp3 = y[index + 1];
-                this.msspCommand.ParameterData[(int)index] = temp3;
+                this.msspCommand.ParameterData[(int)index] = y[index + 1];
                 index++;
             }
             while (index < 0x7f);
@@ -3924,8 +3904,7 @@ namespace SSPDevice
                             {
                                 if (strArray[num4] != "")
                                 {
-                                    byte temp1 = Convert.ToByte(strArray[num4], 16);
-                                    this.msspCommand.ParameterData[num7] = temp1;
+                                    this.msspCommand.ParameterData[num7] = Convert.ToByte(strArray[num4], 16);
                                     num7++;
                                 }
                             }
@@ -4003,14 +3982,12 @@ namespace SSPDevice
                                 {
                                     for (int i = 0; i < 0x40; i++)
                                     {
-                                        byte temp5 = this.msspCommand.ResponseData[i];
-                                        buffer[i] = temp5;
+                                        buffer[i] = this.msspCommand.ResponseData[i];
                                     }
                                 }
                                 for (num1 = 0x20; num1 < 0x34; num1++)
                                 {
-                                    byte temp6 = buffer[num1];
-                                    this.mOptionTable2[num1] = temp6;
+                                    this.mOptionTable2[num1] = buffer[num1];
                                 }
                                 break;
                             }
@@ -4284,8 +4261,7 @@ namespace SSPDevice
                 uint num12;
                 y = this.mDownloadfileData;
                 num12 = index + 1;
-                byte temp5 = y[num12];
-                this.msspCommand.ParameterData[(int)index] = temp5;
+                this.msspCommand.ParameterData[(int)index] = y[num12];
                 index = num12;
             }
             while (index < 0x7f);
@@ -4381,8 +4357,7 @@ namespace SSPDevice
                 }
                 this.msspComms.GetSSP().NewResponse = false;
                 this.msspComms.GetSSP().GetSerialPort().DiscardInBuffer();
-                byte temp8 = this.mDownloadfileData[6];
-                y[0] = temp8;
+                y[0] = this.mDownloadfileData[6];
                 this.msspComms.GetSSP().GetSerialPort().Write(y, 0, 1);
                 num5 = Module1.clock();
 
@@ -4446,8 +4421,7 @@ namespace SSPDevice
                         num15 = 0;                                     
                         while (num15 < 0x80)
                         {
-                            byte temp9 = this.mDownloadfileData[num7];
-                            y[num15] = temp9;
+                            y[num15] = this.mDownloadfileData[num7];
                             num7++;
                             num2 = (byte)(y[num15] ^ num2);
                             num15++;
@@ -4622,8 +4596,7 @@ namespace SSPDevice
             num2 = -1;
             do
             {
-                byte temp1 = pKey[index];
-                y[pKey.Length + num2] = temp1;
+                y[pKey.Length + num2] = pKey[index];
                 index = index + 1;
                 num2 = -1 + num2;
             }
@@ -4663,9 +4636,8 @@ namespace SSPDevice
             {
                 // The first hex pair goes into the top byte, so the number ends up equal to the
                 // hex string read as one value. For example, "...1A" gives 0x1A.
-                byte temp1 = Convert.ToByte(pKey.Substring(num3, 2), 0x10);
 
-                y[num2] = temp1;
+                y[num2] = Convert.ToByte(pKey.Substring(num3, 2), 0x10);
                 num3 += 2;
                 num2--;
             }
@@ -4707,8 +4679,7 @@ namespace SSPDevice
                 {
                     do
                     {
-                        byte temp1 = pKey[num3];
-                        y[num3] = temp1;
+                        y[num3] = pKey[num3];
                         num3++;
                     }
                     while (num3 < pKey.Length);
@@ -4720,8 +4691,7 @@ namespace SSPDevice
             num2 = 0;
             do
             {
-                byte temp2 = pKey[num2];
-                this.msspCommand.ParameterData[num2 + 3] = temp2;
+                this.msspCommand.ParameterData[num2 + 3] = pKey[num2];
                 num2++;
             }
             while (num2 < 8);
@@ -4759,8 +4729,7 @@ namespace SSPDevice
             num2 = 7;
             do
             {
-                byte temp1 = Convert.ToByte(pKey.Substring(num3, 2), 0x10);
-                y[num2] = temp1;
+                y[num2] = Convert.ToByte(pKey.Substring(num3, 2), 0x10);
                 num3 += 2;
                 num2--;
             }
@@ -4774,8 +4743,7 @@ namespace SSPDevice
             num2 = 0;
             do
             {
-                byte temp2 = y[num2];
-                this.msspCommand.ParameterData[num2 + 3] = temp2;
+                this.msspCommand.ParameterData[num2 + 3] = y[num2];
                 num2++;
             }
             while (num2 < 8);
@@ -4810,8 +4778,7 @@ namespace SSPDevice
                 num4 = 0;
                 do
                 {
-                    byte temp1 = this.msspCommand.ResponseData[num4];
-                    this.mOptionTable1[num4] = temp1;
+                    this.mOptionTable1[num4] = this.msspCommand.ResponseData[num4];
                     num4++;
                 }
                 while (num4 < 0x40);
@@ -4830,8 +4797,7 @@ namespace SSPDevice
                     {
                         do
                         {
-                            byte temp2 = pKey[num3];
-                            y[num3] = temp2;
+                            y[num3] = pKey[num3];
                             num3++;
                         }
                         while (num3 < pKey.Length);
@@ -4841,10 +4807,9 @@ namespace SSPDevice
                 num3 = 0;
                 do
                 {
-                    byte temp3 = pKey[num3];
                     // The DES key sits at bytes 0x38 to 0x3f of table 1. GetDeviceKeys reads it in
                     // reverse from 0x3f.
-                    this.mOptionTable1[(num3 + 0x38)] = temp3;
+                    this.mOptionTable1[(num3 + 0x38)] = pKey[num3];
                     num3++;
                 }
                 while (num3 < 8);
@@ -4858,8 +4823,7 @@ namespace SSPDevice
                 num2 = 0;
                 do
                 {
-                    byte temp4 = this.mOptionTable1[num2];
-                    this.msspCommand.ParameterData[num2 + 3] = temp4;
+                    this.msspCommand.ParameterData[num2 + 3] = this.mOptionTable1[num2];
                     num2++;
                 }
                 while (num2 < 0x40);
@@ -4904,8 +4868,7 @@ namespace SSPDevice
                 num2 = 0;
                 do
                 {
-                    byte temp1 = this.msspCommand.ResponseData[num2];
-                    this.mOptionTable1[num2] = temp1;
+                    this.mOptionTable1[num2] = this.msspCommand.ResponseData[num2];
                     num2++;
                 }
                 while (num2 < 0x40);
@@ -4928,10 +4891,9 @@ namespace SSPDevice
                 num2 = 7;
                 do
                 {
-                    byte temp2 = Convert.ToByte(pKey.Substring(num3, 2), 0x10);
                     // The first hex pair lands at byte 0x3f and the last at 0x38, which is the
                     // same reversed layout.
-                    this.mOptionTable1[(num2 + 0x38)] = temp2;
+                    this.mOptionTable1[(num2 + 0x38)] = Convert.ToByte(pKey.Substring(num3, 2), 0x10);
                     num3 += 2;
                     num2--;
                 }
@@ -4948,8 +4910,7 @@ namespace SSPDevice
                 num2 = 0;
                 do
                 {
-                    byte temp3 = this.mOptionTable1[num2];
-                    this.msspCommand.ParameterData[num2 + 3] = temp3;
+                    this.msspCommand.ParameterData[num2 + 3] = this.mOptionTable1[num2];
                     num2++;
                 }
                 while (num2 < 0x40);
@@ -4991,8 +4952,7 @@ namespace SSPDevice
                 num4 = 0;
                 do
                 {
-                    byte temp1 = this.msspCommand.ResponseData[num4];
-                    this.mOptionTable1[num4] = temp1;
+                    this.mOptionTable1[num4] = this.msspCommand.ResponseData[num4];
                     num4++;
                 }
                 while (num4 < 0x40);
@@ -5011,8 +4971,7 @@ namespace SSPDevice
                     {
                         do
                         {
-                            byte temp2 = pKey[num3];
-                            y[num3] = temp2;
+                            y[num3] = pKey[num3];
                             num3++;
                         }
                         while (num3 < pKey.Length);
@@ -5022,8 +4981,7 @@ namespace SSPDevice
                 num3 = 0;
                 do
                 {
-                    byte temp3 = pKey[num3];
-                    this.mOptionTable1[(num3 + 13)] = temp3;
+                    this.mOptionTable1[(num3 + 13)] = pKey[num3];
                     num3++;
                 }
                 while (num3 < 6);
@@ -5036,8 +4994,7 @@ namespace SSPDevice
                 num2 = 0;
                 do
                 {
-                    byte temp4 = this.mOptionTable1[num2];
-                    this.msspCommand.ParameterData[num2 + 3] = temp4;
+                    this.msspCommand.ParameterData[num2 + 3] = this.mOptionTable1[num2];
                     num2++;
                 }
                 while (num2 < 0x40);
@@ -5078,8 +5035,7 @@ namespace SSPDevice
                 num = 0;
                 do
                 {
-                    byte temp1 = this.msspCommand.ResponseData[num];
-                    this.mOptionTable1[num] = temp1;
+                    this.mOptionTable1[num] = this.msspCommand.ResponseData[num];
                     num++;
                 }
                 while (num < 0x40);
@@ -5105,11 +5061,9 @@ namespace SSPDevice
                     // bytes 13 to 18 (user key). For example, "123456ABCDEF" puts 1 at byte 7 and
                     // 0xA at byte 13.
                     num3 = num2 + 1;
-                    byte temp2 = Convert.ToByte(pKey.Substring(num2 - 6, 1), 0x10);
-                    this.mOptionTable1[num3] = temp2;
+                    this.mOptionTable1[num3] = Convert.ToByte(pKey.Substring(num2 - 6, 1), 0x10);
 
-                    byte temp3 = Convert.ToByte(pKey.Substring(num2, 1), 0x10);
-                    this.mOptionTable1[(num2 + 7)] = temp3;
+                    this.mOptionTable1[(num2 + 7)] = Convert.ToByte(pKey.Substring(num2, 1), 0x10);
 
                     num2 = num3;
                 }
@@ -5123,8 +5077,7 @@ namespace SSPDevice
                 num = 0;
                 do
                 {
-                    byte temp4 = this.mOptionTable1[num];
-                    this.msspCommand.ParameterData[num + 3] = temp4;
+                    this.msspCommand.ParameterData[num + 3] = this.mOptionTable1[num];
                     num++;
                 }
                 while (num < 0x40);
@@ -5167,8 +5120,7 @@ namespace SSPDevice
                 num4 = 0;
                 do
                 {
-                    byte temp1 = this.msspCommand.ResponseData[num4];
-                    this.mOptionTable5[num4] = temp1;
+                    this.mOptionTable5[num4] = this.msspCommand.ResponseData[num4];
                     num4++;
                 }
                 while (num4 < 0x40);
@@ -5187,8 +5139,7 @@ namespace SSPDevice
                     {
                         do
                         {
-                            byte temp2 = pKey[num3];
-                            y[num3] = temp2;
+                            y[num3] = pKey[num3];
                             num3++;
                         }
                         while (num3 < pKey.Length);
@@ -5198,9 +5149,8 @@ namespace SSPDevice
                 num3 = 0;
                 do
                 {
-                    byte temp3 = pKey[num3];
                     // The card PIN key is 5 bytes at offset 0x25 of page 0x1f, which is table 5.
-                    this.mOptionTable5[num3 + 0x25] = temp3;
+                    this.mOptionTable5[num3 + 0x25] = pKey[num3];
                     num3++;
                 }
                 while (num3 < 5);
@@ -5214,8 +5164,7 @@ namespace SSPDevice
                 num2 = 0;
                 do
                 {
-                    byte temp4 = this.mOptionTable5[num2];
-                    this.msspCommand.ParameterData[num2 + 4] = temp4;
+                    this.msspCommand.ParameterData[num2 + 4] = this.mOptionTable5[num2];
                     num2++;
                 }
                 while (num2 < 0x40);
@@ -5261,8 +5210,7 @@ namespace SSPDevice
                 int index = 0;
                 do
                 {
-                    byte temp1 = this.msspCommand.ResponseData[index];
-                    this.mOptionTable5[index] = temp1;
+                    this.mOptionTable5[index] = this.msspCommand.ResponseData[index];
                     index++;
                 }
                 while (index < 0x40);
@@ -5287,8 +5235,7 @@ namespace SSPDevice
 
                 do
                 {
-                    byte temp1 = enc.GetBytes(pKey)[num3];
-                    this.mOptionTable5[num3 + 0x25] = temp1;
+                    this.mOptionTable5[num3 + 0x25] = enc.GetBytes(pKey)[num3];
                     num3++;
                 }
                 while (num3 < 5);
@@ -5302,8 +5249,7 @@ namespace SSPDevice
                 num = 0;
                 do
                 {
-                    byte temp2 = this.mOptionTable5[num];
-                    this.msspCommand.ParameterData[num + 4] = temp2;
+                    this.msspCommand.ParameterData[num + 4] = this.mOptionTable5[num];
                     num++;
                 }
                 while (num < 0x40);
@@ -5495,8 +5441,7 @@ namespace SSPDevice
             num2 = 0;
             do
             {
-                byte temp1 = y[num2];
-                this.msspCommand.ParameterData[num2 + 3] = temp1;
+                this.msspCommand.ParameterData[num2 + 3] = y[num2];
                 num2++;
             }
             while (num2 < 0x80);
@@ -5539,8 +5484,7 @@ namespace SSPDevice
                 num2 = 0;
                 do
                 {
-                    byte temp1 = this.msspCommand.ResponseData[num2];
-                    this.mOptionTable3[num2] = temp1;
+                    this.mOptionTable3[num2] = this.msspCommand.ResponseData[num2];
                     num2++;
                 }
                 while (num2 < 0x80);
@@ -5548,8 +5492,7 @@ namespace SSPDevice
                 do
                 {
                     // pInterfaceName needs at least 3 ASCII characters.
-                    byte temp2 = enc.GetBytes(pInterfaceName)[num3];
-                    this.mOptionTable3[(num3 + 9)] = temp2;
+                    this.mOptionTable3[(num3 + 9)] = enc.GetBytes(pInterfaceName)[num3];
                     num3++;
                 }
                 while (num3 < 3);
@@ -5562,8 +5505,7 @@ namespace SSPDevice
                 num2 = 0;
                 do
                 {
-                    byte temp3 = this.mOptionTable3[num2];
-                    this.msspCommand.ParameterData[num2 + 3] = temp3;
+                    this.msspCommand.ParameterData[num2 + 3] = this.mOptionTable3[num2];
                     num2++;
                 }
                 while (num2 < 0x80);
@@ -5597,13 +5539,11 @@ namespace SSPDevice
                 {
                     if (num3 == 0)
                     {
-                        byte temp4 = y[0];
-                        this.msspCommand.ParameterData[num3 + 5] = temp4;
+                        this.msspCommand.ParameterData[num3 + 5] = y[0];
                     }
                     else
                     {
-                        byte temp4 = this.mOptionTable5[num3];
-                        this.msspCommand.ParameterData[num3 + 5] = temp4;
+                        this.msspCommand.ParameterData[num3 + 5] = this.mOptionTable5[num3];
                     }
                     num3++;
                 }
@@ -5620,8 +5560,7 @@ namespace SSPDevice
                 num2 = 0;
                 do
                 {
-                    byte temp5 = enc.GetBytes(pInterfaceName)[num2];
-                    this.msspCommand.ParameterData[num2 + 3] = temp5;
+                    this.msspCommand.ParameterData[num2 + 3] = enc.GetBytes(pInterfaceName)[num2];
                     num2++;
                 }
                 while (num2 < 3);
@@ -5726,8 +5665,7 @@ namespace SSPDevice
                 num2 = 0;
                 do
                 {
-                    byte temp1 = pData[num3 + num2];
-                    this.msspCommand.ParameterData[num2 + 4] = temp1;
+                    this.msspCommand.ParameterData[num2 + 4] = pData[num3 + num2];
                     num2++;
                 }
                 while (num2 < 0x40);
@@ -5786,8 +5724,7 @@ namespace SSPDevice
             {
                 do
                 {
-                    byte temp1 = Downloadfile[num];
-                    this.mDownloadfileData[num] = temp1;
+                    this.mDownloadfileData[num] = Downloadfile[num];
                     num++;
 
                 }
@@ -6126,8 +6063,7 @@ namespace SSPDevice
                 num10 = num2 + 0x80;
                 do
                 {
-                    byte temp1 = source[num10 + num7];
-                    buffer2[num7] = temp1;
+                    buffer2[num7] = source[num10 + num7];
                     num7++;
                 }
                 while (num7 < num5);
@@ -6164,8 +6100,7 @@ namespace SSPDevice
             num6 = 0;
             do
             {
-                byte temp2 = y[num6 + 1];
-                command.ParameterData[num6] = temp2;
+                command.ParameterData[num6] = y[num6 + 1];
                 num10 = num6 + 1;
                 num6 = num10;
             }
@@ -6199,8 +6134,7 @@ namespace SSPDevice
                     // Unlike the threaded downloads, `array` already starts at the RAM data, so
                     // block n is read from n * 128 with no header offset.
                     uint num1 = num3 + ((uint)((this.mdownStat.CurrentRamBlock) * 0x80));
-                    byte temp3 = array[(int)num1];
-                    buffer1[(int)num3] = temp3;
+                    buffer1[(int)num3] = array[(int)num1];
                 }
                 port.Write(buffer1, 0, buffer1.Length);
                 num10 = this.mdownStat.CurrentRamBlock + 1;
