@@ -89,7 +89,7 @@ namespace DLLDevice
                                                       PRODUCT_OPTION_TYPE.BYTE, "0");
                     productOption.Description = "Set the address of the device when connecting using SSP.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 6;
                     break;
 
@@ -103,7 +103,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "255";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 19;
                     break;
 
@@ -112,7 +112,7 @@ namespace DLLDevice
                                                       PRODUCT_OPTION_TYPE.BYTE, "40");
                     productOption.Description = "Set the address of the device when connecting using ccTalk.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 20;
                     break;
 
@@ -122,7 +122,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Set the address of the hopper unit when connecting using ccTalk.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 16;
                     break;
 
@@ -133,7 +133,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "255";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 34;
                     break;
 
@@ -144,7 +144,7 @@ namespace DLLDevice
                     productOption = new ProductOption("Cashbox Flag", PRODUCT_OPTION_TYPE.BOOLEAN, "238");
                     productOption.Description = "When ON, the cashbox flag sensor is enabled.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 35;
                     productOption.OffValue = "0";
                     productOption.OnValue = "238";
@@ -154,7 +154,7 @@ namespace DLLDevice
                     productOption = new ProductOption("Cashbox Type", PRODUCT_OPTION_TYPE.BYTE, "255");
                     productOption.Description = "Set Cashbox type of device.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 35;
                     break;
 
@@ -164,7 +164,7 @@ namespace DLLDevice
                     productOption.Description =
                         "The time (in seconds) between stacker retries for full note detection.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 38;
                     break;
 
@@ -175,7 +175,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "255";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 39;
                     break;
 
@@ -183,7 +183,7 @@ namespace DLLDevice
                     productOption = new ProductOption("Pulse Low Time", PRODUCT_OPTION_TYPE.BYTE, "0");
                     productOption.Description = "Set the length of time a low signal is given (Parallel only).";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 50;
                     break;
 
@@ -195,7 +195,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "1";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 52;
                     break;
 
@@ -207,7 +207,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "114";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 53;
                     break;
 
@@ -220,7 +220,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 55;
                     break;
 
@@ -229,7 +229,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Determines how coins are paid when a payout request is received.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 40;
                     break;
 
@@ -240,7 +240,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Set the speed of the motors controlling the coin belt.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 41;
                     productOption.OnValue = "255";
                     productOption.OffValue = "254";
@@ -252,7 +252,7 @@ namespace DLLDevice
                     productOption = new ProductOption("Exit Security Level", PRODUCT_OPTION_TYPE.BYTE, "255");
                     productOption.Description = "";
                     productOption.Access = PRODUCT_OPTION_ACCESS.OBSOLETE;
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 42;
                     break;
 
@@ -261,7 +261,7 @@ namespace DLLDevice
                     productOption.Description =
                         "When ON, internal levels remaining in the hopper are checked before a payout.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 43;
                     productOption.OnValue = "255";
                     productOption.OffValue = "254";
@@ -273,7 +273,7 @@ namespace DLLDevice
                     productOption = new ProductOption("High Speed Split", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description = "Sets the Default value for High Speed Split";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 44;
                     productOption.OnValue = "254";
                     productOption.OffValue = "255";
@@ -287,14 +287,14 @@ namespace DLLDevice
                                                       PRODUCT_OPTION_TYPE.BYTE, "0");
                     productOption.Description = "Set the CC2 payout security level of the device.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     break;
 
                 case PRODUCT_OPTION_CODE.NOTES_CC2_PAYOUT_SECURITY:
                     productOption = new ProductOption("Payout Security Level", PRODUCT_OPTION_TYPE.BYTE, "0");
                     productOption.Description = "Set the payout security level of the device.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 59;
                     break;
 
@@ -304,7 +304,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Set the address of the hopper unit when connecting using SSP.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 1;
                     break;
 
@@ -314,7 +314,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Set the address of the hopper unit when connecting using ccTalk.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 2;
                     break;
 
@@ -325,7 +325,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "254";
                     productOption.OffValue = "255";
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 3;
                     break;
 
@@ -336,7 +336,7 @@ namespace DLLDevice
                     productOption.Description =
                         "When ON, uses the custom DES Key set. When OFF, the device's default key will be used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 12;
                     productOption.OnValue = "85";
                     productOption.OffValue = "255";
@@ -349,7 +349,7 @@ namespace DLLDevice
                     productOption = new ProductOption("Use SH3 Custom DES Key", PRODUCT_OPTION_TYPE.BOOLEAN, "255");
                     productOption.Description = "When ON, uses the Custom DES Key.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 41;
                     productOption.OnValue = "85";
                     productOption.OffValue = "255";
@@ -360,7 +360,7 @@ namespace DLLDevice
                     productOption.Description =
                         "When ON, uses the custom BNV Key. When OFF, the device's default key will be used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 32;
                     productOption.OnValue = "85";
                     productOption.OffValue = "255";
@@ -374,7 +374,7 @@ namespace DLLDevice
                     productOption.Description =
                         "If matching name, special consideration is taken in the firmware to cater for custom requirements.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.INTERNAL;
-                    productOption.OptionTable = (short)6;
+                    productOption.OptionTable = 6;
                     productOption.OptionOffset = 7;
                     productOption.SizeInBytes = 8;
                     break;
@@ -384,7 +384,7 @@ namespace DLLDevice
                     productOption.Description =
                         "When ON, uses the custom BNV Key. When OFF, the device's default key will be used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 19;
                     productOption.OnValue = "85";
                     productOption.OffValue = "255";
@@ -395,7 +395,7 @@ namespace DLLDevice
                     productOption.Description =
                         "When ON, BNV encryption will used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 20;
                     productOption.OnValue = "254";
                     productOption.OffValue = "255";
@@ -405,7 +405,7 @@ namespace DLLDevice
                     productOption = new ProductOption("Payout Security Level", PRODUCT_OPTION_TYPE.BYTE, "101");
                     productOption.Description = "Set the payout security level of the device.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 21;
                     break;
 
@@ -414,7 +414,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Determines how coins are paid when a payout request is received.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 22;
                     break;
 
@@ -423,7 +423,7 @@ namespace DLLDevice
                     productOption.Description =
                         "When ON, internal levels remaining in the hopper are checked before a payout.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 23;
                     productOption.OnValue = "255";
                     productOption.OffValue = "254";
@@ -434,7 +434,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Set the USB communication protocol to be used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 24;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
@@ -445,7 +445,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Set which real time clock type to use.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 36;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
@@ -456,7 +456,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Set the baud rate used by the hopper.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 34;
                     break;
 
@@ -466,7 +466,7 @@ namespace DLLDevice
                     productOption.Description =
                         "When ON, uses the custom SSP Key. When OFF, the device's default is used.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 37;
                     productOption.OnValue = "85";
                     productOption.OffValue = "255";
@@ -477,7 +477,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Set the number of coins required to pass through hopper before giving maintanence event.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 39;
                     break;
 
@@ -486,7 +486,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Enable and disable payout exit fraud checking during payout.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.INTERNAL;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 40;
                     productOption.OnValue = "255";
                     productOption.OffValue = "0";
@@ -497,7 +497,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Enable and disable payout flap fraud checking during payout.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.INTERNAL;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 41;
                     productOption.OnValue = "255";
                     productOption.OffValue = "0";
@@ -515,7 +515,7 @@ namespace DLLDevice
                         "1.22 - 1.32 : 0 = SSPS Live Collect, 1 = Coin Mech, 2 = SSPS Live Collect, 5 = Lifter, 255 = SSPS Live Collect\n" +
                         "1.33 onwards : 0 = Coin Mech, 1 = Coin Mech, 2 = Coin Mech, 5 = Lifter, 255 = Coin Mech";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 42;
                     break;
 
@@ -525,7 +525,7 @@ namespace DLLDevice
                     productOption.Description =
                         "When set rejects coins from the feeder if the hopper is full.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 43;
                     productOption.OnValue = "1";
                     productOption.OffValue = "255";
@@ -536,7 +536,7 @@ namespace DLLDevice
                                                       PRODUCT_OPTION_TYPE.BYTE, "0");
                     productOption.Description = "Set the address offset for the attached coin feeder.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 35;
                     break;
 
@@ -544,7 +544,7 @@ namespace DLLDevice
                     productOption = new ProductOption("GPT Exclusivity", PRODUCT_OPTION_TYPE.BYTE, "0");
                     productOption.Description = "Enables and Disable the GPT Exclusivity value.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.INTERNAL;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 59;
                     break;
 
@@ -558,7 +558,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 6;
                     break;
@@ -572,7 +572,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "1";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 7;
                     break;
@@ -585,7 +585,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 62;
                     productOption.RegisterBit = 1;
                     break;
@@ -600,7 +600,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "255";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 55;
                     break;
 
@@ -610,7 +610,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 5;
                     break;
 
@@ -618,7 +618,7 @@ namespace DLLDevice
                     productOption = new ProductOption("High Time (ms)", PRODUCT_OPTION_TYPE.BYTE, "100");
                     productOption.Description = "Set the length of time a high signal is given.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 12;
                     break;
 
@@ -626,7 +626,7 @@ namespace DLLDevice
                     productOption = new ProductOption("Low Time (ms)", PRODUCT_OPTION_TYPE.BYTE, "50");
                     productOption.Description = "Set the length of time a low signal is given.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 13;
                     break;
 
@@ -635,7 +635,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Set the multilpier for the number of pulses generated for each channel.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 14;
                     break;
 
@@ -647,7 +647,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Set the channels which are disabled (inhibited) and will not accept a note.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 15;
                     productOption.SizeInBytes = 2;
                     break;
@@ -660,7 +660,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 19;
                     break;
 
@@ -673,7 +673,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "255";
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 20;
                     break;
 
@@ -684,7 +684,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "1";
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 21;
                     break;
 
@@ -695,7 +695,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "1";
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 22;
                     break;
 
@@ -706,7 +706,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 23;
                     break;
 
@@ -717,7 +717,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 24;
                     break;
 
@@ -728,7 +728,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 25;
                     break;
 
@@ -739,7 +739,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "1";
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 26;
                     break;
 
@@ -748,7 +748,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 78;
                     break;
 
@@ -757,7 +757,7 @@ namespace DLLDevice
                 case PRODUCT_OPTION_CODE.CC4_MANUFACTURER_DATA:
                     productOption = new ProductOption("Manufacturer Data", PRODUCT_OPTION_TYPE.STRING, "MELMELIN");
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)3;
+                    productOption.OptionTable = 3;
                     productOption.OptionOffset = 79;
                     productOption.SizeInBytes = 13;
                     break;
@@ -770,7 +770,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 0;
                     break;
@@ -783,7 +783,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 1;
                     break;
@@ -796,7 +796,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "1";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 2;
                     break;
@@ -808,7 +808,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 3;
                     break;
@@ -821,7 +821,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 4;
                     break;
@@ -832,7 +832,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 5;
                     break;
@@ -843,7 +843,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 62;
                     productOption.RegisterBit = 0;
                     break;
@@ -856,7 +856,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 7;
                     break;
@@ -868,7 +868,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 6;
                     break;
@@ -885,7 +885,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 0;
                     break;
@@ -898,7 +898,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 1;
                     break;
@@ -911,7 +911,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 2;
                     break;
@@ -924,7 +924,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 3;
                     break;
@@ -937,7 +937,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 4;
                     break;
@@ -950,7 +950,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 5;
                     break;
@@ -971,7 +971,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 56;
                     productOption.RegisterBit = 0;
                     break;
@@ -982,7 +982,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 56;
                     productOption.RegisterBit = 1;
                     break;
@@ -993,7 +993,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 56;
                     productOption.RegisterBit = 2;
                     break;
@@ -1004,7 +1004,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 56;
                     productOption.RegisterBit = 3;
                     break;
@@ -1015,7 +1015,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 56;
                     productOption.RegisterBit = 4;
                     break;
@@ -1026,7 +1026,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 56;
                     productOption.RegisterBit = 5;
                     break;
@@ -1038,7 +1038,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 56;
                     productOption.RegisterBit = 6;
                     break;
@@ -1049,7 +1049,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.HIDDEN;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)2;
+                    productOption.OptionTable = 2;
                     productOption.OptionOffset = 56;
                     productOption.RegisterBit = 7;
                     break;
@@ -1063,7 +1063,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "1";
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 44;
                     productOption.RegisterBit = 0;
                     break;
@@ -1074,7 +1074,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "1";
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 44;
                     productOption.RegisterBit = 1;
                     break;
@@ -1088,7 +1088,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)6;
+                    productOption.OptionTable = 6;
                     productOption.OptionOffset = 30;
                     break;
 
@@ -1121,7 +1121,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)7;
+                    productOption.OptionTable = 7;
                     productOption.OptionOffset = (uint)(routeChannel - 1);
                     break;
 
@@ -1132,7 +1132,7 @@ namespace DLLDevice
                     productOption.Description =
                         "Enables customers to use SH4 in legacy host machines designed for SH3.";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 54;
                     productOption.OnValue = "165";
                     productOption.OffValue = "255";
@@ -1149,7 +1149,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 27;
                     productOption.RegisterBit = 0;
                     break;
@@ -1161,7 +1161,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "1";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 27;
                     productOption.RegisterBit = 1;
                     break;
@@ -1173,7 +1173,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "1";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 27;
                     productOption.RegisterBit = 2;
                     break;
@@ -1185,7 +1185,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 27;
                     productOption.RegisterBit = 4;
                     break;
@@ -1198,7 +1198,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 27;
                     productOption.RegisterBit = 5;
                     break;
@@ -1209,7 +1209,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 27;
                     productOption.RegisterBit = 6;
                     break;
@@ -1220,7 +1220,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 27;
                     productOption.RegisterBit = 7;
                     break;
@@ -1231,7 +1231,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 63;
                     productOption.RegisterBit = 0;
                     break;
@@ -1253,7 +1253,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 57;
                     productOption.RegisterBit = 2;
                     break;
@@ -1265,7 +1265,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 57;
                     productOption.RegisterBit = 3;
                     break;
@@ -1276,7 +1276,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 7;
                     productOption.RegisterBit = 0;
                     break;
@@ -1289,7 +1289,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "255";
-                    productOption.OptionTable = (short)4;
+                    productOption.OptionTable = 4;
                     productOption.OptionOffset = 62;
                     break;
 
@@ -1302,7 +1302,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "1";
                     productOption.OffValue = "0";
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 54;
                     productOption.RegisterBit = 7;
                     break;
@@ -1313,7 +1313,7 @@ namespace DLLDevice
                                                       PRODUCT_OPTION_TYPE.BYTE, "255");
                     productOption.Description = "Enable/Disable plastic cashbox detection";
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
-                    productOption.OptionTable = (short)1;
+                    productOption.OptionTable = 1;
                     productOption.OptionOffset = 35;
                     break;
 
@@ -1323,7 +1323,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "1";
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 47;
                     productOption.RegisterBit = 2;
                     break;
@@ -1334,7 +1334,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "1";
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 47;
                     productOption.RegisterBit = 0;
                     break;
@@ -1345,7 +1345,7 @@ namespace DLLDevice
                     productOption.Access = PRODUCT_OPTION_ACCESS.PUBLIC;
                     productOption.OnValue = "0";
                     productOption.OffValue = "1";
-                    productOption.OptionTable = (short)5;
+                    productOption.OptionTable = 5;
                     productOption.OptionOffset = 59;
                     productOption.RegisterBit = 0;
                     break;
