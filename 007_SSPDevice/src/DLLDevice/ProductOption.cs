@@ -215,7 +215,7 @@ namespace DLLDevice
         /// Finalise this instance.
         /// </summary>
         /// <seealso cref="Dispose()"/>
-        private void rm()
+        private void Finalise()
         {
         }
 
@@ -491,9 +491,9 @@ namespace DLLDevice
             // Therefore, any finalisation code can be omitted.
             if(disposing)
             {
-                // rm has an empty body, so explicit disposal releases nothing held by this
+                // Finalise has an empty body, so explicit disposal releases nothing held by this
                 // instance.
-                rm();
+                Finalise();
             }
         }
 
