@@ -351,24 +351,29 @@ namespace SSPDevice
                 SSP_EVENTS code = (SSP_EVENTS)d[i++];
                 DeviceEvent dEv = new DeviceEvent();
                 dEv.EventType = code;
-                switch ((int)code)
+                switch (code)
                 {
-                    case 0xEF: case 0xEE: case 0xE6: case 0xE1: case 0xE2:
+                    case SSP_EVENTS.READ: case SSP_EVENTS.CREDIT: case SSP_EVENTS.FRAUD:
+                    case SSP_EVENTS.NOTE_FROM_FRONT_AT_PWR_UP: case SSP_EVENTS.NOTE_INTO_STACKER_AT_PWR_UP:
                         if (i < length)
                         {
                             dEv.AddParameter(d[i], this.mDataset.CountryCode);
                             i++;
                         }
                         break;
-                    case 0xDF:
+                    case SSP_EVENTS.COIN_MECH_VALUE_ADDED:
                         if (i + 7 <= length)
                         {
                             AddEventResponseValue(dEv, d, i);
                             i += 7;
                         }
                         break;
-                    case 0xDA: case 0xD2: case 0xD5: case 0xD6: case 0xD7: case 0xD8: case 0xD9: case 0xDE:
-                    case 0xB3: case 0xB4: case 0xC9: case 0xCE: case 0xCD: case 0xB0:
+                    case SSP_EVENTS.DISPENSING: case SSP_EVENTS.DISPENSED: case SSP_EVENTS.PAYOUT_JAMMED:
+                    case SSP_EVENTS.PAYOUT_HALTED: case SSP_EVENTS.FLOATING: case SSP_EVENTS.FLOATED:
+                    case SSP_EVENTS.PAYOUT_TIMED_OUT: case SSP_EVENTS.CASHBOX_PAID:
+                    case SSP_EVENTS.SMART_EMPTYING: case SSP_EVENTS.SMART_EMPTIED:
+                    case SSP_EVENTS.NOTE_TRANSFERED_TO_STACKER: case SSP_EVENTS.NOTE_HELD_IN_BEZEL:
+                    case SSP_EVENTS.NOTE_DISPENSED_AT_PWR_UP: case SSP_EVENTS.JAM_RECOVERY:
                         if (this.mProtocolVersion >= 6)
                         {
                             int count = i < length ? d[i++] : 0;
@@ -398,15 +403,15 @@ namespace SSPDevice
 
         private DEVICE_STATE StateAfter(SSP_EVENTS code, DeviceEvent dEv, DEVICE_STATE state)
         {
-            switch ((int)code)
+            switch (code)
             {
-                case 0xF1: return DEVICE_STATE.INITIALISING;
-                case 0xE8: return DEVICE_STATE.DISABLED;
-                case 0xEF: return dEv.get_EventValue(0) == 0 ? DEVICE_STATE.READING : DEVICE_STATE.ESCROW;
-                case 0xEE: return DEVICE_STATE.NEW_CREDIT;
-                case 0xED: case 0xEC: return DEVICE_STATE.REJECTED;
-                case 0xCC: case 0xEB: return DEVICE_STATE.ACCEPTING;
-                case 0xE9: case 0xEA: return DEVICE_STATE.JAMMED;
+                case SSP_EVENTS.RESET: return DEVICE_STATE.INITIALISING;
+                case SSP_EVENTS.DISABLED: return DEVICE_STATE.DISABLED;
+                case SSP_EVENTS.READ: return dEv.get_EventValue(0) == 0 ? DEVICE_STATE.READING : DEVICE_STATE.ESCROW;
+                case SSP_EVENTS.CREDIT: return DEVICE_STATE.NEW_CREDIT;
+                case SSP_EVENTS.REJECTING: case SSP_EVENTS.REJECTED: return DEVICE_STATE.REJECTED;
+                case SSP_EVENTS.STACKING: case SSP_EVENTS.STACKED: return DEVICE_STATE.ACCEPTING;
+                case SSP_EVENTS.UNSAFE_JAM: case SSP_EVENTS.SAFE_JAM: return DEVICE_STATE.JAMMED;
             }
             return state == DEVICE_STATE.DISABLED || state == DEVICE_STATE.NONE ? DEVICE_STATE.READY : state;
         }
