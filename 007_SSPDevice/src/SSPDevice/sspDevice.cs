@@ -786,7 +786,7 @@ namespace SSPDevice
             this.mKeys = new ulong[2];
             Keys key1 = new Keys();
             this.mNewKeys = key1;
-            key1.SetSSPDeviceKey((ulong)81985526925837671L);
+            key1.SetSSPDeviceKey(81985526925837671UL);
             this.mLastInterface = "";
             this.mHopperUserOptions = new byte[0x40];
             this.mProductOptions = new ProductOptions[0];
@@ -814,7 +814,7 @@ namespace SSPDevice
             this.msspCommand = new SSPCommand();
             this.meSSP = new eSSP();
             this.mDataset = new dataset();
-            this.mNewKeys.SetSSPDeviceKey((ulong)81985526925837671L);
+            this.mNewKeys.SetSSPDeviceKey(81985526925837671UL);
             this.mNewConnection = true;
             this.msspCommand.Retry = 2;
             this.msspCommand.TimeOut = 1000;
@@ -832,8 +832,8 @@ namespace SSPDevice
 
             // The timer periods are 200 ms for polling and 2000 ms for the watchdog. Both start
             // disabled until StartSystem.
-            this.mTimer = new System.Timers.Timer((double)200f);
-            this.mSystemWatchTimer = new System.Timers.Timer((double)2000f);
+            this.mTimer = new System.Timers.Timer(200);
+            this.mSystemWatchTimer = new System.Timers.Timer(2000);
             this.mTimer.Elapsed += new System.Timers.ElapsedEventHandler(OnTimedEvent);
             this.mSystemWatchTimer.Elapsed += new System.Timers.ElapsedEventHandler(OnSystemWatchTimedEvent);
             this.mUseCustomSpeed = false;
@@ -883,7 +883,7 @@ namespace SSPDevice
             // timeout event.
             if (this.mNewRequestReceived > 0)
             {
-                this.mTimer.Interval = (double)200f;
+                this.mTimer.Interval = 200;
                 this.mTimer.Enabled = true;
             }
             else
@@ -992,7 +992,7 @@ namespace SSPDevice
                     result = result.Replace("\0", "");
                     break;
                 case PRODUCT_OPTION_TYPE.REGISTER:
-                    numBit = ((int)1 << (int)option.RegisterBit);
+                    numBit = (1 << (int)option.RegisterBit);
                     if ((xByte[offset] & numBit) != 0)
                     {
                         result = "1";
@@ -1034,29 +1034,29 @@ namespace SSPDevice
         {
             string result = null;
 
-            switch ((int)option.Type)
+            switch (option.Type)
             {
-                case (int)PRODUCT_OPTION_TYPE.LEGACY_BYTE://6:
-                case (int)PRODUCT_OPTION_TYPE.LEGACY_BOOLEAN://7:
+                case PRODUCT_OPTION_TYPE.LEGACY_BYTE://6:
+                case PRODUCT_OPTION_TYPE.LEGACY_BOOLEAN://7:
 
                     result = string.Format("{0}", optionArray[option.OptionOffset]);
                     break;
 
 
-                case (int)PRODUCT_OPTION_TYPE.LEGACY_REGISTER://8:
+                case PRODUCT_OPTION_TYPE.LEGACY_REGISTER://8:
 
                     byte test1 = optionArray[option.OptionOffset];
-                    if ((int)(1 << (int)option.RegisterBit & (int)test1) != 0)
+                    if ((1 << (int)option.RegisterBit & test1) != 0)
                         result = "1";
                     else
                         result = "0";
                     break;
 
-                case (int)PRODUCT_OPTION_TYPE.LEGACY_SSPOPTION://9:
+                case PRODUCT_OPTION_TYPE.LEGACY_SSPOPTION://9:
                     int testValue;
                     // This legacy type takes its bit from the separate sspOption byte, not from
                     // the array.
-                    if (((int)1 << (int)option.RegisterBit & (int)sspOption) != 0)
+                    if ((1 << (int)option.RegisterBit & sspOption) != 0)
                     {
                         testValue = 1;
                     }
@@ -1467,8 +1467,8 @@ namespace SSPDevice
                     }
                     while (num2 > -8);
                 }
-                // A 0xf4 response is reported to the caller as OK.
-                if ((int)sSP_COMMAND_RESPONSE == 0xf4)
+                // A PARAMETER_OUT_OF_RANGE (0xf4) response is reported to the caller as OK.
+                if (sSP_COMMAND_RESPONSE == SSP_COMMAND_RESPONSE.PARAMETER_OUT_OF_RANGE)
                 {
                     sSP_COMMAND_RESPONSE = SSP_COMMAND_RESPONSE.OK;
                 }
@@ -1505,7 +1505,7 @@ namespace SSPDevice
                     }
                     while (num2 > -8);
                 }
-                if ((int)sSP_COMMAND_RESPONSE == 0xf4)
+                if (sSP_COMMAND_RESPONSE == SSP_COMMAND_RESPONSE.PARAMETER_OUT_OF_RANGE)
                 {
                     sSP_COMMAND_RESPONSE = SSP_COMMAND_RESPONSE.OK;
                 }
@@ -1537,7 +1537,7 @@ namespace SSPDevice
             sSP_COMMAND_RESPONSE = this.msspCommand.GenericResponse;
             // A 0xf2 reply to the short version request falls back to the extended dataset
             // command. The string is taken from whichever reply came last.
-            if ((int)this.msspCommand.GenericResponse == 0xf2)
+            if (this.msspCommand.GenericResponse == SSP_COMMAND_RESPONSE.COMMAND_NOT_KNOWN)
             {
                 this.msspCommand.CommandHeader = 0x30;
                 this.msspCommand.CommandName = "GET FULL DATASET";
@@ -2665,9 +2665,9 @@ namespace SSPDevice
             banknote1.SerialNumber = (int)this.mSerialNumber;
             this.mBankNote.DeviceName = this.mDeviceName;
 
-            int num5 = (int)mCollectSize;
+            int num5 = mCollectSize;
             // A collect size of zero falls back to a buffer of 1000 bytes.
-            int num6 = (int)((num5 != 0) ? num5 : 0x3e8); //1000  
+            int num6 = (num5 != 0) ? num5 : 0x3e8; //1000  
 
             int index1=num6;
 
@@ -3787,11 +3787,11 @@ namespace SSPDevice
                                 // bit 3 in 0x01 gives 0x09, and clearing it gives back 0x01.
                                 if (num5 == 1)
                                 {
-                                    num5 = (byte)((((int)1) << (int)registerBit) | num15);
+                                    num5 = (byte)((1 << (int)registerBit) | num15);
                                 }
                                 else
                                 {
-                                    num5 = (byte)(~(((int)1) << (int)registerBit) & num15);
+                                    num5 = (byte)(~(1 << (int)registerBit) & num15);
                                 }
                             }
 
@@ -5945,7 +5945,7 @@ namespace SSPDevice
                 {
                     return result;
                 }
-                num = (int)this.msspCommand.ResponseData[0];
+                num = this.msspCommand.ResponseData[0];
                 // Both codes start out the same. GetDeviceCode can later refine mDeviceCode while
                 // mBaseDeviceCode stays as reported.
                 this.mBaseDeviceCode = (DEVICE_CODE)num;
