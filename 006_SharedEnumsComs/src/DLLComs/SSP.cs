@@ -1303,7 +1303,7 @@ namespace DLLComs
 			// ReceivedBytesThreshold keeps its default of 1; Mono's SerialPort throws when it is set.
 			// Serial input arrives through this handler on a thread-pool thread, or, where it never
 			// fires (Mono), through ReadPort when the caller's thread polls NewResponse.
-			this.serialPort.DataReceived += this.InstanceMethod_DataReceived;
+			this.serialPort.DataReceived += this.SerialPort_DataReceived;
 			GC.KeepAlive(this);
 		}
 
@@ -1316,7 +1316,7 @@ namespace DLLComs
 			}
 		}
 
-		private void InstanceMethod_DataReceived(object sender, SerialDataReceivedEventArgs e)
+		private void SerialPort_DataReceived(object sender, SerialDataReceivedEventArgs e)
 		{
 			if (e.EventType != SerialData.Eof)
 			{

@@ -111,10 +111,10 @@ namespace DLLComs
         }
         private static ulong GenerateRandomNumber()
         {
-            uint mixed = (uint)GetRTSC() ^ 0xB3B06C3u;
-            return GetRTSC() + (mixed >> 25 | mixed << 7);
+            uint mixed = (uint)GetRandomUInt64() ^ 0xB3B06C3u;
+            return GetRandomUInt64() + (mixed >> 25 | mixed << 7);
         }
-        private static ulong GetRTSC()
+        private static ulong GetRandomUInt64()
         {
             byte[] buffer = new byte[8];
             RandomSource.GetBytes(buffer);

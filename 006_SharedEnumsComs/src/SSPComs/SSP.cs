@@ -85,7 +85,7 @@ namespace SSPComs
             }
         }
 
-        private void InstanceMethod_DataReceived(object sender, SerialDataReceivedEventArgs e)
+        private void SerialPort_DataReceived(object sender, SerialDataReceivedEventArgs e)
         {
             if (e.EventType == SerialData.Eof)
             {
@@ -512,7 +512,7 @@ namespace SSPComs
             serialPort.ReadTimeout = 3000;
             serialPort.WriteTimeout = 500;
             // ReceivedBytesThreshold keeps its default of 1; Mono's SerialPort throws when it is set.
-            serialPort.DataReceived += new SerialDataReceivedEventHandler(InstanceMethod_DataReceived);
+            serialPort.DataReceived += new SerialDataReceivedEventHandler(SerialPort_DataReceived);
         }
 
         private void CloseSerialPort()

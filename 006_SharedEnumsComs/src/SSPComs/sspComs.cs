@@ -15,7 +15,7 @@ namespace SSPComs
     public class sspComs
     {
         SSP ssp;
-        private NewCommandSentHandler dt;
+        private NewCommandSentHandler newCommandSent;
 
         public sspComs()
         {
@@ -85,7 +85,7 @@ namespace SSPComs
             // The handler is copied to a local so a concurrent remove cannot null it between the
             // check and the call. It is raised outside the lock, so a listener may send another
             // command without deadlocking, and it fires on both success and failure.
-            NewCommandSentHandler handler = dt;
+            NewCommandSentHandler handler = newCommandSent;
             if (handler != null)
             {
                 handler(); // raise the event in the publisher class
@@ -129,9 +129,9 @@ namespace SSPComs
             // Synchronized add and remove lock on this instance, a different lock from
             // SendCommand's, so combining and removing delegates cannot lose an update.
             [MethodImpl(MethodImplOptions.Synchronized)]
-            add { dt = (NewCommandSentHandler)Delegate.Combine(dt, value); }
+            add { newCommandSent = (NewCommandSentHandler)Delegate.Combine(newCommandSent, value); }
             [MethodImpl(MethodImplOptions.Synchronized)]
-            remove { dt = (NewCommandSentHandler)Delegate.Remove(dt, value); }
+            remove { newCommandSent = (NewCommandSentHandler)Delegate.Remove(newCommandSent, value); }
         }
 
         public SSP SSPObj

@@ -10,7 +10,7 @@ namespace SSPDevice
         private uint[] mValue;
         private ushort[] mLevel;
         private string[] mCountry;
-        private int nNumberOfSubRequests;
+        private int mNumberOfSubRequests;
         private PAYOUT_MODE mPayMode;
         private SSP_COMMAND_RESPONSE mRequestResponse;
         private PAYOUT_RESPONSE mPayResponse;
@@ -28,7 +28,7 @@ namespace SSPDevice
             this.mCountry = new string[0x64];
             this.mValue = new uint[0x64];
             this.mLevel = new ushort[0x64];
-            this.nNumberOfSubRequests = 0;
+            this.mNumberOfSubRequests = 0;
             // Zero is the starting reject code. The message byte arrays start as null until a
             // caller sets them.
             this.mLastRejectCode = (SSP_REJECT_CODE)0;
@@ -122,11 +122,11 @@ namespace SSPDevice
         {
             get
             {
-                return this.nNumberOfSubRequests;
+                return this.mNumberOfSubRequests;
             }
             set
             {
-                this.nNumberOfSubRequests = value;
+                this.mNumberOfSubRequests = value;
             }
         }
 

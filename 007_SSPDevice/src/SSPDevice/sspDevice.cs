@@ -3695,12 +3695,12 @@ namespace SSPDevice
         {
             string result = this.mDeviceOptions[OpIndex].ChangeParameter(paramKey, parameter, this.mOptionTable1, this.mOptionTable2, this.mOptionTable3, this.mOptionTable4, this.mOptionTable5);
             int num2 = 0;
-            OptionInterface[] mDeviceOptions = this.mDeviceOptions;
-            if (0 < mDeviceOptions.Length)
+            OptionInterface[] deviceOptions = this.mDeviceOptions;
+            if (0 < deviceOptions.Length)
             {
                 do
                 {
-                    if (mDeviceOptions[num2].Parameter != null)
+                    if (deviceOptions[num2].Parameter != null)
                     {
                         int index = 0;
                         if (0 < this.mDeviceOptions[num2].Parameter.Length)
@@ -3719,9 +3719,9 @@ namespace SSPDevice
                         }
                     }
                     num2++;
-                    mDeviceOptions = this.mDeviceOptions;
+                    deviceOptions = this.mDeviceOptions;
                 }
-                while (num2 < mDeviceOptions.Length);
+                while (num2 < deviceOptions.Length);
             }
             return result;
         }
