@@ -133,9 +133,7 @@ namespace MELMELIN.Comms
 
             bool result;
 
-            // The uint to Int32 cast and the cast back are unchecked, so even a timeout above
-            // Int32.MaxValue comes back with the same value.
-            Int32 cachedTimeout = (Int32)this.Timeout;
+            uint cachedTimeout = this.Timeout;
             byte cachedRetryLevel = this.RetryLevel;
             SendCommandResult cachedResponseStatus = this.ResponseStatus;
             bool cachedPacketDecrypted = this.PacketDecrypted;
@@ -163,7 +161,7 @@ namespace MELMELIN.Comms
             this.PacketDecrypted = cachedPacketDecrypted;
             this.ResponseStatus = cachedResponseStatus;
             this.RetryLevel = cachedRetryLevel;
-            this.Timeout = (uint)cachedTimeout;
+            this.Timeout = cachedTimeout;
 
             return result;
         }
