@@ -54,13 +54,13 @@ Public Class Bezels
             ' One shared SspCommand is reused for every step, so header, length and parameters
             ' must all be set again before each send.
             Dim device As DLLDevice.SSPDevice = gDeviceSystem.AttachedDevice.Device
-            device.SspCommand.CommandHeader = &H11
+            device.SspCommand.CommandHeader = SharedEnumsComs.SSP_COMMAND.SYNC
             device.SspCommand.ParameterLength = 0
             device.SspCommand.eSSPCommand = True
             gDeviceSystem.AttachedDevice.SendCommand(device.SspCommand)
 
             ' Get Bezel Colour
-            device.SspCommand.CommandHeader = &H30
+            device.SspCommand.CommandHeader = SharedEnumsComs.SSP_COMMAND.EXPANSION
             device.SspCommand.eSSPCommand = True
             device.SspCommand.ParameterLength = 4
             device.SspCommand.ParameterData(0) = &H0
@@ -105,7 +105,7 @@ Public Class Bezels
     Public Shared Sub TestColourOnDevice(bzColour As BezelColour)
         gDeviceSystem.StopDeviceAliveTimer()
         Dim device As DLLDevice.SSPDevice = gDeviceSystem.AttachedDevice.Device
-        device.SspCommand.CommandHeader = &H54
+        device.SspCommand.CommandHeader = SharedEnumsComs.SSP_COMMAND.CONFIGURE_BEZEL
         device.SspCommand.eSSPCommand = True
         device.SspCommand.ParameterLength = 5
         ' Must run before the colour bytes below are read.
@@ -139,13 +139,13 @@ Public Class Bezels
         gDeviceSystem.StopDeviceAliveTimer()
         Dim device As DLLDevice.SSPDevice = gDeviceSystem.AttachedDevice.Device
 
-        device.SspCommand.CommandHeader = &H11
+        device.SspCommand.CommandHeader = SharedEnumsComs.SSP_COMMAND.SYNC
         device.SspCommand.ParameterLength = 0
         device.SspCommand.eSSPCommand = True
         gDeviceSystem.AttachedDevice.SendCommand(device.SspCommand)
 
-        ' COMMAND : SET_GENERATOR (84) ; DATA : Red (A) | Green (D) | Blue (C) | ID (00-01) | [MODE] (00-01) ;  RESPONSE : OK 
-        device.SspCommand.CommandHeader = &H54
+        ' COMMAND : CONFIGURE_BEZEL (84) ; DATA : Red (A) | Green (D) | Blue (C) | ID (00-01) | [MODE] (00-01) ;  RESPONSE : OK 
+        device.SspCommand.CommandHeader = SharedEnumsComs.SSP_COMMAND.CONFIGURE_BEZEL
         device.SspCommand.eSSPCommand = True
         device.SspCommand.ParameterLength = 5
         ' bezel.Colour is passed ByRef, so white is also changed to red 254 on the bezel itself,

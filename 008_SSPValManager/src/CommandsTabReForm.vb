@@ -576,7 +576,7 @@ Partial Public Class CommandsTabReForm
                                                                        Dim response As SharedEnumsComs.SSP_COMMAND_RESPONSE = commandToSend.GenericResponse
                                                                        If commandToSend.GenericResponse = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
                                                                          Dim commandEnum As SharedEnumsComs.SSP_COMMAND = commandToSend.CommandHeader
-                                                                         If Convert.ToInt32(headerCode) = 89 OrElse Convert.ToInt32(headerCode) = 82 Then 'Reset Counters Or Set Denominiation Level
+                                                                         If headerCode = SharedEnumsComs.SSP_COMMAND.RESET_COUNTERS OrElse headerCode = SharedEnumsComs.SSP_COMMAND.SMART_EMPTY Then
                                                                            VMGlobals.gDeviceSystem.AttachedDevice.Device.SH4_coins2Box = 0
                                                                            VMGlobals.gDeviceSystem.AttachedDevice.Device.SH4_coins2payout = 0
                                                                          End If

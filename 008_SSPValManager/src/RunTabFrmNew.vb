@@ -162,22 +162,22 @@ Public Class RunTabFrmNew
     ''' </summary>
     Private Sub OnDeviceEvent(ev As SSPDeviceEvent.DeviceEvent)
         Dim value As Integer = If(ev.NumberOfEventParameters > 0, ev.get_EventValue(0), 0)
-        Select Case CInt(ev.EventType)
-            Case &HEF ' read: channel 0 while the note is still being read
+        Select Case ev.EventType
+            Case Global.SSP_EVENTS.READ ' channel 0 while the note is still being read
                 If value > 0 Then _channelControl.HighlightChannelRead(value - 1)
-            Case &HEE ' credit
+            Case Global.SSP_EVENTS.CREDIT
                 _lastChannel = value - 1
                 _channelControl.ChangeChannelCreditCount(_lastChannel, 1)
-            Case &HEB ' stacked
+            Case Global.SSP_EVENTS.STACKED
                 _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextTotalStacked, "1")
-            Case &HDB ' stored in the payout
+            Case Global.SSP_EVENTS.NOTE_STORED_IN_PAYOUT
                 UpdateCounters()
                 _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextTotalStored, "1")
-            Case &HEC ' rejected
+            Case Global.SSP_EVENTS.REJECTED
                 _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextTotalRejected, "1")
-            Case &HBA ' coin rejected
+            Case Global.SSP_EVENTS.COIN_REJECTED
                 _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextCoinsRejected, "1")
-            Case &HDF ' coin credit: value and country
+            Case Global.SSP_EVENTS.COIN_MECH_VALUE_ADDED ' coin credit: value and country
                 Dim ds = _device.Device.DeviceDataset
                 _lastChannel = Enumerable.Range(0, ds.HighestChannel).FirstOrDefault(Function(i) CInt(ds.ChannelValues(i)) = value AndAlso ds.ChannelCodes(i) = ev(0))
                 _channelControl.ChangeChannelCreditCount(_lastChannel, 1)
@@ -187,11 +187,11 @@ Public Class RunTabFrmNew
                 Else
                     UpdateCounters()
                 End If
-            Case &HD2 ' dispensed: the stored levels are read again
+            Case Global.SSP_EVENTS.DISPENSED ' the stored levels are read again
                 Dim paid As Integer = -UpdateCounters()
                 _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextTotalDispensed, CStr(paid))
                 _sessionControl.IncreaseValue(RunTabSessionStatsConsts.TextCoinOut, CStr(paid))
-            Case &HE9, &HEA ' unsafe or safe jam
+            Case Global.SSP_EVENTS.UNSAFE_JAM, Global.SSP_EVENTS.SAFE_JAM
                 BeginInvoke(New Action(AddressOf ShowJamRecovery))
         End Select
         OnUI(Sub() lblDevice.Text = _device.DeviceName & ": " & ev.EventType.ToString())
