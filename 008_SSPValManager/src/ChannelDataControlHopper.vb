@@ -55,7 +55,7 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
                 .Top = lblDenomination.Top
             }
 
-            Dim hardEnagledPicture = New PictureBox With {
+            Dim hardEnabledPicture = New PictureBox With {
                 .Size = My.Resources.tick.Size,
                 .Anchor = AnchorStyles.None,
                 .Padding = New Padding(1),
@@ -76,11 +76,11 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
 
             tlpChannelDataTop.SetColumn(channeLLbl, channelID)
             tlpChannelDataTop.SetColumn(denominationLbl, channelID)
-            tlpChannelDataTop.SetColumn(hardEnagledPicture, channelID)
+            tlpChannelDataTop.SetColumn(hardEnabledPicture, channelID)
 
             tlpChannelDataTop.SetRow(channeLLbl, 0)
             tlpChannelDataTop.SetRow(denominationLbl, 1)
-            tlpChannelDataTop.SetRow(hardEnagledPicture, 2)
+            tlpChannelDataTop.SetRow(hardEnabledPicture, 2)
 
             tlpChannelDataBottom.SetColumn(hostEnableButton, channelID)
             tlpChannelDataBottom.SetColumn(storedLbl, channelID)
@@ -92,7 +92,7 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
 
             tlpChannelDataTop.Controls.Add(channeLLbl)
             tlpChannelDataTop.Controls.Add(denominationLbl)
-            tlpChannelDataTop.Controls.Add(hardEnagledPicture)
+            tlpChannelDataTop.Controls.Add(hardEnabledPicture)
 
             tlpChannelDataBottom.Controls.Add(hostEnableButton)
             tlpChannelDataBottom.Controls.Add(storedLbl)
@@ -103,7 +103,7 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
             Dim controlListTopHalf As New List(Of Control)
             controlListTopHalf.Add(channeLLbl)
             controlListTopHalf.Add(denominationLbl)
-            controlListTopHalf.Add(hardEnagledPicture)
+            controlListTopHalf.Add(hardEnabledPicture)
 
             ' Order is host enable button, stored label, route button. HighlightChannelRead and
             ' EnablButtonControls rely on the buttons being at 0 and 2.

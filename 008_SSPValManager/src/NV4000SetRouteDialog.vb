@@ -58,7 +58,7 @@ Public Class NV4000SetRouteDialog
         ' One list instance, shared by every row built below.
         Dim routeRecycler1 As New List(Of String)
 
-        Dim notSUpported As String = ""
+        Dim notSupported As String = ""
 
         Dim routeRecycler2 As String = ""
         Dim routeRecycler3 As String = ""
@@ -93,7 +93,7 @@ Public Class NV4000SetRouteDialog
                 newRoutes.Add(routeRecycler3)
                 newRoutes.Add(routeRecycler4)
                 newRoutes.Add(routeCashbox)
-                newRoutes.Add(notSUpported)
+                newRoutes.Add(notSupported)
 
                 ' Channel indexes are unique here, so Add never meets a duplicate key.
                 newRoute_dictionary_list.Add(index, newRoutes)

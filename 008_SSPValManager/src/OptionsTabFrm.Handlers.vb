@@ -472,9 +472,9 @@ Partial Public Class OptionsTabFrm
                 If dgvOptions.Rows(e.RowIndex).Cells(e.ColumnIndex).GetType() Is GetType(DataGridViewButtonCell) Then
                     For Each row As DataGridViewRow In dgvOptions.Rows
                         If (row.Index = e.RowIndex) Then
-                            Dim virtualhoopersettins As New CC1VirtualHopperOptions()
-                            virtualhoopersettins.StartPosition = FormStartPosition.CenterScreen
-                            virtualhoopersettins.ShowDialog()
+                            Dim virtualHopperSettings As New CC1VirtualHopperOptions()
+                            virtualHopperSettings.StartPosition = FormStartPosition.CenterScreen
+                            virtualHopperSettings.ShowDialog()
                         End If
                     Next
                 End If
@@ -509,9 +509,9 @@ Partial Public Class OptionsTabFrm
                 If dgvOptions.Rows(e.RowIndex).Cells(e.ColumnIndex).GetType() Is GetType(DataGridViewButtonCell) Then
                     For Each row As DataGridViewRow In dgvOptions.Rows
                         If (row.Index = e.RowIndex) Then
-                            Dim virtualhoopersettins As New CC1VirtualHopperOptions()
-                            virtualhoopersettins.StartPosition = FormStartPosition.CenterScreen
-                            virtualhoopersettins.ShowDialog()
+                            Dim virtualHopperSettings As New CC1VirtualHopperOptions()
+                            virtualHopperSettings.StartPosition = FormStartPosition.CenterScreen
+                            virtualHopperSettings.ShowDialog()
                         End If
                     Next
                 End If
