@@ -295,7 +295,7 @@ Public Class CC1VirtualHopperOptions
    ''' Writes the same offsets that GetNV11Data reads; 34 and 35 are written as fixed values.
    ''' </summary>
    Private Sub UpdateNV9FTCC1Options()
-      Dim cc1NV9data = ReadEEData(23)
+      Dim cc1NV9data = ReadEEData(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_NV9_STARTPAGE)
       Dim virtualHopper = _cc1options.VirtualHoppers(0)
       cc1NV9data(32) = &HFC
       cc1NV9data(33) = CType(_cc1options.NoteChannelID, Byte)
@@ -314,14 +314,14 @@ Public Class CC1VirtualHopperOptions
          ' Each pair of hex characters becomes one byte, so "1032..." gives &H10, &H32 and so on.
          cc1NV9data(44 + desIndex) = Convert.ToByte(desKeyString.Substring(desIndex * 2, 2), 16)
       Next
-      WriteEEData(23, cc1NV9data)
+      WriteEEData(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_NV9_STARTPAGE, cc1NV9data)
       SetRouteBySSP(0)
    End Sub
    Private Sub UpdateNV200CC1Options()
       ' Page 14 holds hoppers 0-3 (chanId 0 to 3) and page 15 holds hoppers 4-6 (chanId 0 to 2),
       ' at 16 bytes each.
       For pageId As Integer = 0 To 1
-         Dim cc1NV200data = ReadEEData(CType(14 + pageId, Byte))
+         Dim cc1NV200data = ReadEEData(CType(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_NV200_STARTPAGE + pageId, Byte))
          Dim numOfChannels = If(pageId = 0, 3, 2)
          For chanId As Integer = 0 To numOfChannels
             Dim virtualHopper = _cc1options.VirtualHoppers(pageId * 4 + chanId)
@@ -339,7 +339,7 @@ Public Class CC1VirtualHopperOptions
          ' Byte 63 of the second page is offset &H7F of the combined block, the marker that
          ' GetSPOData checks.
          If pageId = 1 Then cc1NV200data(63) = &HD8
-         WriteEEData(CType(14 + pageId, Byte), cc1NV200data)
+         WriteEEData(CType(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_NV200_STARTPAGE + pageId, Byte), cc1NV200data)
       Next
       'just set the routes by SSP command for now... avoids complication over hopper type
       For x As Integer = 0 To 6
@@ -352,7 +352,7 @@ Public Class CC1VirtualHopperOptions
    ''' </summary>
    Private Sub UpdateSH3CC1Options()
       For pageId As Integer = 0 To 3
-         Dim cc1SH3data = ReadEEData(CType(8 + pageId, Byte))
+         Dim cc1SH3data = ReadEEData(CType(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_SH3_STARTPAGE + pageId, Byte))
          For chanId As Integer = 0 To 1
             Dim virtualHopper = _cc1options.VirtualHoppers(pageId * 2 + chanId)
             cc1SH3data(chanId * 32 + 0) = CType(virtualHopper.Address, Byte)
@@ -371,7 +371,7 @@ Public Class CC1VirtualHopperOptions
                cc1SH3data(chanId * 32 + 16 + pinIndex) = CByte(CStr(virtualHopper.Pin(pinIndex)))
             Next
          Next
-         WriteEEData(CType(8 + pageId, Byte), cc1SH3data)
+         WriteEEData(CType(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_SH3_STARTPAGE + pageId, Byte), cc1SH3data)
       Next
       'just set the routes by SSP command for now... avoids complication over hopper type
       For x As Integer = 0 To 7
