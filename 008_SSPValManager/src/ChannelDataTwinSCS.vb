@@ -780,7 +780,7 @@ Public Class ChannelDataTwinSCS
             SSPComm(7) = countryBytes(1) 'middle byte ( "  &H55H, R = &H52H)
             SSPComm(8) = countryBytes(2) 'MSB (eg E = &H45H, U = &H55H, R = &H52H)
 
-            Dim result = DirectCast(VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SendSSPCommand(SharedEnumsComs.SSP_COMMAND.EXPANSION, SSPComm)
+            Dim result = VMGlobals.gDeviceSystem.AttachedDevice.Device.SendSSPCommand(SharedEnumsComs.SSP_COMMAND.EXPANSION, SSPComm)
 
             Dim commandAndResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = result
 
@@ -842,7 +842,7 @@ Public Class ChannelDataTwinSCS
             SSPComm(8) = countryBytes(2) 'MSB (eg E = &H45H, U = &H55H, R = &H52H)
             Console.WriteLine("countryBytes(2) " & countryBytes(2).ToString)
 
-            Dim result = DirectCast(VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SendSSPCommand(SharedEnumsComs.SSP_COMMAND.EXPANSION, SSPComm)
+            Dim result = VMGlobals.gDeviceSystem.AttachedDevice.Device.SendSSPCommand(SharedEnumsComs.SSP_COMMAND.EXPANSION, SSPComm)
 
             Dim commandAndResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = result
 

@@ -81,7 +81,7 @@ Partial Public Class CommandsTabReForm
         Dim commandConfigFilePath As String = IO.Path.Combine(Application.StartupPath, "res\sspCommandNew.vmc")
         If IO.File.Exists(commandConfigFilePath) Then
           ' == Read command data from file and populate the dataset ==
-          Dim sspCommandStructure As SSPCommandFormat.SSPCommandStucture = If(CType(VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SSPComs.GetSSP.MELMELINCommands, New SSPCommandFormat.SSPCommandStucture())
+          Dim sspCommandStructure As SSPCommandFormat.SSPCommandStucture = If(VMGlobals.gDeviceSystem.AttachedDevice.Device.SSPComs.GetSSP.MELMELINCommands, New SSPCommandFormat.SSPCommandStucture())
           Dim commandSetIstializeResponse As String = sspCommandStructure.InitialiseCommandStructure(commandConfigFilePath)
           If commandSetIstializeResponse = "OK" Then
             _originalCommandData.AddRange(sspCommandStructure.sspCommandData)
@@ -541,7 +541,7 @@ Partial Public Class CommandsTabReForm
     commandToSend.ESSPCommand = selectedCommand.EncryptionRequired Or chkForceEncryption.Checked
     commandToSend.ParameterData = parameters.ToArray
 
-    Dim deviceComs As SSPComs.sspComs = CType(VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SSPComs
+    Dim deviceComs As SSPComs.sspComs = VMGlobals.gDeviceSystem.AttachedDevice.Device.SSPComs
     Dim paramLength As Integer = parameters.Count
     Dim parameterBytes As New List(Of String)
 
@@ -562,9 +562,9 @@ Partial Public Class CommandsTabReForm
     With VMGlobals.gDeviceSystem.AttachedDevice.Device
       Select Case selectedCommand.CommandGroup
         Case SSP_COMMAND_GROUP.COMMUNICATION
-          CType(.Self, DLLDevice.DeviceCMD).SSPComs.SetAddress(CByte(64))
+          .Self.SSPComs.SetAddress(CByte(64))
         Case SSP_COMMAND_GROUP.GENERIC
-          CType(.Self, DLLDevice.DeviceCMD).SSPComs.SetAddress(CByte(0))
+          .Self.SSPComs.SetAddress(CByte(0))
       End Select
     End With
 
@@ -572,7 +572,7 @@ Partial Public Class CommandsTabReForm
     ' marshal themselves onto the UI thread, so this body may run off it.
     VMGlobals.gDeviceSystem.AddNewSystemRequest("CommandsTabRequest", Sub()
                                                                        SendCommand(commandToSend)
-                                                                       CType(VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SSPComs.SetAddress(CByte(My.Settings.lastConnectedAddress))
+                                                                       VMGlobals.gDeviceSystem.AttachedDevice.Device.SSPComs.SetAddress(CByte(My.Settings.lastConnectedAddress))
                                                                        Dim response As SharedEnumsComs.SSP_COMMAND_RESPONSE = commandToSend.GenericResponse
                                                                        If commandToSend.GenericResponse = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
                                                                          Dim commandEnum As SharedEnumsComs.SSP_COMMAND = commandToSend.CommandHeader

@@ -53,7 +53,7 @@ Public Class EmptyRecyclerFrm
         End If
 
         ' The second payload byte is never set here, so it is always 0.
-        Dim result As KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()) = CType(DirectCast(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, DeviceCMD).SendSSPCommand_ENCRYPT(SSP_COMMAND.EMPTY_ALL, btyeCommand), KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()))
+        Dim result As KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()) = CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SendSSPCommand_ENCRYPT(SSP_COMMAND.EMPTY_ALL, btyeCommand), KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()))
         Dim response As SSP_COMMAND_RESPONSE = result.Key
         Me.Close()
     End Sub

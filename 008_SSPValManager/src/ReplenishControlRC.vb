@@ -45,7 +45,7 @@ Public Class ReplenishControlRC
         End If
 
         ' Any response other than CMD_OK is ignored without a message.
-        Dim response As KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()) = CType(VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SendSSPCommand_ENCRYPT(SharedEnumsComs.SSP_COMMAND.REPLENISH_STORED_NOTES, parameters)
+        Dim response As KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()) = VMGlobals.gDeviceSystem.AttachedDevice.Device.SendSSPCommand_ENCRYPT(SharedEnumsComs.SSP_COMMAND.REPLENISH_STORED_NOTES, parameters)
 
         Select Case response.Key
 

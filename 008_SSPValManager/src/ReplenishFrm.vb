@@ -26,7 +26,7 @@ Public Class ReplenishFrm
         If Not BitConverter.IsLittleEndian Then Array.Reverse(tempArray)
 
         'Send the command
-        Dim encryptedResult As ValueType = CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SendSSPCommand_ENCRYPT(SharedEnumsComs.SSP_COMMAND.REPLENISH_STORED_NOTES, tempArray)
+        Dim encryptedResult As ValueType = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SendSSPCommand_ENCRYPT(SharedEnumsComs.SSP_COMMAND.REPLENISH_STORED_NOTES, tempArray)
 
         Dim encryptedPair As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = CType(encryptedResult, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()))
         Dim responseCode As SharedEnumsComs.SSP_COMMAND_RESPONSE = encryptedPair.Key

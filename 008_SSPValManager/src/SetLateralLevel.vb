@@ -71,7 +71,7 @@ Public Class SetLateralLevel
 
 
          ' send the expansion command GetDenominationLateralLevel (0x89)
-         Dim cmdResp As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = CType(CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SendSSPCommand(SharedEnumsComs.SSP_COMMAND.EXPANSION, cmdData), KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()))
+         Dim cmdResp As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SendSSPCommand(SharedEnumsComs.SSP_COMMAND.EXPANSION, cmdData), KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()))
 
          ' if command successful
          If (cmdResp.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK) Then

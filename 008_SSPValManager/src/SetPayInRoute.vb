@@ -36,7 +36,7 @@ Public Class SetPayInRoute
     Dim tDatas As Byte() = {&H5, &H86, tValueBytes(0), tValueBytes(1), tValueBytes(2), tValueBytes(3), tCountryBytes(0), tCountryBytes(1), tCountryBytes(2)}
 
     Try
-      Dim tResponse = CType(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device, DeviceCMD).SendSSPCommand(SSP_COMMAND.EXPANSION, tDatas)
+      Dim tResponse = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SendSSPCommand(SSP_COMMAND.EXPANSION, tDatas)
       ' A Nothing response becomes an empty pair, so the key check below still runs.
       Dim tResponseKvp = If(tResponse Is Nothing,
                             New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()),

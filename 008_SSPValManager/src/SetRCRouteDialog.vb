@@ -51,7 +51,7 @@ Public Class SetRCRouteDialog
             packetData(6) = currencyCodeCaseArray(1)
             packetData(7) = currencyCodeCaseArray(2)
 
-            Dim response As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = CType(gDeviceSystem.AttachedDevice.Device, DLLDevice.DeviceCMD).SendSSPCommand_ENCRYPT(CType(59, SharedEnumsComs.SSP_COMMAND), packetData)
+            Dim response As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = gDeviceSystem.AttachedDevice.Device.SendSSPCommand_ENCRYPT(SharedEnumsComs.SSP_COMMAND.SET_ROUTE, packetData)
             Dim setRouteResponse As SharedEnumsComs.SSP_COMMAND_RESPONSE = response.Key
 
             ' A refused command leaves the dialog open and skips the counter refresh, so the user
