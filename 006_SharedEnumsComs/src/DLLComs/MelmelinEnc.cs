@@ -151,8 +151,8 @@ namespace DLLComs
             var lbytOutStream = lMemoryStream.ToArray ();
 
             // Place the encrypted result back into the block
-            lintCounter = (uint)0;
-            if ((uint)0 < size)
+            lintCounter = 0;
+            if (0 < size)
             {
                 do
                 {
@@ -207,8 +207,8 @@ namespace DLLComs
             var lbytOutStream = lMemoryStream.ToArray ();
 
             // Place the encrypted result back into the block
-            lintCounter = (uint)0;
-            if ((uint)0 < size)
+            lintCounter = 0;
+            if (0 < size)
             {
                 do
                 {

@@ -97,7 +97,7 @@ namespace DLLComs
         public string InitialiseCommandStructure(string szSSPCommandFileName)
         {
             string retVal = "OK";
-            mNumberOfCommands = 0; ;
+            mNumberOfCommands = 0;
             try
             {
                 using (StreamReader sr = new StreamReader(szSSPCommandFileName))
@@ -134,7 +134,7 @@ namespace DLLComs
                                 msspCommandData[mNumberOfCommands] = new SSPCommandData();
                             }
                             
-                            sGroup = sLineText.Substring(6, sLineText.Length - 6).ToUpper(); ;
+                            sGroup = sLineText.Substring(6, sLineText.Length - 6).ToUpper();
                             msspCommandData[mNumberOfCommands].CommandGroup = GetCommandGroup(sGroup);
                             msspCommandData[mNumberOfCommands].SupportedDevices = GetDefaultSupportedDevices(sGroup);
                             do

@@ -43,7 +43,7 @@ public class SSPComs
          ssp.Command(spc);
 
          //Do the actual poll with commss etc
-         result = ssp.SendSSPPacket() ? true : false;
+         result = ssp.SendSSPPacket();
 
          if (result)
          {
