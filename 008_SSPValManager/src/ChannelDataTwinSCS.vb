@@ -187,7 +187,7 @@ Public Class ChannelDataTwinSCS
             ' tracks its own last country. Slots are hidden only when the selection has changed
             ' since that method last ran; otherwise previously shown slots stay visible.
             Static lastCountry As String = ""
-            Const mysteryChannelValue As Integer = -1
+            Const lateralLevelUnknown As Integer = -1
 
             Dim countryDenomination As String = CStr(cmbCountryFilter.SelectedItem)
             Dim payInRouteString As String = "Master"
@@ -290,7 +290,7 @@ Public Class ChannelDataTwinSCS
 
                                 ' -1 is the value GetDenominationLateralLevel returns when the
                                 ' query fails.
-                                If (lateralLevelOfDenomination = mysteryChannelValue) Then
+                                If (lateralLevelOfDenomination = lateralLevelUnknown) Then
                                     storedValue = "N-A"
                                 Else
                                     storedValue = lateralLevelOfDenomination.ToString
@@ -435,7 +435,7 @@ Public Class ChannelDataTwinSCS
             End If
 
             Static lastCountry As String = ""
-            Const mysteryChannelValue As Integer = -1
+            Const lateralLevelUnknown As Integer = -1
 
             Dim countryDenomination As String = CStr(cmbCountryFilter.SelectedItem)
             Dim lateralLevelOfDenomination As Integer = 0
@@ -500,7 +500,7 @@ Public Class ChannelDataTwinSCS
                             DirectCast(controlListBottomHalf(1), Label).Text = CStr(data.StoredCount)
                             DirectCast(controlListBottomHalf(2), Button).Image = If(data.RouteToPayout = RunChannelRoute.Payout, My.Resources.tick, My.Resources.cross)
                             DirectCast(controlListBottomHalf(2), Button).Tag = data.Channel - 1
-                            If (lateralLevelOfDenomination = mysteryChannelValue) Then
+                            If (lateralLevelOfDenomination = lateralLevelUnknown) Then
                                 storedValue = "N-A"
                             Else
                                 storedValue = lateralLevelOfDenomination.ToString
