@@ -45,6 +45,23 @@ Public Class ConfigureTests
         Return seen
     End Function
 
+    ''' <summary>
+    ''' Posts to a control made on the test's own thread. Mono's WindowsFormsSynchronizationContext
+    ''' posts to the thread that made the first control, and xunit may run a test on another one.
+    ''' </summary>
+    Private Class TestThreadContext
+        Inherits Threading.SynchronizationContext
+        Private ReadOnly target As New Control
+
+        Public Sub New()
+            target.CreateControl()
+        End Sub
+
+        Public Overrides Sub Post(d As Threading.SendOrPostCallback, state As Object)
+            target.BeginInvoke(d, New Object() {state})
+        End Sub
+    End Class
+
     Private Shared Function Find(Of T As Control)(parent As Control, Optional text As String = Nothing) As T
         For Each c As Control In parent.Controls
             If TypeOf c Is T AndAlso (text Is Nothing OrElse c.Text.Replace("&", "") = text) Then Return DirectCast(c, T)
@@ -108,9 +125,14 @@ Public Class ConfigureTests
         Dim cwd As String = IO.Directory.GetCurrentDirectory()
         Dim result As Boolean
         Dim shown As List(Of Form)
+        ' The download reports its progress through the context that is current when it starts.
+        Dim context As New TestThreadContext
+        WindowsFormsSynchronizationContext.AutoInstall = False
+        Threading.SynchronizationContext.SetSynchronizationContext(context)
         Try
             shown = Answering(Sub() result = VersionParse.Check4IntUpdate(Nothing), Sub(f) If Find(Of Button)(f, "Yes") IsNot Nothing Then Find(Of Button)(f, "Yes").PerformClick())
         Finally
+            WindowsFormsSynchronizationContext.AutoInstall = True
             IO.Directory.SetCurrentDirectory(cwd)
         End Try
         Assert.True(result)
