@@ -91,7 +91,13 @@ Public Class PrileLia
         AddHandler requestTimeout.Elapsed, AddressOf EndRequestForTimeout
         requestTimeout.Start()
 
-        If DoSetupRequest(serverURI) = True Then
+        Dim requestMade As Boolean = False
+        Try
+            requestMade = DoSetupRequest(serverURI)
+        Catch ex As Net.WebException When ex.Status = Net.WebExceptionStatus.RequestCanceled
+        End Try
+
+        If requestMade = True Then
             requestTimeout.Stop()
 
             Dim newSversionResponse As String = _dataStreamReader.ReadToEnd
@@ -100,7 +106,7 @@ Public Class PrileLia
             _isUpdateAvailable = False
 
             If (Me.ServerVersion <> NoUpdateMessage AndAlso
-                String.Compare(Me.ServerVersion, Me.CurrentVersion) > 0) Then
+                CompareVersions(Me.ServerVersion, Me.CurrentVersion) > 0) Then
                 _isUpdateAvailable = True
             End If
 
@@ -139,6 +145,7 @@ Public Class PrileLia
             Dim newSversionResponse As String = _dataStreamReader.ReadToEnd
             response = newSversionResponse.TrimEnd(ControlChars.CrLf)
         End If
+        CloseRequest()
         Return response
     End Function
 
@@ -152,7 +159,7 @@ Public Class PrileLia
             AddHandler downloader.DownloadProgressChanged, AddressOf OnDownloadProgressChanged
             AddHandler downloader.DownloadFileCompleted, AddressOf OnDownloadFileCompleted
 
-            If _downloadURI Is Nothing Then
+            If _downloadURI Is Nothing OrElse Not String.IsNullOrEmpty(sourceLocation) Then
                 _downloadURI = New Uri(sourceLocation)
             End If
 
@@ -191,7 +198,28 @@ Public Class PrileLia
     End Function
 
     Private Function VerifyDestinationFilePath(filePath As String) As Boolean
-        Return IO.Directory.Exists(IO.Path.GetDirectoryName(filePath))
+        Return IO.Directory.Exists(filePath)
+    End Function
+
+    Private Function CompareVersions(first As String, second As String) As Integer
+        Dim firstParts() As String = first.Split("."c)
+        Dim secondParts() As String = second.Split("."c)
+        For i As Integer = 0 To Math.Max(firstParts.Length, secondParts.Length) - 1
+            Dim firstPart As String = If(i < firstParts.Length, firstParts(i), "0")
+            Dim secondPart As String = If(i < secondParts.Length, secondParts(i), "0")
+            Dim firstNum As Integer
+            Dim secondNum As Integer
+            Dim result As Integer
+            If Integer.TryParse(firstPart, firstNum) AndAlso Integer.TryParse(secondPart, secondNum) Then
+                result = firstNum.CompareTo(secondNum)
+            Else
+                result = String.Compare(firstPart, secondPart)
+            End If
+            If result <> 0 Then
+                Return result
+            End If
+        Next
+        Return 0
     End Function
 
     Private Function DoSetupRequest(uri As String) As Boolean
@@ -239,6 +267,10 @@ Public Class PrileLia
         'Stop the timer
         Dim tmr As Timers.Timer = sender
         tmr.Stop()
+
+        If Not Me._webRequest Is Nothing Then
+            Me._webRequest.Abort()
+        End If
 
         RaiseEvent VersionCheckTimeout(Me, New EventArgs())
 

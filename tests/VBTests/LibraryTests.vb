@@ -41,6 +41,11 @@ Public Class PrileLiaTests
         checker.CheckForUpdates(versionUri)
         Assert.True(seen.IsAnUpdate)
         Assert.Equal("2.0.0", seen.AvailableVersion)
+
+        ' Each part is compared as a number: 1.10 is newer than 1.9.
+        checker.CurrentVersion = "1.9"
+        checker.CheckForUpdates(Serve("version.txt", "1.10"))
+        Assert.True(seen.IsAnUpdate)
     End Sub
 
     <Fact>
