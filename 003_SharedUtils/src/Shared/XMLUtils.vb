@@ -134,7 +134,7 @@ Public Class XMLUtils
             ' same XDocument instance, and changing them changes what is saved.
             Dim elements = GetAllElements(fileName)
             If elements Is Nothing Then
-                Return False
+                elements = Enumerable.Empty(Of XElement)()
             End If
 
             Dim preferencesLastUpdate = elements _
