@@ -76,7 +76,11 @@ Public Class Database
 
         If foundCInfo Is Nothing Then
             ' The placeholder takes the code plus "X" as its three-letter key, e.g. "QQ" becomes
-            ' "QQX" with two-letter code "QQ", exponent 2, not ISO.
+            ' "QQX" with two-letter code "QQ", exponent 2, not ISO. When that key is already taken,
+            ' the same placeholder is returned without being stored.
+            If _data.ContainsKey(twoLetterCode + "X") Then
+                Return New CurrencyInfo("Unknown Currency", twoLetterCode + "X", twoLetterCode, 2, False)
+            End If
             AddNew("Unknown Currency", twoLetterCode + "X", twoLetterCode, 2, False)
             Return GetCurrencyInfoByTwoLetterCode(twoLetterCode)
         End If

@@ -16,6 +16,9 @@ Public Class ISOCurrencyTests
         Dim unknown As New CurrencyInfo("QQ")
         Assert.False(unknown.IsISOStandard())
         Assert.Equal("123.45", CurrencyInfo.FormatDenomination("QQ", 12345))
+        ' An unknown code ending in X, then its first two letters as a country code.
+        Assert.False(New CurrencyInfo("QRX").IsISOStandard())
+        Assert.Equal("QR", New CurrencyInfo("QR").TwoLetterCode)
     End Sub
 End Class
 
