@@ -86,7 +86,8 @@ Public Class AddDeviceFrm
         End If
 
         Dim keyValid As Boolean
-        If (IsValidAddress(CInt(address)) = False) Then
+        Dim addressNum As Integer = -1
+        If (Integer.TryParse(address, addressNum) = False) OrElse (IsValidAddress(addressNum) = False) Then
             ZALTARO_Interface.Utilities.ChangeForecolor(lblStatus, Drawing.Color.Red)
             ZALTARO_Interface.Utilities.ChangeText(lblStatus, "Address incorrect. Must be 0, 1 or 80 to 95 inclusive.")
         Else
@@ -231,7 +232,7 @@ Public Class AddDeviceFrm
         cmbPortNames.DataSource = portNames
         If (cmbPortNames.Items.Count > 0) AndAlso (cmbPortNames.Items.Contains(My.Settings.lastConnectedPort)) Then
             cmbPortNames.SelectedItem = My.Settings.lastConnectedPort
-        Else
+        ElseIf (cmbPortNames.Items.Count > 0) Then
             cmbPortNames.SelectedIndex = 0
         End If
 
