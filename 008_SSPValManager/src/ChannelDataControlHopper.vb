@@ -407,15 +407,17 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
 
         End If
 
-        ' Flashes the host enable button with tick2 for 250 ms, then sets it back to tick. The
+        ' Flashes the host enable button with tick2 for 250 ms, then back to tick or cross. The
         ' wait runs on a background thread so the UI thread is not blocked.
         Dim displayDefaultImageEvent As New AutoResetEvent(False)
 
-        ' Here channel is used as a key into the control dictionary, which holds keys 0 to 16.
-        Dim controlList As List(Of Control) = (_channelDataBottomHalf(channel))
+        ' The control column is the channel's position within the displayed range.
+        Dim column As Integer = GetDisplayColumn(channel)
+        If column < 0 OrElse Not _channelDataBottomHalf.ContainsKey(column) Then displayDefaultImageEvent.Dispose() : Exit Sub
+        Dim controlList As List(Of Control) = (_channelDataBottomHalf(column))
         Dim button As Button = CType(controlList(0), Button)
 
-        Dim t As New System.Timers.Timer(250)
+        Dim t As New System.Timers.Timer(250) With {.AutoReset = False}
         AddHandler t.Elapsed, Sub() displayDefaultImageEvent.Set()
 
         Dim highlightThread As New Thread(
@@ -425,13 +427,38 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
                 ChangeImage(button, My.Resources.tick2)
                 t.Start()
                 displayDefaultImageEvent.WaitOne()
-                ChangeImage(button, My.Resources.tick)
+                t.Dispose()
+                displayDefaultImageEvent.Dispose()
+                ChangeImage(button, If(_channelData(channel).HostEnabled, My.Resources.tick, My.Resources.cross))
 
 
             End Sub) With {.IsBackground = True}
         highlightThread.Start()
 
     End Sub
+
+    Private Function GetDisplayColumn(channel As Integer) As Integer
+
+        Dim selected As String = cmbCountryFilter.SelectedItem
+        If selected Is Nothing Then Return -1
+
+        Dim country As String = selected.Substring(0, 3)
+        Dim indexes As String() = selected.Substring(7, selected.Length - 7).Split("-"c)
+        Dim column As Integer = 0
+
+        For I As Integer = 0 To _channelData.Count - 1
+
+            If Not _channelData(I).Channel >= indexes(0) Then Continue For
+            If Not _channelData(I).Channel <= indexes(1) Then Continue For
+
+            If I = channel Then Return If(_channelData(I).Country = country AndAlso _channelData(I).Denomination > 0, column, -1)
+            column += 1
+
+        Next
+
+        Return -1
+
+    End Function
 
     Public Sub ChangeChannelStoredCount(channel As Integer, amount As Integer) Implements IRunTabChannelData.ChangeChannelStoredCount
 
@@ -481,10 +508,10 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
 
         End If
 
-        For Each channelDataObj In _channelData
+        For Each column In _channelDataBottomHalf.Keys
 
-            ' Channel - 1 maps channel numbers 1 to 17 onto the control keys 0 to 16.
-            EnablButtonControls(channelDataObj.Channel - 1, False)
+            ' Every column is set, since columns follow the position in the displayed range.
+            EnablButtonControls(column, False)
 
         Next
 
@@ -499,9 +526,9 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
 
         End If
 
-        For Each channelDataObj In _channelData
+        For Each column In _channelDataBottomHalf.Keys
 
-            EnablButtonControls(channelDataObj.Channel - 1, True)
+            EnablButtonControls(column, True)
 
         Next
 
