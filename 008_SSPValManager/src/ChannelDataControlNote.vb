@@ -52,8 +52,7 @@ Public Class ChannelDataControlNote
     ''' Create controls in a grid pattern top (first half) and bottom (second half) onto TableLayoutPanels
     ''' </summary>
     Private Sub CreateControls()
-        ' Any exception here is swallowed, so a failure partway through leaves a partially built
-        ' grid and no error is reported.
+        ' Any exception here is logged, so a failure partway through is reported.
         Try
 
             'set column count for both halves to be the same (for simplicity)
@@ -111,8 +110,7 @@ Public Class ChannelDataControlNote
                 AddHandler hostEnableButton.Click, AddressOf HostEnableButtonClicked
 
                 ' This needs the attached device to be available while the control is being built.
-                ' If reading it fails, the Catch at the end leaves only the channels created
-                ' before the failure.
+                ' If reading it fails, the Catch at the end logs the exception.
                 Dim device_code As SharedEnums.DEVICE_CODE = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.DeviceCode
                 Dim storeCount As Label = Nothing
                 Dim payoutRouteButton As Button = Nothing
@@ -227,6 +225,7 @@ Public Class ChannelDataControlNote
             tlpChannelInfoBottom.Visible = True
 
         Catch ex As Exception
+            SharedUtils.Shared.ExceptionHandling.LogException(ex, Nothing)
         End Try
 
     End Sub
@@ -621,6 +620,7 @@ Public Class ChannelDataControlNote
             Me.Invoke(New Action(Sub() HighlightChannelRead(channel)))
         Else
 
+            Dim readChannel As Integer = channel
             If Me.IsMultiCurrency Then
                 channel = GetRelativeChannel(channel)
             End If
@@ -632,10 +632,11 @@ Public Class ChannelDataControlNote
             Dim hostEnableButton As Button = ControlList(1)
 
             ' The worker thread blocks on this event until the timer fires, so the highlight image
-            ' stays up for 500 ms and then goes back to tick.
+            ' stays up for 500 ms and then goes back to the channel's host enable image.
             Dim ThreadStopEvent As New AutoResetEvent(False)
 
             Dim timer1 As New Timers.Timer(500)
+            timer1.AutoReset = False
             AddHandler timer1.Elapsed, Sub()
                                            ThreadStopEvent.Set()
                                        End Sub
@@ -644,8 +645,9 @@ Public Class ChannelDataControlNote
                                     ZALTARO_Interface.Utilities.ChangeImage(hostEnableButton, My.Resources.tick2)
                                     timer1.Start()
                                     ThreadStopEvent.WaitOne()
-                                    ZALTARO_Interface.Utilities.ChangeImage(hostEnableButton, My.Resources.tick)
+                                    ZALTARO_Interface.Utilities.ChangeImage(hostEnableButton, If(_channelData(readChannel).HostEnabled, My.Resources.tick, My.Resources.cross))
                                     timer1.Dispose()
+                                    ThreadStopEvent.Dispose()
                                 End Sub)
 
             t.IsBackground = True
