@@ -654,20 +654,29 @@ Public Class ChannelDataTwinSCS
             ' ms that tick2 is shown.
             Dim autoResetEvent As New AutoResetEvent(False)
 
-            Dim ctr As Control
+            Dim ctr As Control = Nothing
             Dim btn As Button
-            ' Index 0 is the host enable button. channel is used directly as the slot key.
-            ctr = _channelDataBottomHalf(channel)(0)
+            ' Index 0 is the host enable button. The slot shown for channel is found by its Tag.
+            For Each slot As List(Of Control) In _channelDataBottomHalf.Values
+                If slot(0).Visible AndAlso slot(0).Tag IsNot Nothing AndAlso CInt(slot(0).Tag) = channel Then
+                    ctr = slot(0)
+                End If
+            Next
+            If ctr Is Nothing Then
+                Exit Sub
+            End If
             btn = DirectCast(ctr, Button)
 
             Dim timer As New System.Timers.Timer(250)
+            timer.AutoReset = False
             AddHandler timer.Elapsed, Sub() autoResetEvent.Set()
 
             Dim t As New Threading.Thread(Sub()
                                               Utilities.ChangeImage(btn, My.Resources.tick2)
                                               timer.Start()
                                               autoResetEvent.WaitOne()
-                                              Utilities.ChangeImage(btn, My.Resources.tick)
+                                              timer.Dispose()
+                                              Utilities.ChangeImage(btn, If(_channelData(channel).HostEnabled, My.Resources.tick, My.Resources.cross))
                                           End Sub)
             t.IsBackground = True
             t.Start()
@@ -708,10 +717,9 @@ Public Class ChannelDataTwinSCS
             Me.Invoke(Sub() DisableControls())
         Else
 
-            For Each data As RunChannelData In _channelData
-                ' Slots are keyed by Channel - 1, so a channel of 0 or above 17 throws
-                ' KeyNotFoundException.
-                EnablButtonControls(data.Channel - 1, False)
+            For Each slot As Integer In _channelDataBottomHalf.Keys
+                ' Every display slot is covered, whatever channel it shows.
+                EnablButtonControls(slot, False)
             Next
         End If
     End Sub
@@ -721,8 +729,8 @@ Public Class ChannelDataTwinSCS
             Me.Invoke(Sub() EnableControls())
         Else
 
-            For Each data As RunChannelData In _channelData
-                EnablButtonControls(data.Channel - 1, True)
+            For Each slot As Integer In _channelDataBottomHalf.Keys
+                EnablButtonControls(slot, True)
             Next
         End If
     End Sub
@@ -793,14 +801,14 @@ Public Class ChannelDataTwinSCS
                 channelNumber = channelNumber + 1
                 Console.WriteLine("Channel " & channelNumber.ToString & ": Get PayIn Route successful")
             Else
-                Console.WriteLine("ChannelDataTwinSCS GetPayInRoute Channel " & channelNumber.ToString & ": Could not get PayIn Route")
+                Console.WriteLine("ChannelDataTwinSCS GetPayInRoute Channel " & (channelNumber + 1).ToString & ": Could not get PayIn Route")
             End If
 
         Catch ex As Exception
             ' Raised on whatever thread made the call, and it blocks until dismissed. During a
             ' display update this stops the redraw of the remaining channels.
-            MessageBox.Show("Channel " & channelNumber.ToString & ": Could not get PayIn Route " & ex.Message, "Error 1", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Console.WriteLine("ChannelDataTwinSCS GetPayInRoute Channel (Exception) " & channelNumber.ToString & ": Could not get PayIn Route " & ex.Message & vbNewLine)
+            MessageBox.Show("Channel " & (channelNumber + 1).ToString & ": Could not get PayIn Route " & ex.Message, "Error 1", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Console.WriteLine("ChannelDataTwinSCS GetPayInRoute Channel (Exception) " & (channelNumber + 1).ToString & ": Could not get PayIn Route " & ex.Message & vbNewLine)
         End Try
 
         VMGlobals.gDeviceSystem.SystemBusy = False
@@ -859,13 +867,13 @@ Public Class ChannelDataTwinSCS
                 channelNumber += 1
                 Console.WriteLine("Channel " & channelNumber.ToString & ": GetDenominationLateralLevel successful")
             Else
-                Console.WriteLine("Channel " & channelNumber.ToString & ": Could not get Denomination Lateral Level")
+                Console.WriteLine("Channel " & (channelNumber + 1).ToString & ": Could not get Denomination Lateral Level")
             End If
 
         Catch ex As Exception
             ' Shown on the calling thread, which waits until the box is closed.
-            MessageBox.Show("Channel " & channelNumber.ToString & ": Could not get Denomination Lateral Level " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Console.WriteLine("Channel " & channelNumber.ToString & ": Could not get Denomination Lateral Level " & ex.Message & vbNewLine)
+            MessageBox.Show("Channel " & (channelNumber + 1).ToString & ": Could not get Denomination Lateral Level " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Console.WriteLine("Channel " & (channelNumber + 1).ToString & ": Could not get Denomination Lateral Level " & ex.Message & vbNewLine)
         End Try
 
         VMGlobals.gDeviceSystem.SystemBusy = False
