@@ -53,6 +53,7 @@ Public Class CommandBezelColour
 
         ' Hex writes no leading zero, so 10 becomes "A" and 255 becomes "FF". The sliders stop at
         ' 255, so CByte never overflows.
+        _dataBytes = New List(Of String)
         Dim red As String = Hex(CByte(tbarRed.Value))
         Dim green As String = Hex(CByte(tbarGreen.Value))
         Dim blue As String = Hex(CByte(tbarBlue.Value))
