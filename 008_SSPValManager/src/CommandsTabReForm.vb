@@ -41,14 +41,14 @@ Partial Public Class CommandsTabReForm
 
     _packetDataBoxes = New List(Of TextBox)
     For Each childControl As Control In tlpCommandEntry.Controls
-      If TypeOf childControl Is TextBox AndAlso IsNumeric(childControl.Tag) = True Then
+      If TypeOf childControl Is TextBox AndAlso IsNumeric(childControl.Tag) = True AndAlso childControl IsNot txtLength Then
         _packetDataBoxes.Add(DirectCast(childControl, TextBox))
       End If
     Next
 
     ' Tags give the wire order (1 to 15), while Controls order only follows the designer's Add
-    ' calls. txtLength also carries Tag "15" and so joins this list next to txtPacketData14, and
-    ' Sort does not fix the order of those two equal tags. txtCommandByte's "X" keeps it out.
+    ' calls. txtLength also carries Tag "15", so it is skipped by name above and stays out of this
+    ' list. txtCommandByte's "X" keeps it out.
     _packetDataBoxes.Sort(Function(a, b) CInt(a.Tag).CompareTo(CInt(b.Tag)))
     ' This runs in the constructor, so an attached device must already exist when the tab is
     ' created.
@@ -271,7 +271,10 @@ Partial Public Class CommandsTabReForm
 
     Dim commandEnumValue As SharedEnumsComs.SSP_COMMAND
     If [Enum].TryParse(CStr(selectedCommand.CommandHeader), commandEnumValue) Then
-      ' Each matching case enables only its own item, and Case Else disables all three.
+      ' All three are disabled first, and each matching case enables only its own item.
+      BezelColourToolStripMenuItem.Enabled = False
+      SetOptionToolStripMenuItem.Enabled = False
+      ChannelInhibitToolStripMenuItem.Enabled = False
       Select Case commandEnumValue
         Case SharedEnumsComs.SSP_COMMAND.SET_OPTIONS
           SetOptionToolStripMenuItem.Enabled = True
@@ -351,8 +354,7 @@ Partial Public Class CommandsTabReForm
     For Each line As String In data
       For Each packetBox As TextBox In _packetDataBoxes
         ' Tag is a string compared with an integer through late binding, so Tag "4" matches
-        ' startIndex 4. A value landing on index 15 also goes into txtLength, and values past 15
-        ' have no box and are dropped.
+        ' startIndex 4. Values past 15 have no box and are dropped.
         If (packetBox.Tag = startIndex) Then
           ' For example, "A" becomes "0A".
           packetBox.Text = line.PadLeft(2, "0"c)
@@ -450,11 +452,16 @@ Partial Public Class CommandsTabReForm
       Dim numberOfCommandParameters As Integer = commandDataSelected.NumberOfCommandParameters
 
       ' A header of 0 marks the custom command. Its length comes from txtLength as a decimal
-      ' number and its header from txtCommandByte as hex, so "1A" gives 26. Non-hex text there
-      ' makes Convert.ToByte throw.
+      ' number and its header from txtCommandByte as hex, so "1A" gives 26. Non-hex or empty text
+      ' there stops the send with a message.
       If commandDataSelected.CommandHeader = 0 Then
         numberOfCommandParameters = [Shared].Utils.GetNumberInt2(txtLength.Text)
-        commandByte = Convert.ToByte(txtCommandByte.Text, 16)
+        Try
+          commandByte = Convert.ToByte(txtCommandByte.Text, 16)
+        Catch ex As Exception When TypeOf ex Is FormatException OrElse TypeOf ex Is ArgumentException
+          MessageBox.Show("Invalid command header. Please enter a hex value.", "Invalid value", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+          Return
+        End Try
       End If
 
       Dim packetData As New List(Of Byte)
@@ -838,6 +845,7 @@ Partial Public Class CommandsTabReForm
       If (selectedDataForm.ShowDialog(Me) = DialogResult.OK) Then
         SetParameterBoxValues(selectedDataForm.DataBytes, textBoxIndex)
       End If
+      selectedDataForm.Dispose()
     End If
   End Sub
 
@@ -902,7 +910,7 @@ Partial Public Class CommandsTabReForm
   End Sub
 
   Private Sub ClearParametersToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ClearParametersToolStripMenuItem.Click
-    ' This also clears txtLength, which shares the list.
+    ' txtLength is not in the list and keeps its value.
     For Each packetDataBox In _packetDataBoxes
       packetDataBox.Text = ""
     Next
