@@ -8,7 +8,7 @@ Public Class ConfigureFrm
         MyBase.CenterToParent()
 
         'load the list of address settings
-        Dim addressList As List(Of String) = My.Settings.defaultAddresses.Split(",").ToList
+        Dim addressList As List(Of String) = My.Settings.defaultAddresses.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries).ToList
         lstAddresses.Items.Clear()
 
         For Each item In addressList
@@ -16,7 +16,7 @@ Public Class ConfigureFrm
         Next
 
         'load list of baud settings
-        Dim baudList As List(Of String) = My.Settings.defaultBauds.Split(",").ToList
+        Dim baudList As List(Of String) = My.Settings.defaultBauds.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries).ToList
         lstBauds.Items.Clear()
 
         For Each item In baudList
@@ -37,10 +37,9 @@ Public Class ConfigureFrm
         Dim splitKeyValues As New List(Of String)
 
         ' Each pass takes one two-character pair, so a 16-character key gives i = 0 to 7 and eight
-        ' pairs. The eight assignments below need at least 16 characters, or index 7 is out of
-        ' range.
-        For i As Integer = 0 To CInt(My.Settings.hostESSPKey.Length / 2) - 1
-            splitKeyValues.Add(My.Settings.hostESSPKey.Substring(i * 2, 2))
+        ' pairs. A shorter key gives a shorter last pair and empty pairs after it.
+        For i As Integer = 0 To 7
+            splitKeyValues.Add(If(i * 2 < My.Settings.hostESSPKey.Length, My.Settings.hostESSPKey.Substring(i * 2, Math.Min(2, My.Settings.hostESSPKey.Length - i * 2)), ""))
         Next
 
         txtHostKey0.Text = splitKeyValues(0).PadLeft(0)
@@ -108,8 +107,8 @@ Public Class ConfigureFrm
         Dim combinedAddresses As String = ""
         For i = 0 To lstAddresses.Items.Count - 1
             ' Items are joined with commas and no leading comma, which matches the Split in Load.
-            ' For example, 0 and 16 give "0,16". An empty list saves "", which Split reads back as
-            ' one blank entry.
+            ' For example, 0 and 16 give "0,16". An empty list saves "", which Load reads back as
+            ' an empty list.
             combinedAddresses &= If(i = 0, "", ",") & lstAddresses.Items.Item(i)
         Next
         My.Settings.defaultAddresses = combinedAddresses
@@ -180,13 +179,18 @@ Public Class ConfigureFrm
 #Region "addresses"
     Private Sub btnAddAddress_Click(sender As Object, e As EventArgs) Handles btnAddAddress.Click
 
-        ' The duplicate check compares the text exactly as typed.
+        ' The first duplicate check compares the text as typed; the parsed value is checked below.
         If Not lstAddresses.Items.Contains(txtNewAddress.Text) Then
 
             Dim parseValue As Integer = -1
 
             ' Only whole numbers from 0 to 254 are accepted.
             If Integer.TryParse(txtNewAddress.Text, parseValue) AndAlso parseValue >= 0 AndAlso parseValue < 255 Then
+
+                If lstAddresses.Items.Contains(parseValue.ToString) Then
+                    DisplayValueAlreadyAdded()
+                    Exit Sub
+                End If
 
                 Dim tempList As List(Of String) = GetListFromCollection(lstAddresses.Items)
                 ' The integer goes in as its decimal string, so "007" is stored as "7".

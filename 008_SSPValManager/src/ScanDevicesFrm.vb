@@ -111,7 +111,7 @@ Public Class ScanDevicesFrm
         ' Remove takes out only the first match and Insert puts the last address at the front, so
         ' it is tried first and not twice. For example, "0,16" with last "16" gives {"16","0"}. A
         ' last address that is not in the defaults is still added.
-        Dim addressList = My.Settings.defaultAddresses.Split(","c).ToList
+        Dim addressList = My.Settings.defaultAddresses.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries).ToList
         addressList.Remove(My.Settings.lastConnectedAddress)
         addressList.Insert(0, My.Settings.lastConnectedAddress)
 
@@ -119,7 +119,7 @@ Public Class ScanDevicesFrm
     End Function
 
     Public Function GetBaudRates() As List(Of String)
-        Dim bauds = My.Settings.defaultBauds.Split(","c).ToList
+        Dim bauds = My.Settings.defaultBauds.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries).ToList
         bauds.Remove(My.Settings.lastConnectedBaud)
         bauds.Insert(0, My.Settings.lastConnectedBaud)
 

@@ -74,6 +74,8 @@ Public Class ConfigureTests
     <Fact>
     Public Sub OkSavesTheSettingsAndRefusesABadAddressOrLink()
         Dim logDir As String = IO.Path.Combine(dir, "logs")
+        ' A stored key with one box saved as a single character still opens the dialog.
+        Settings.hostESSPKey = "674523016745230"
         Using frm As New ConfigureFrm
             frm.Show()
             Application.DoEvents()
