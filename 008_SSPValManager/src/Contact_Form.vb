@@ -4,6 +4,9 @@ Public Class Contact_Form
     ''' </summary>
     Public Shared Device_Frm As New Contact_DeviceDetails
     Public Sub Contact_Form_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        If Device_Frm.IsDisposed Then
+            Device_Frm = New Contact_DeviceDetails
+        End If
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
         Me.MinimizeBox = False
