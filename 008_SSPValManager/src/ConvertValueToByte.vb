@@ -96,9 +96,10 @@ Public Class ConvertValueToByte
 
         'Invalid number input
         For Each b As TextBox In _byteBoxes
-            ' Bad or empty input leaves _dataBytes holding the last valid conversion.
+            ' Bad or empty input clears _dataBytes so no earlier conversion is returned.
             b.Text = "??"
         Next
+        _dataBytes = New List(Of String)()
     End Sub
 
     ''' <summary>
@@ -108,9 +109,10 @@ Public Class ConvertValueToByte
         Handles rdoBigEndian.CheckedChanged, rdoLittleEndian.CheckedChanged
 
         'Is value valid?
-        If IsNumeric(txtRawValue.Text) Then
+        Dim decValue As Decimal
+        If Decimal.TryParse(txtRawValue.Text, decValue) Then
             ' Text has already been clamped by OnRawValueChanged.
-            ConvertToValue(CDec(txtRawValue.Text))
+            ConvertToValue(decValue)
         End If
     End Sub
 

@@ -108,7 +108,7 @@ Public Class CommandsTabTests
     <Fact>
     Public Sub ParameterHelpersTurnEntriesIntoBytes()
         ' Little-endian as SSP sends values, or big-endian; too large is cut to the most the bytes
-        ' hold; no number shows ?? and keeps the last bytes.
+        ' hold; no number shows ?? and gives no bytes.
         Using value As New ConvertValueToByte(2, False)
             value.txtRawValue.Text = "258"
             Assert.Equal({"2", "1"}, value.GetDataBytes())
@@ -118,7 +118,7 @@ Public Class CommandsTabTests
             Assert.Equal({"FF", "FF"}, value.GetDataBytes())
             value.txtRawValue.Text = "x"
             Assert.Equal("??", value.txtConverted0.Text)
-            Assert.Equal({"FF", "FF"}, value.GetDataBytes())
+            Assert.Empty(value.GetDataBytes())
         End Using
 
         Using country As New ConvertCountryToBytes(New List(Of String) From {"EUR", "GBP"})
