@@ -1,6 +1,6 @@
 ''' <summary>
-''' Keeps one parent/popup pair; a later Mask call replaces both, and handlers added earlier stay
-''' attached.
+''' Keeps one parent/popup pair; a later Mask call replaces both, and handlers added earlier are
+''' detached.
 ''' </summary>
 Friend Module DialoguePopup
 
@@ -8,6 +8,14 @@ Friend Module DialoguePopup
     Private mPopup As Form
 
     Public Sub Mask(parent As Form, popup As Form)
+        If mParent IsNot Nothing Then
+            RemoveHandler mParent.LocationChanged, AddressOf ParentMove
+            RemoveHandler mParent.Resize, AddressOf ParentResize
+        End If
+        If mPopup IsNot Nothing Then
+            RemoveHandler mPopup.GotFocus, AddressOf OnFocus
+            RemoveHandler mPopup.Resize, AddressOf ParentResize
+        End If
         mPopup = popup
         mParent = parent
         mPopup.StartPosition = FormStartPosition.Manual
