@@ -51,7 +51,7 @@ Public Class DownloadProgress
         ' blocking Invoke.
         CType(sender, Timer).Stop() ' Stop the UI update timer
         UpdateUI()
-        CType(sender, Timer).Start() ' Restart the UI update timer
+        If Not _updateComplete Then CType(sender, Timer).Start() ' Restart the UI update timer
     End Sub
 
     Sub UpdateUI()
@@ -124,6 +124,13 @@ Public Class DownloadProgress
         RaiseEvent ButtonPressed(Me, New EventArgs())
     End Sub
 
+    Private Sub DownloadProgress_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        If _updateUITimer IsNot Nothing Then
+            RemoveHandler _updateUITimer.Elapsed, AddressOf DownloadTimerElapsedEvent
+            _updateUITimer.Dispose()
+        End If
+    End Sub
+
     ''' <summary>
     ''' Formats given byte size into B, KB, MB, GB or gives whatever human readable suffix is largest size suffix
     ''' while still remaining under 1024
@@ -140,7 +147,7 @@ Public Class DownloadProgress
         Dim numOfBytes As Decimal = numberOfBytes
 
         'Solve for the maximum iteration that can be used on numOfBytes that will keep the result > 1 so humans can read easily
-        Dim suffixIndex As Integer = Math.Log(numOfBytes, 1024)
+        Dim suffixIndex As Integer = CInt(Math.Floor(Math.Log(numOfBytes, 1024)))
 
         'then we reduce numOfBytes that amount in the actual conversion and use the corresponding suffix 
         Dim formattedSize = numOfBytes / (1L << (suffixIndex * 10))
