@@ -37,6 +37,7 @@ Public Class ExtractFG4
 
     Private Sub ExtractFG4File()
 
+        Try
         Dim fg4 As ZALTARO_Interface.FG4TypeFile = New ZALTARO_Interface.FG4TypeFile(_filePath)
         fg4.ChangeTempFileName("vm_fg4_mod_fw{0}.vmfw")
 
@@ -62,6 +63,12 @@ Public Class ExtractFG4
             btnSelect.Enabled = False
             lblSelectFG4File.Text = "Unable to extract data from this file"
         End If
+        Catch ex As Exception
+            dgvIFSelector.Rows.Clear()
+            _fwFileMap.Clear()
+            btnSelect.Enabled = False
+            lblSelectFG4File.Text = "Unable to extract data from this file"
+        End Try
 
     End Sub
 
