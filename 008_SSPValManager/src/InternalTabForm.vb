@@ -46,8 +46,13 @@ Public Class InternalTabForm
                 keyString = itm.Name.Replace("btn", "").ToLower
                 Dim appNoteDir As New IO.DirectoryInfo("\\fileserver.example\Shared\RalmeZo\Support\Documents\App Notes\")
                 ' This directory is read again for each top-level button. If the share cannot be
-                ' reached, GetFiles throws and the exception leaves the Load handler.
-                Dim appNoteFiles = appNoteDir.GetFiles("*.pdf", IO.SearchOption.TopDirectoryOnly)
+                ' reached, the failure is logged and the default document path is used.
+                Dim appNoteFiles As IO.FileInfo() = {}
+                Try
+                    appNoteFiles = appNoteDir.GetFiles("*.pdf", IO.SearchOption.TopDirectoryOnly)
+                Catch ex As Exception
+                    SharedUtils.Shared.ExceptionHandling.LogException(ex, Nothing)
+                End Try
                 ' File names are matched after removing spaces and lower-casing. For example,
                 ' "Error Flash Codes.pdf" matches "errorflashcodes".
                 Dim errorDocs = appNoteFiles.Where(Function(x) x.Name.Replace(" ", "").ToLower.Contains("errorflashcodes"))
@@ -198,13 +203,18 @@ Public Class InternalTabForm
 
     End Function
 
+    Private ReadOnly HoverTip As New ToolTip()
+
+    Private Sub OnFormDisposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        HoverTip.Dispose()
+    End Sub
+
     Private Sub AddToolTip_MouseHover(sender As Object, e As EventArgs) Handles GrpBoxValidators.MouseHover, btnDevOptions.MouseHover
         ' sender.name is late-bound and needs Option Strict Off. Only GrpBoxValidators and
         ' btnDevOptions are wired to this handler.
         Dim btnControl As Control = If(sender.name.Contains("GrpBox"), CType(sender, GroupBox), CType(sender, Button))
         Dim tipText As String = If(sender.name.Contains("GrpBox"), "Some tools In this section also apply To Hoppers.", "Displays all Devices flags")
-        Dim tip As New ToolTip()
-        tip.SetToolTip(btnControl, tipText)
+        HoverTip.SetToolTip(btnControl, tipText)
     End Sub
 
     Private Sub getDataAddBtn_Click(sender As Object, e As EventArgs) Handles btnInterfaceSetup.Click, btnProtocolMonitorVB.Click, btnTicketTemplateManager.Click, _
