@@ -237,6 +237,9 @@ Public Partial Class LibraryParent
         ' Pages are removed and re-added so they appear in enum order, and only the ones ShowTabs
         ' selects.
         TabsFileData.TabPages.Clear()
+        If _fileData IsNot Nothing Then
+            _fileData.Dispose()
+        End If
         _fileData = New FileDataUI
         _fileData.Dock = DockStyle.Fill
         tabFileData.Controls.Clear()
