@@ -315,9 +315,10 @@ Public Class MDBData
     ''' <remarks>Updates the dataset with new data, resets display upon failure</remarks>
     Private Sub OnMDBCountryCodeTextBoxLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtMDBCountryCode.Leave
         Dim num As UInteger
-        If UInteger.TryParse(txtMDBCountryCode.Text, num) Then
+        ' The files take the code as the hex digits shown; the device dataset takes the number.
+        If UInteger.TryParse(txtMDBCountryCode.Text, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, num) Then
             If Not _updateFile Is Nothing Then
-                If Not UpdateFile.ChangeMDBCountryCode(num) Then
+                If Not UpdateFile.ChangeMDBCountryCode(Hex(num)) Then
                     txtMDBCountryCode.Text = _tempData
                 End If
             ElseIf Not _deviceDataset Is Nothing Then
@@ -325,7 +326,7 @@ Public Class MDBData
                     txtMDBCountryCode.Text = _tempData
                 End If
             Else
-                If Not ModifyFile.ChangeMDBCountryCode(num) Then
+                If Not ModifyFile.ChangeMDBCountryCode(Hex(num)) Then
                     txtMDBCountryCode.Text = _tempData
                 End If
             End If

@@ -162,6 +162,11 @@ Public Class FirmwareFileTests
         Assert.Equal({"500", "1000", "2000", "5000", "10000", "20000", "50000"},
                      Page(Of frmSSPData)().dgvSSPChans.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)).ToArray())
         Assert.Equal("10.00", Page(Of ccTalkData)().dgvccTalkPreview.Rows(1).Cells(2).Value)
+        ' The MDB country code is shown and typed as hex.
+        Dim mdb = Page(Of MDBData)()
+        mdb.txtMDBCountryCode.Text = "1826"
+        GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(mdb.txtMDBCountryCode, {EventArgs.Empty})
+        Assert.Equal(&H1826US, mdb.DeviceDataset.DatasetData.MDBCountry)
 
         Assert.True(library.ProgramDevice())
         ' The device restarts with its new dataset, so the main window has removed it.
