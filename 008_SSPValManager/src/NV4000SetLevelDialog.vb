@@ -99,13 +99,11 @@ Public Class NV4000SetLevelDialog
         'Match each DenominationLevel changes to the respective Denomination found in _denominationLevels (the datasource for dgvLevels)
         'Note that the datasource (BindingList(Of DenominationLevel)) is not bound, so changes to Route or Level are not automatically reflected in the datasource
         For Each r As DataGridViewRow In dgvLevels.Rows
-            ' Rows are matched by the formatted denomination text. If two channels format to the
-            ' same text, Exit For means only the first matching entry is updated, and it is
-            ' updated for each such row.
-            Dim denomination As String = CStr(r.Cells("dgvcolDenomination").Value)
+            ' Rows are matched to the entry they are bound to, so channels whose denomination
+            ' formats to the same text are each updated from their own row.
             For Each d As DenominationLevel In _denominationLevels
 
-                If d.Denomination = denomination Then
+                If d Is r.DataBoundItem Then
                     ' The Level column is hidden but still bound, so it carries the stored level
                     ' back.
                     d.ChangeLevel(CInt(r.Cells("dgvcolLevel").Value))
