@@ -121,7 +121,7 @@ Public Class OptionsTabGridFactory
         Dim cell As Object
 
         Select Case specialCase
-            Case Is = VMSpecialOptionCase.None, VMSpecialOptionCase.SH4CCTBNVEncryption
+            Case Is = VMSpecialOptionCase.SH4CCTBNVEncryption
                 Dim regularCell As New DataGridViewComboBoxCell
                 regularCell.Items.Add(BNVEncryptionWith16BitChecksum)
                 regularCell.Items.Add(NoBNVEncryptionWith8BitChecksum)
