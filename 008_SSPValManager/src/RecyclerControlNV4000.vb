@@ -33,7 +33,7 @@ Public Class RecyclerControlNV4000
     ''' </summary>
     Public Sub CreateLabels(ByVal labelStrings As List(Of String)) Implements IRunTabRecyclerControlNV4000.CreateLabels
 
-        For labelindex As Integer = 0 To Math.Max(labelStrings.Count, 4) - 1
+        For labelindex As Integer = 0 To labelStrings.Count - 1
             ' Get the current string value
             Dim currentLabelString As String = labelStrings(labelindex)
 
