@@ -175,10 +175,12 @@ Public Class SessionControlHopper
     End Sub
 
     Public Sub SetValue(ByVal stringID As String, ByVal value As String) Implements IRunTabSessionStats.SetValue
-        ' CInt throws on non-numeric text before anything is stored. Numeric text is normalised,
-        ' so "007" is stored as "7".
-        _sessionData(stringID) = CInt(value)
-        UpdateDisplay()
+        ' For a name that has a label, CInt throws on non-numeric text before anything is stored.
+        ' Numeric text is normalised, so "007" is stored as "7". Names without a label are ignored.
+        If _controlContainer.ContainsKey(stringID) Then
+            _sessionData(stringID) = CInt(value)
+            UpdateDisplay()
+        End If
     End Sub
 
 #End Region
