@@ -89,11 +89,10 @@ Public Class SHSetLevelDialog
     Private Sub btnSetLevels_Click(sender As Object, e As EventArgs) Handles btnSetLevels.Click
 
         For Each denom As DataGridViewRow In dgvLevels.Rows
-            Dim search As String = denom.Cells("dgvcolDenomination").Value
-            ' Rows are matched by denomination text, and only the first item with that text is
-            ' updated.
+            ' Rows are matched by the item each row is bound to, so items that share a
+            ' denomination are each updated from their own row.
             For Each denomLevel In _denominationLevels
-                If denomLevel.Denomination = search Then
+                If denomLevel Is denom.DataBoundItem Then
                     denomLevel.ChangeLevel(denom.Cells("dgvcolLevel").Value)
                     denomLevel.ChangeRoute(denom.Cells("dgvcolRoute").Value)
                     Exit For
@@ -139,12 +138,12 @@ Public Class SHSetLevelDialog
             defaultLevel = _denominationLevels(dgvLevels.SelectedRows(0).Index).Level
         End If
 
-        ' InputBox returns an empty string on Cancel as well as on an empty entry. Both fall back
-        ' to the default, so with several rows selected a Cancel still sets them all to 0.
+        ' InputBox returns an empty string on Cancel as well as on an empty entry. Both leave the
+        ' levels as they are.
         Dim chosenLevel As String = InputBox("Set new level for selected channels:", "Set Level", defaultLevel)
 
         If chosenLevel = "" Then
-            chosenLevel = defaultLevel
+            Return
         End If
 
         Dim chosenLevelInt As Integer = 0

@@ -32,7 +32,7 @@ Public Class SetLateralLevel
    End Sub
    ''' <summary>
    ''' Returns -1 if the device refuses the command or an exception is caught. channelNumber is
-   ''' zero-based, and only the success log adds 1.
+   ''' zero-based, and every message adds 1.
    ''' </summary>
    Private Function GetDenominationLateralLevel(channelNumber As Integer, ByVal country As String, ByVal value As Integer) As Integer
       Dim level As Integer = -1
@@ -84,15 +84,15 @@ Public Class SetLateralLevel
             channelNumber += 1
             Console.WriteLine("Channel " + channelNumber.ToString() + ": GetDenominationLateralLevel successful")
          Else
-            Console.WriteLine("Channel " + channelNumber.ToString() + ": Could not get Denomination Lateral Level")
+            Console.WriteLine("Channel " + (channelNumber + 1).ToString() + ": Could not get Denomination Lateral Level")
 
 
-            MessageBox.Show("Channel " & channelNumber.ToString & ": Could not get Denomination Lateral Level", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("Channel " & (channelNumber + 1).ToString & ": Could not get Denomination Lateral Level", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
          End If
 
       Catch ex As Exception
-         MessageBox.Show("Channel " & channelNumber.ToString & ": Could not get Denomination Lateral Level " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-         Console.WriteLine("Channel " & channelNumber.ToString & ": Could not get Denomination Lateral Level " & ex.Message & vbCrLf)
+         MessageBox.Show("Channel " & (channelNumber + 1).ToString & ": Could not get Denomination Lateral Level " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+         Console.WriteLine("Channel " & (channelNumber + 1).ToString & ": Could not get Denomination Lateral Level " & ex.Message & vbCrLf)
 
 
       End Try
@@ -147,16 +147,13 @@ Public Class SetLateralLevel
 
    Private Sub btnSetLevels_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSetLevels.Click
       ' Find selected denominations
-      Dim denomination As String
       'Loop through all DenominationLateralLevels in the datagridview
       For Each dgvr As DataGridViewRow In Me.dgvLevels.Rows
-         ' Get the denomination of the Level
-         denomination = CType(dgvr.Cells.Item("dgvcolDenomination").Value, String)
          ' Find the selected denomination in the collection
          For Each ls As DenominationLateralLevel In Me._denominationLateralLevels
-            ' Rows are matched by formatted denomination, and the first match wins. Channels with
-            ' the same denomination therefore all write into the first item.
-            If ls.Denomination = denomination Then
+            ' Rows are matched by the item each row is bound to, so channels with the same
+            ' denomination each write into their own item.
+            If ls Is dgvr.DataBoundItem Then
                Console.Write("SetLateralLevel Form OK ")
                ls.ChangeDenominationLateralLevel(CType(dgvr.Cells.Item("dgvcolRoute").Value, String))
                Exit For
@@ -178,7 +175,7 @@ Public Class SetLateralLevel
       ' Get Lateral Level
       Dim response As String = InputBox("Set new lateral level for selected channel:", "Set Lateral Level", currentLocation)
       'Do nothing if user hits cancel
-      If response = "" Then response = currentLocation
+      If response = "" Then Return
       Dim responseInt As Integer = 0
       If Integer.TryParse(response, responseInt) Then
          'Change lateral level for each denomination lateral level in selected rows
