@@ -49,12 +49,12 @@ Public Class SetPayInRoute
         channelNumber += 1
         Console.WriteLine("Channel " + channelNumber.ToString + ": Get PayIn Route successful")
       Else
-        Console.WriteLine("SetPayInRoute GetPayInRoute Channel " + channelNumber.ToString + ": Could not get PayIn Route")
-        MessageBox.Show("Channel " + channelNumber.ToString + ": Could not get PayIn Route", "Error 2", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+        Console.WriteLine("SetPayInRoute GetPayInRoute Channel " + (channelNumber + 1).ToString + ": Could not get PayIn Route")
+        MessageBox.Show("Channel " + (channelNumber + 1).ToString + ": Could not get PayIn Route", "Error 2", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
       End If
     Catch ex As Exception
-      MessageBox.Show("SetPayInRoute GetPayInRoute Channel " + channelNumber.ToString + ": Could not get PayIn Route " + ex.Message, "Error 3", MessageBoxButtons.OK, MessageBoxIcon.Error)
-      Console.WriteLine("Channel " + channelNumber.ToString + ": Could not get PayIn Route " + ex.Message + vbNewLine)
+      MessageBox.Show("SetPayInRoute GetPayInRoute Channel " + (channelNumber + 1).ToString + ": Could not get PayIn Route " + ex.Message, "Error 3", MessageBoxButtons.OK, MessageBoxIcon.Error)
+      Console.WriteLine("Channel " + (channelNumber + 1).ToString + ": Could not get PayIn Route " + ex.Message + vbNewLine)
     End Try
 
     ZALTARO_Interface.VMGlobals.gDeviceSystem.SystemBusy = False
@@ -122,11 +122,10 @@ Handles dgvLevels.CellMouseEnter
 
   Private Sub btnSetLevels_Click(sender As Object, e As EventArgs) Handles btnSetLevels.Click
     For Each dgvRow As DataGridViewRow In dgvLevels.Rows
-      Dim tPayLevel = CStr(dgvRow.Cells("dgvcolDenomination").Value)
       For Each denominationLevel In _denominationLevels
-        ' Rows are matched by denomination text. If two items share it, only the first one is
-        ' updated.
-        If denominationLevel.Denomination = tPayLevel Then
+        ' Rows are matched by the item each row is bound to, so items that share a denomination
+        ' are each updated from their own row.
+        If denominationLevel Is dgvRow.DataBoundItem Then
           denominationLevel.ChangePayInRoute(CStr(dgvRow.Cells("dgvcolRoute").Value))
           Exit For
         End If
