@@ -11,7 +11,7 @@ Public Class SetRCRouteDialog
         Try
 
             'get the currency and denomination
-            Dim upFullCurrency As String = cmbRCValue.SelectedItem.ToString()
+            Dim upFullCurrency As String = Convert.ToString(cmbRCValue.SelectedItem)
             If String.IsNullOrEmpty(upFullCurrency) Then
                 MessageBox.Show("Could not retrieve Currency/Denomination", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
