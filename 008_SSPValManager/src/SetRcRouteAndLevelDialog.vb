@@ -85,6 +85,8 @@ Public Class SetRcRouteAndLevelDialog
                         SetRcRouteandLevelOld()
                     End If
 
+                Else
+                    SetRcRouteandLevelOld()
                 End If
             ElseIf nv200Fw_d > 4.25 Then
                 SetRcRouteandLevelNew()
@@ -113,7 +115,7 @@ Public Class SetRcRouteAndLevelDialog
         Try
             'set currency
             'get the denomination string from the combo box
-            Dim cmbVal = cmbRCValue.SelectedItem.ToString
+            Dim cmbVal = Convert.ToString(cmbRCValue.SelectedItem)
             If String.IsNullOrEmpty(cmbVal) Then
                 MessageBox.Show("Could not retrieve Currency/Denomination", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return SetRcRoute
@@ -228,7 +230,7 @@ Public Class SetRcRouteAndLevelDialog
             Console.WriteLine("SetRcRouteandLevelNew ")
             'set currency
             'get the denomination string from the combo box
-            Dim cmbVal = cmbRCValue.SelectedItem.ToString
+            Dim cmbVal = Convert.ToString(cmbRCValue.SelectedItem)
             If String.IsNullOrEmpty(cmbVal) Then
                 MessageBox.Show("Could not retrieve Currency/Denomination", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
@@ -326,6 +328,7 @@ Public Class SetRcRouteAndLevelDialog
             LogException(ex, Nothing)
 
             Dim tmpDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
+            Throw
         End Try
     End Sub
 
@@ -380,6 +383,7 @@ Public Class SetRcRouteAndLevelDialog
             LogException(ex, Nothing)
 
             Dim tmpDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
+            Throw
 
         End Try
 
