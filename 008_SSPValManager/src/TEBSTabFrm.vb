@@ -139,6 +139,8 @@ Public Class TEBSTabFrm
         noteThread.Start()
 
         note.ShowDialog(Me)
+        ' Disposed only once the worker, which still writes to the notice, has ended.
+        If Not noteThread.IsAlive Then note.Dispose()
 
         ' ShowDialog blocks until the notice closes, so this shows the reloaded records.
         UpdateUI()
