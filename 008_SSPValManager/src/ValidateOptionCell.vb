@@ -121,9 +121,8 @@ Public Class ValidateOptionCell
 
                 Exit Select
             Case PRODUCT_OPTION_CODE.MINIMUM_CHANNEL_LEVEL_AUTOTYPE
-                ' Accepts 1 to 255. Non-numeric text throws InvalidCastException from CInt instead
-                ' of returning False.
-                If CInt(value) < 1 OrElse CInt(value) >= 256 Then
+                ' Accepts 1 to 255. Non-numeric text returns False.
+                If Not Byte.TryParse(value, byteVal) OrElse byteVal < 1 Then
                 Else
                     valid = True
                 End If
@@ -198,9 +197,8 @@ Public Class ValidateOptionCell
 
                 Exit Select
             Case "pulse multiplier"
-                ' Only the upper limit is checked here. Non-numeric text throws
-                ' InvalidCastException from CInt.
-                If CInt(value) < 256 Then
+                ' Accepts 0 to 255. Non-numeric text returns False.
+                If Byte.TryParse(value, byteValue) AndAlso byteValue < 256 Then
                     valid = True
                 End If
 
