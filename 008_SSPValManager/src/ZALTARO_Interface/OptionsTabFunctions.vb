@@ -159,16 +159,19 @@ Public Class OptionsTabFunctions
             If doInterfaceChange = True Then
                 If interfaceName2chg2 <> "SSP" Then
                     OnDisconnectedDevice()
-                    ' Exit Function returns the unassigned function result (False), not
-                    ' sendOptionsSuccessful. No e_ReEnableButtons is raised on this path.
-                    Exit Function
+                    ' This returns sendOptionsSuccessful, the result of the key change.
+                    ' No e_ReEnableButtons is raised on this path.
+                    Return sendOptionsSuccessful
                 Else
-                    ' If the connection test fails, no event is raised and the buttons are not
-                    ' re-enabled.
+                    ' If the connection test fails, the device reply is reported and the buttons
+                    ' are re-enabled.
                     If device.TestConnection2 Then
                         device.DoDeviceKeyExchange()
                         OnOptionsSetSuccess()
 
+                    Else
+                        sendOptionsSuccessful = False
+                        OnDeviceIncorrectReply(device.SSPCommand.GenericResponse)
                     End If
                 End If
             Else
@@ -176,6 +179,9 @@ Public Class OptionsTabFunctions
 
                     device.DoDeviceKeyExchange()
                     OnOptionsSetSuccess()
+                Else
+                    sendOptionsSuccessful = False
+                    OnDeviceIncorrectReply(device.SSPCommand.GenericResponse)
                 End If
 
 
