@@ -87,8 +87,8 @@ Public Class ValidateOptionCell
                     returnVal = True
                 End If
             Case SharedEnums.PRODUCT_OPTION_CODE.ccnet_Payin_Timing
-                ' CInt throws on non-numeric text instead of returning False. Accepts 1 to 255.
-                If (CInt(value) >= 1 AndAlso CInt(value) < 256) Then
+                ' Accepts 1 to 255.
+                If (Byte.TryParse(value, validByte) AndAlso (validByte >= 1)) Then
                     returnVal = True
                 End If
             Case Else
