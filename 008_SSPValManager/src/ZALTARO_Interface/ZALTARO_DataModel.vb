@@ -376,8 +376,8 @@ Namespace ZALTARO_Interface
         Public Shared imgPath As String = ""
 
         ''' <summary>
-        ''' An instance field that is never reset here. A second report from the same instance
-        ''' continues numbering from the previous count.
+        ''' An instance field that is reset before the driver list is written, so every report
+        ''' numbers its drivers from 1.
         ''' </summary>
         Private driverCount As Integer = 0
 
@@ -430,8 +430,9 @@ Namespace ZALTARO_Interface
                     If Drivers.Count = 0 Then
                         doc.Add(New Paragraph("No drivers have been detected on your system.", Font_Small))
                     Else
-                        ' Numbering starts at 1 on a fresh instance. Example: two drivers print
+                        ' Numbering starts at 1 for every report. Example: two drivers print
                         ' "1. …" and "2. …".
+                        driverCount = 0
                         For y As Integer = 0 To Drivers.Count - 1
                             driverCount += 1
                             doc.Add(New Paragraph(driverCount.ToString & ". " & Drivers(y), Font_Small))
