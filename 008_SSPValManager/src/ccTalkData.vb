@@ -8,6 +8,7 @@ Public Class ccTalkData
     Private _deviceDataset As OnDeviceDataset
     Private allControlsList As List(Of Control)
     Private _modifyFile As ModifyFile
+    Private _cctSettingsLoaded As Boolean = False
 
     Public Sub New()
         ' This call is required by the designer.
@@ -132,6 +133,7 @@ Public Class ccTalkData
         ' DatasetData and ChannelData.
         _deviceDataset.ParseData()
 
+        _cctSettingsLoaded = False
         RefreshTableWithDeviceDataset()
     End Sub
 
@@ -142,21 +144,20 @@ Public Class ccTalkData
     Public Sub RefreshTableWithDeviceDataset()
         RefreshCCTPreviousTable()
 
-        ' The Static flag lives for the whole life of this form instance, so the settings grid is
-        ' filled from the first device dataset only. Later datasets, including one set after
-        ' ClearItem, refresh the preview but not the settings.
-        Static initSettings As Boolean = False
-        If Not initSettings Then
+        ' The flag is reset each time a device dataset is set, so the settings grid is filled once
+        ' per dataset. Rebuilds after an edit refresh the preview but not the settings.
+        If Not _cctSettingsLoaded Then
             RefreshCCTSettingsTable()
-            initSettings = True
+            _cctSettingsLoaded = True
         End If
     End Sub
 
     ''' <summary>
-    ''' Rows are appended without clearing the grid first, so this must run only once per form (see
-    ''' the Static flag in the caller).
+    ''' The grid is cleared first, and this runs once per device dataset (see the flag in the
+    ''' caller).
     ''' </summary>
     Private Sub RefreshCCTSettingsTable()
+        dgvccTalkSettings.Rows.Clear()
         Dim cctDataPos As Integer = 0
         For Each dbData As DatasetData.CCTData In _deviceDataset.DatasetData.CCTalkData
             Dim dataRow As New DataGridViewRow
@@ -234,9 +235,9 @@ Public Class ccTalkData
                 Dim decimalValue As Byte = 0
                 Dim countryFound As Boolean = False
                 Dim countryPosition As Integer = 0
-                ' Only indices 0 to Length - 2 are searched. A code with no match keeps multiplier
+                ' Every index is searched. A code with no match keeps multiplier
                 ' 1 and 0 decimals.
-                For countryChecks As Integer = 0 To _modifyFile.ccTalkCountries.Length - 2
+                For countryChecks As Integer = 0 To _modifyFile.ccTalkCountries.Length - 1
                     If countryStr = _modifyFile.ccTalkCountries(countryChecks) Then
                         countryFound = True
                         countryPosition = countryChecks
@@ -251,7 +252,7 @@ Public Class ccTalkData
 
                 Dim realValue As Double = (currValue * multiValue) / (10 ^ decimalValue)
                 Dim decimalsString As New Text.StringBuilder("#0.")
-                For decimalDigit As Integer = 0 To _modifyFile.ccTalkDecimalPlaces(countryPosition) - 1
+                For decimalDigit As Integer = 0 To decimalValue - 1
                     decimalsString.Append("0")
                 Next
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = realValue.ToString(decimalsString.ToString)})
@@ -292,7 +293,7 @@ Public Class ccTalkData
                 Dim decimalValue As Byte = 0
                 Dim countryFound As Boolean = False
                 Dim countryPosition As Integer = 0
-                For countryChecks As Integer = 0 To _updateFile.ccTalkCountries.Length - 2
+                For countryChecks As Integer = 0 To _updateFile.ccTalkCountries.Length - 1
                     If countryStr = _updateFile.ccTalkCountries(countryChecks) Then
                         countryFound = True
                         countryPosition = countryChecks
@@ -307,7 +308,7 @@ Public Class ccTalkData
 
                 Dim realValue As Double = (currValue * multiValue) / (10 ^ decimalValue)
                 Dim decimalsString As New Text.StringBuilder("#0.")
-                For decimalDigit As Integer = 0 To _updateFile.ccTalkDecimalPlaces(countryPosition) - 1
+                For decimalDigit As Integer = 0 To decimalValue - 1
                     decimalsString.Append("0")
                 Next
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = realValue.ToString(decimalsString.ToString)})
@@ -362,7 +363,7 @@ Public Class ccTalkData
                 Dim decimalValue As Byte = 0
                 Dim countryFound As Boolean = False
                 Dim countryPosition As Integer = 0
-                For countryChecks As Integer = 0 To updateOrModify.ccTalkCountries.Length - 2
+                For countryChecks As Integer = 0 To updateOrModify.ccTalkCountries.Length - 1
                     If countryStr = updateOrModify.ccTalkCountries(countryChecks) Then
                         countryFound = True
                         countryPosition = countryChecks
@@ -377,7 +378,7 @@ Public Class ccTalkData
 
                 Dim realValue As Double = (currValue * multiValue) / (10 ^ decimalValue)
                 Dim decimalsString As New Text.StringBuilder("#0.")
-                For decimalDigit As Integer = 0 To updateOrModify.ccTalkDecimalPlaces(countryPosition) - 1
+                For decimalDigit As Integer = 0 To decimalValue - 1
                     decimalsString.Append("0")
                 Next
                 dataRow.Cells.Add(New DataGridViewTextBoxCell With {.Value = realValue.ToString(decimalsString.ToString)})
