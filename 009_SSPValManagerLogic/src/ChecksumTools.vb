@@ -14,6 +14,7 @@ Friend Module ChecksumTools
         ' reflection and no final XOR. Reads p_Length bytes starting at p_StartIndex.
         Dim l_CheckSumSeed As UInt16 = p_Seed
 
+        If p_Length > 0 Then
         For i As UInt32 = p_StartIndex To (p_StartIndex + p_Length) - 1
             ' Each byte enters the top 8 bits before its 8 shift steps.
             l_CheckSumSeed = l_CheckSumSeed Xor (CUShort(p_Array(i)) << 8)
@@ -32,6 +33,7 @@ Friend Module ChecksumTools
                 End If
             Next
         Next
+        End If
 
         Return l_CheckSumSeed
 
