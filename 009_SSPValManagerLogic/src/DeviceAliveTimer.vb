@@ -30,12 +30,18 @@ Public Class DeviceAliveTimer
 
     'Shuts down the internal timer.
     Public Sub StopTimer()
-        Me._internalTimer.Stop()
+        SyncLock Me._internalTimer
+            Me._enabled = False
+            Me._internalTimer.Stop()
+        End SyncLock
     End Sub
 
     'Starts the Timer
     Public Sub StartTimer()
-        Me._internalTimer.Start()
+        SyncLock Me._internalTimer
+            Me._enabled = True
+            Me._internalTimer.Start()
+        End SyncLock
     End Sub
 
     'Fires when the internal timer elapses to 0 Occurs once a second.
@@ -44,12 +50,17 @@ Public Class DeviceAliveTimer
 
         ' Stopping before raising keeps a second tick from firing on another pool thread while a
         ' slow handler is still running.
-        Me.StopTimer()
-        'We raise a inherited event from a tick of the timer.
-        RaiseEvent DeviceAliveTimerElapsed(sender, e)
-        ' Restarting begins a full new interval, so the next tick comes one interval after the
-        ' handler returns, not on a fixed schedule.
-        Me.StartTimer()
+        Me._internalTimer.Stop()
+        Try
+            'We raise a inherited event from a tick of the timer.
+            RaiseEvent DeviceAliveTimerElapsed(sender, e)
+        Finally
+            ' Restarting begins a full new interval, so the next tick comes one interval after the
+            ' handler returns, not on a fixed schedule. It only restarts if StopTimer was not called meanwhile.
+            SyncLock Me._internalTimer
+                If Me._enabled Then Me._internalTimer.Start()
+            End SyncLock
+        End Try
 
     End Sub
 
