@@ -15,6 +15,12 @@ Friend Class DeviceRequestSystem
 
     Dim _isBusy As Boolean
 
+    Private ReadOnly _busyLock As New Object
+    Private _activeWorkers As Integer
+
+    Private ReadOnly _timerLock As New Object
+    Private _timerEnabled As Boolean
+
 #Region "Properties"
     Public ReadOnly Property ItemsInQueue As Integer
         Get
@@ -42,16 +48,24 @@ Friend Class DeviceRequestSystem
 
     Public Sub StartTimer(ByVal timerInterval As Integer)
         ' Floored at 100 ms, with no upper bound here.
-        _internalTimer.Interval = Math.Max(MinimumTimerInterval, timerInterval)
-        _internalTimer.Start()
+        SyncLock _timerLock
+            _timerEnabled = True
+            _internalTimer.Interval = Math.Max(MinimumTimerInterval, timerInterval)
+            _internalTimer.Start()
+        End SyncLock
     End Sub
 
     Public Sub StopTimer()
-        _internalTimer.Stop()
+        SyncLock _timerLock
+            _timerEnabled = False
+            _internalTimer.Stop()
+        End SyncLock
     End Sub
 
     Public Sub ClearQueue()
-        _requests.Clear()
+        SyncLock _requests
+            _requests.Clear()
+        End SyncLock
     End Sub
 
     Private Sub OnInternalTimerElapsed(ByVal sender As Object, ByVal e As ElapsedEventArgs) Handles _internalTimer.Elapsed
@@ -59,14 +73,30 @@ Friend Class DeviceRequestSystem
         _internalTimer.Stop()
         Dim watch As New Stopwatch
         watch.Start()
-        If _requests.Count > 0 Then
-            Dim request = _requests.Dequeue()
+        Dim request As Tuple(Of String, Action) = Nothing
+        SyncLock _requests
+            If _requests.Count > 0 Then
+                request = _requests.Dequeue()
+            End If
+        End SyncLock
+        If request IsNot Nothing Then
             ' The worker is not awaited, so the next tick is scheduled while it may still be
-            ' running. IsBusy is set and cleared by that worker.
+            ' running. IsBusy is set by each worker and cleared by the last one to finish.
             Dim worker As New Thread(Sub()
-                                         IsBusy = True
-                                         request.Item2.Invoke()
-                                         IsBusy = False
+                                         SyncLock _busyLock
+                                             _activeWorkers += 1
+                                             IsBusy = True
+                                         End SyncLock
+                                         Try
+                                             request.Item2.Invoke()
+                                         Catch ex As Exception
+                                             Trace.TraceError(ex.ToString())
+                                         Finally
+                                             SyncLock _busyLock
+                                                 _activeWorkers -= 1
+                                                 If _activeWorkers = 0 Then IsBusy = False
+                                             End SyncLock
+                                         End Try
 
                                      End Sub)
             worker.IsBackground = True
@@ -75,8 +105,12 @@ Friend Class DeviceRequestSystem
         watch.Stop()
         ' Aims for one tick every 300 ms, minus the handler's own time, never under 100 ms. A 20
         ' ms handler gives 280 ms.
-        _internalTimer.Interval = CInt(Math.Max(MaximumTimerInterval - watch.ElapsedMilliseconds, MinimumTimerInterval))
-        _internalTimer.Start()
+        SyncLock _timerLock
+            If _timerEnabled Then
+                _internalTimer.Interval = CInt(Math.Max(MaximumTimerInterval - watch.ElapsedMilliseconds, MinimumTimerInterval))
+                _internalTimer.Start()
+            End If
+        End SyncLock
     End Sub
     ''' <summary>
     ''' Enqueued only if no queued request has the same origin ID, so each origin has at most one
@@ -85,17 +119,19 @@ Friend Class DeviceRequestSystem
     Public Sub AddNewRequest(ByVal originID As String, ByVal request As Action)
         Dim contains As Boolean = True
 
-        For Each item In _requests
-            If item IsNot Nothing Then
-                If item.Item1 = originID Then
+        SyncLock _requests
+            For Each item In _requests
+                If item IsNot Nothing Then
+                    If item.Item1 = originID Then
+                        contains = False
+                        Exit For
+                    End If
+                Else
                     contains = False
-                    Exit For
                 End If
-            Else
-                contains = False
-            End If
-        Next
-        If contains Then _requests.Enqueue(New Tuple(Of String, Action)(originID, request))
+            Next
+            If contains Then _requests.Enqueue(New Tuple(Of String, Action)(originID, request))
+        End SyncLock
     End Sub
 #End Region
 
