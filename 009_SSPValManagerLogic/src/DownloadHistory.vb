@@ -50,7 +50,7 @@ Public Class DownloadHistory
 
         'Reduce the list to maxfilepathsToStore
         If oldPaths.Count > MaxFilePathsToStore Then
-            For i As Integer = MaxFilePathsToStore To oldPaths.Count - 1
+            For i As Integer = oldPaths.Count - 1 To MaxFilePathsToStore Step -1
                 oldPaths.RemoveAt(i)
             Next
         End If
