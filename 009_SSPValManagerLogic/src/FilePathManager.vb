@@ -229,6 +229,7 @@ Public Class FilePathManager
                         Catch ex As Exception
                             'We don't want to add this line as it should add something like firmwarelib.vmfw etc...
                             fileLines.RemoveAt(fileNumber)
+                            fileNumber -= 1
                         End Try
                         fileNumber += 1
                     Loop
