@@ -44,7 +44,7 @@ Public Class SSPDevInterface
         If localInterface IsNot Nothing Then
 
             localInterface.interface_Desc = devInterface.InterfaceDescription
-            Array.Copy(devInterface.Options, localInterface.interface_Options2, devInterface.Options.Count - 1)
+            Array.Copy(devInterface.Options, localInterface.interface_Options2, devInterface.Options.Count)
             For Each devOption As SSPDevice.ProductOption In devInterface.Options
                 With devOption
                     Dim theOption As New SSPDevInterfaceOption(.Name, .Type, .GetDefaultValue)
