@@ -307,11 +307,11 @@ Partial Public Class OnDeviceDataset
                 Else
                     byteArray = System.Text.Encoding.ASCII.GetBytes(channel.Country)
                     For i As Integer = 0 To 2
-                        _datasetConfig(335 + (ind * 3) + (i * 3)) = byteArray(i)
+                        _datasetConfig(563 + (ind * 3) + i) = byteArray(i)
                     Next
                     byteArray = BitConverter.GetBytes(channel.Denomination)
                     For i As Integer = 0 To 3
-                        _datasetConfig(383 + (ind * 4) + (i * 4)) = byteArray(i)
+                        _datasetConfig(LocalSSPDevice.Utils.CalculatedDenominationStarts(_datasetData.SSPChannels, 0) + (ind * 4) + i) = byteArray(i)
                     Next
                 End If
                 If ind < 16 Then
@@ -450,6 +450,7 @@ Partial Public Class OnDeviceDataset
 
     Private Function GetEEPROMData() As Boolean
         _doneBlocks = 0
+        _eeData.Clear()
         With _device.SSPDevice
             .SspCommand.CommandHeader = &H30
             .SspCommand.ParameterLength = 3
