@@ -116,7 +116,12 @@ Public Class ProgramDevice
         ' A call made while a download is running does nothing, and the file is not read.
         If Not IsBusy Then
             IsBusy = True
-            _fileData = IO.File.ReadAllBytes(filePath)
+            Try
+                _fileData = IO.File.ReadAllBytes(filePath)
+            Catch
+                IsBusy = False
+                Throw
+            End Try
             PrepareForProgram()
         End If
 
@@ -200,8 +205,8 @@ Public Class ProgramDevice
                 .DeviceCode = DEVICE_CODE.EMPTY_UNIT OrElse
                 .DeviceCode = DEVICE_CODE.BILL_PAYOUT OrElse
                 .DeviceCode = DEVICE_CODE.SMART_PAYOUT Then
+                .UseCustomSpeed = False
             End If
-            .UseCustomSpeed = False
             .SspCommand.ESSPCommand = False
 
             ' StartProgram returns straight away. The download and the status polling run on this
