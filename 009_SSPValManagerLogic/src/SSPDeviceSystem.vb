@@ -143,8 +143,8 @@ Public Class SSPDeviceSystem
             result = DeviceConnectFailReason.TestFailed
             RaiseEvent Inform_TestConnectionFail(Me, New ScanDeviceEventArgs(newDevice))
         End If
-        ' Any exception in this block, including from the log file copy, ends as UserCancelled and
-        ' closes the port.
+        ' An exception in this block before the device is added ends as UserCancelled and closes
+        ' the port.
         Try
             If result = DeviceConnectFailReason.None Then
                 newDevice.PollDevice()
@@ -177,7 +177,8 @@ Public Class SSPDeviceSystem
                         Dim dateElementList As New List(Of String)
                         ' This gives dd_MM_yyyy_HH_mm_ss. The "00" format is only a minimum width,
                         ' so the year keeps all its digits.
-                        dateElementList.AddRange({Now.Day.ToString("00"), Now.Month.ToString("00"), Now.Year.ToString("00"), Now.Hour.ToString("00"), Now.Minute.ToString("00"), Now.Second.ToString("00")})
+                        Dim stamp As DateTime = Now
+                        dateElementList.AddRange({stamp.Day.ToString("00"), stamp.Month.ToString("00"), stamp.Year.ToString("00"), stamp.Hour.ToString("00"), stamp.Minute.ToString("00"), stamp.Second.ToString("00")})
                         Dim datestring As String = String.Join("_", dateElementList.ToArray)
                         newComsLogPath = Path.Combine(ComsLogFilePath, "vm4_" & System.Enum.GetName(GetType(DEVICE_CODE), newDevice.DeviceCode).ToLowerInvariant & "_" & datestring & ".txt")
                         File.Copy(tempFilePath, newComsLogPath)
@@ -190,11 +191,13 @@ Public Class SSPDeviceSystem
             End If
         Catch ex As Exception
             'Cancel the add device - close the connection
-            result = DeviceConnectFailReason.UserCancelled
+            If _attachedDevice Is Nothing OrElse _attachedDevice.SSPDevice IsNot newDevice Then
+                result = DeviceConnectFailReason.UserCancelled
+            End If
         End Try
-        ' The port is closed for every result except the two successes, including
-        ' UnsupportedDevice after the device has been added.
-        If result <> DeviceConnectFailReason.Success And result <> DeviceConnectFailReason.SuccessNoEncryption Then
+        ' The port is closed for every result except the two successes and UnsupportedDevice,
+        ' whose device has been added.
+        If result <> DeviceConnectFailReason.Success And result <> DeviceConnectFailReason.SuccessNoEncryption And result <> DeviceConnectFailReason.UnsupportedDevice Then
             newDevice.CloseCom()
         End If
         ' Clearing the name stops ForceComPortCloseOnConnectingDevice from acting once the connect
@@ -223,9 +226,8 @@ Public Class SSPDeviceSystem
                         If Not .SSPDevice.TestConnection Then
                             .SSPDevice.PollDevice()     'Try again - CMD_KEY_NOT_SET attempt
                             ' The device is marked disconnected whatever the retry poll returns.
-                            _attachedDevice.IsDisconnected = True
                             RaiseEvent Inform_TestConnectionFail(sender, New ScanDeviceEventArgs(.SSPDevice))
-                            RaiseEvent DeviceDisconnected(_attachedDevice)
+                            DeviceAliveTimerDeviceDisconnected(_attachedDevice)
                         End If
                     End With
                 End If
