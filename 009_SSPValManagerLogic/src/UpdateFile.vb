@@ -276,7 +276,7 @@ Public Class UpdateFile
 
             ' The loader treats a nonzero byte at +42 plus position as a channel with a value, so
             ' the old position is cleared here.
-            m_ModdedFileDataCopy(m_DatasetStart + 42 + p_NewPos) = CByte(p_NewPos)
+            m_ModdedFileDataCopy(m_DatasetStart + 42 + p_NewPos) = CByte(p_NewPos + 1)
             m_ModdedFileDataCopy(m_DatasetStart + 42 + p_CurPos) = 0
         End If
 
@@ -740,8 +740,8 @@ Public Class UpdateFile
             ' that case FileCreated stays False and the working copy stays Nothing.
             Select Case m_FileExtension
                 Case ".bv1", ".cf1", ".vmfw"
-                    LoadDataFromTempFile()
                     _fileCreated = True
+                    LoadDataFromTempFile()
             End Select
 
 
@@ -750,7 +750,7 @@ Public Class UpdateFile
 
     Public Sub LoadDataFromTempFile()
         ' Any exception ends parsing silently. Fields read up to that point keep their values, and
-        ' CreateFile still sets FileCreated.
+        ' FileCreated is cleared.
         Try
             ReDim m_ModdedFileDataCopy(m_FileDataCopy.Length - 1)
             ' Edits go to the separate copy, while m_FileDataCopy keeps the bytes as loaded.
@@ -919,6 +919,7 @@ Public Class UpdateFile
             m_LowPulse = m_FileDataCopy(l_InterfaceStartAtDevice + 3840 + 13)
             m_MultiPulse = m_FileDataCopy(l_InterfaceStartAtDevice + 3840 + 14)
         Catch ex As Exception
+            _fileCreated = False
 
         End Try
 
