@@ -21,6 +21,7 @@ Module ChecksumTools
     Dim p_Checksum As UInt16 = p_Seed
 
     ' p_StartIndex + p_Length must not pass the array end, or indexing throws.
+    If p_Length = 0 Then Return p_Checksum
     For i As UInt32 = p_StartIndex To p_StartIndex + p_Length - 1
       ' Each byte is folded into the high byte before its eight shift steps.
       p_Checksum = p_Checksum Xor CType(CType(p_Array(i), UInt16) << 8, UInt16)
