@@ -136,18 +136,18 @@ Namespace ZALTARO_BLL
 
 
                 Case DOWNLOAD_STATUS_ENUM.COMS_FAIL
-                    Return "The Validator Manager has lost connection to the Validator. Make sure the Validator is connected to the PC as advised in the Hardware Integration Guide. \n" & _
+                    Return "The Validator Manager has lost connection to the Validator. Make sure the Validator is connected to the PC as advised in the Hardware Integration Guide. " & Environment.NewLine & _
                     "If this issue continues contact VTX Support at mailto:support@vtx.example?subject=Validator Manager Error, COMS_FAIL"
 
                 Case DOWNLOAD_STATUS_ENUM.FILE_IO_ERROR
                     Return "A Problem reading the file has occurred. " & _
-                    "Re-Download the file from http://www.vtx.example/index.php/support/secure-download/currency-download-secure select the new file and program the Validator.\n" & _
+                    "Re-Download the file from http://www.vtx.example/index.php/support/secure-download/currency-download-secure select the new file and program the Validator." & Environment.NewLine & _
                     "If this issue continues contact VTX Support at mailto:support@vtx.example?subject=Validator Manager Error, FILE_IO_ERROR"
 
 
                 Case DOWNLOAD_STATUS_ENUM.HEADER_FAIL
                     Return "Selected Firmware/Dataset File isn’t compatible with this Validator. " & _
-                    "Confirm the correct file is selected. Note that BV100s and BV20s Require different dataset/firmware files depending on Bezel Size. \n If this issue " & _
+                    "Confirm the correct file is selected. Note that BV100s and BV20s Require different dataset/firmware files depending on Bezel Size. " & Environment.NewLine & " If this issue " & _
                     "continues contact VTX Support at mailto:support@vtx.example?subject=Validator Manager Error, HEADER_FAIL"
 
 
@@ -158,9 +158,9 @@ Namespace ZALTARO_BLL
                 Case DOWNLOAD_STATUS_ENUM.NOT_MELMELIN_FILE
                     ' This text describes the 128-byte header check. Keep it in line with the
                     ' loader's checks if those change.
-                    Return "Failed checks to verify that the file likely comes from VTX\n" & _
-                    "Possible Reasons:\n" & _
-                    "- The file does not contain VTX in the first 3 bytes\n" & _
+                    Return "Failed checks to verify that the file likely comes from VTX" & Environment.NewLine & _
+                    "Possible Reasons:" & Environment.NewLine & _
+                    "- The file does not contain VTX in the first 3 bytes" & Environment.NewLine & _
                     "- The header is not 128 bytes long"
 
 
@@ -171,8 +171,8 @@ Namespace ZALTARO_BLL
 
                 Case DOWNLOAD_STATUS_ENUM.RAM_CHECKSUM_FAIL
                     Return "Possible corruption in the File has been detected. " & _
-                    "This can be caused by Firewalls or Anti-Virus Programs. \n" & _
-                    "Re-Download the Dataset/Firmware File from http://www.vtx.example/index.php/support/secure-download/currency-download-secure\n" & _
+                    "This can be caused by Firewalls or Anti-Virus Programs. " & Environment.NewLine & _
+                    "Re-Download the Dataset/Firmware File from http://www.vtx.example/index.php/support/secure-download/currency-download-secure" & Environment.NewLine & _
                     "If this issue continues contact VTX Support at mailto:support@vtx.example?subject=Validator Manager Error, RAM_CHECKSUM_FAIL"
 
                 Case DOWNLOAD_STATUS_ENUM.RAM_CHECKSUM_TIMEOUT
@@ -208,7 +208,7 @@ Namespace ZALTARO_BLL
                 Case DOWNLOAD_STATUS_ENUM.UPDATE_HEADER_TIMEOUT
 
                     Dim errorDetails As String = "Device took too long to respond to the header data (software gives 1 second - unless something is wrong, " & _
-                    "this should be almost instant). \n" & _
+                    "this should be almost instant). " & Environment.NewLine & _
                     "Please reset the device and attempt to re-load into programming mode. Should this error persist please contact VTX for support."
 
                     Return errorDetails
@@ -218,13 +218,13 @@ Namespace ZALTARO_BLL
                     Return "A Problem Occurred while Programing the Validator.Try Re-Programing the Validator, " & _
                     "if this error continues Re-Download the file from http://www.vtx.example/index.php/support/secure-download/currency-download-secure" & _
                     "Select the new file and program the Validator. " & _
-                    "\nIf this issue continues contact VTX Support at mailto:support@vtx.example?subject=Validator Manager Error, UPDATE_SECTION_CHECKSUM_FAIL"
+                    Environment.NewLine & "If this issue continues contact VTX Support at mailto:support@vtx.example?subject=Validator Manager Error, UPDATE_SECTION_CHECKSUM_FAIL"
 
                 Case DOWNLOAD_STATUS_ENUM.UPDATE_SECTION_TIMEOUT
                     Return "A Problem has occurred while programing. " & _
-                    "Check the Validator connection and if an Error Flash Code is being displayed, check the relevant Product Manual for more information on Flash Codes.\n" & _
+                    "Check the Validator connection and if an Error Flash Code is being displayed, check the relevant Product Manual for more information on Flash Codes." & Environment.NewLine & _
                     "If no Flash Code is Present and the Validator connects to Validator Manager Re-Program the Validator. " & _
-                    "If a Dataset Checksum Error is shown and the Validator connects to Validator Manager Re-Program the Validator.\n" & _
+                    "If a Dataset Checksum Error is shown and the Validator connects to Validator Manager Re-Program the Validator." & Environment.NewLine & _
                     "If no Flash Code is shown or a EEPROM Checksum Error is shown contact VTX Support at mailto:support@vtx.example?subject=Validator%20Manager%20Error,%20UPDATE_SECTION_TIMEOUT"
 
                 Case DOWNLOAD_STATUS_ENUM.UPDATING
