@@ -8,6 +8,7 @@ Public Class DeviceAliveTimer
 
   Private WithEvents _internalTimer As Timers.Timer
   Private _enabled As Boolean
+  Private ReadOnly _stateLock As New Object
 
   Public Event DeviceAliveTimerElapsed(sender As Timers.Timer, e As Timers.ElapsedEventArgs)
 
@@ -28,11 +29,17 @@ Public Class DeviceAliveTimer
   End Sub
 
   Public Sub StopTimer()
-    _internalTimer.Stop()
+    SyncLock _stateLock
+      _enabled = False
+      _internalTimer.Stop()
+    End SyncLock
   End Sub
 
   Public Sub StartTimer()
-    _internalTimer.Start()
+    SyncLock _stateLock
+      _enabled = True
+      _internalTimer.Start()
+    End SyncLock
   End Sub
 
   ''' <summary>
@@ -40,9 +47,14 @@ Public Class DeviceAliveTimer
   ''' a full interval from the handler's end.
   ''' </summary>
   Private Sub InternalTimerElapsed(sender As Timers.Timer, e As Timers.ElapsedEventArgs) Handles _internalTimer.Elapsed
-    StopTimer()
-    RaiseEvent DeviceAliveTimerElapsed(sender, e)
-    StartTimer()
+    _internalTimer.Stop()
+    Try
+      RaiseEvent DeviceAliveTimerElapsed(sender, e)
+    Finally
+      SyncLock _stateLock
+        If _enabled Then _internalTimer.Start()
+      End SyncLock
+    End Try
   End Sub
 
 End Class
