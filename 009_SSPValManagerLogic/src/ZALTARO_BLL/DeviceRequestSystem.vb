@@ -13,10 +13,15 @@ Friend Class DeviceRequestSystem
   Private _requests As Queue(Of Tuple(Of String, Action))
   Private WithEvents _internalTimer As Timers.Timer
   Private _isBusy As Boolean
+  Private ReadOnly _syncRoot As New Object
+  Private _timerEnabled As Boolean
+  Private _activeActions As Integer
 
   Public ReadOnly Property ItemsInQueue As Integer
     Get
-      Return _requests.Count
+      SyncLock _syncRoot
+        Return _requests.Count
+      End SyncLock
     End Get
   End Property
 
@@ -41,16 +46,24 @@ Friend Class DeviceRequestSystem
   Public Sub StartTimer(timerInterval As Integer)
 
     ' Intervals below 100 ms are raised to 100 ms.
-    _internalTimer.Interval = Math.Max(MinimumTimerInterval, timerInterval)
-    _internalTimer.Start()
+    SyncLock _syncRoot
+      _timerEnabled = True
+      _internalTimer.Interval = Math.Max(MinimumTimerInterval, timerInterval)
+      _internalTimer.Start()
+    End SyncLock
   End Sub
 
   Public Sub StopTimer()
-    _internalTimer.Stop()
+    SyncLock _syncRoot
+      _timerEnabled = False
+      _internalTimer.Stop()
+    End SyncLock
   End Sub
 
   Public Sub ClearQueue()
-    _requests.Clear()
+    SyncLock _syncRoot
+      _requests.Clear()
+    End SyncLock
   End Sub
 
   Private Sub OnInternalTimerElapsed(sender As Object, e As ElapsedEventArgs) Handles _internalTimer.Elapsed
@@ -61,32 +74,52 @@ Friend Class DeviceRequestSystem
     Dim elapsedWatch As New Stopwatch
     elapsedWatch.Start()
 
+    SyncLock _syncRoot
     If _requests.Count > 0 Then
       Dim currentRequest = _requests.Dequeue()
       Dim requestAction = currentRequest.Item2
 
       Dim actionThread = New Threading.Thread(
         Sub()
-          IsBusy = True
-          requestAction.Invoke()
-          IsBusy = False
+          SyncLock _syncRoot
+            _activeActions += 1
+            _isBusy = True
+          End SyncLock
+          Try
+            requestAction.Invoke()
+          Catch ex As Exception
+            Trace.TraceError(ex.ToString())
+          Finally
+            SyncLock _syncRoot
+              _activeActions -= 1
+              If _activeActions = 0 Then
+                _isBusy = False
+              End If
+            End SyncLock
+          End Try
         End Sub)
 
       actionThread.IsBackground = True
       actionThread.Start()
     End If
+    End SyncLock
 
     elapsedWatch.Stop()
     ' Keeps ticks about 300 ms apart. Example: 20 ms spent gives 280 ms, and 250 ms spent gives
     ' the 100 ms floor.
-    _internalTimer.Interval = CInt(Math.Max(MaximumTimerInterval - elapsedWatch.ElapsedMilliseconds, MinimumTimerInterval))
-    _internalTimer.Start()
+    SyncLock _syncRoot
+      If _timerEnabled Then
+        _internalTimer.Interval = CInt(Math.Max(MaximumTimerInterval - elapsedWatch.ElapsedMilliseconds, MinimumTimerInterval))
+        _internalTimer.Start()
+      End If
+    End SyncLock
   End Sub
 
   Public Sub AddNewRequest(originID As String, request As Action)
 
     Dim keepProcessing As Boolean = True
 
+    SyncLock _syncRoot
     ' At most one request per originID is queued. A duplicate is dropped, not replaced.
     For Each entry As Tuple(Of String, Action) In _requests
       If entry Is Nothing Then
@@ -102,6 +135,7 @@ Friend Class DeviceRequestSystem
     If keepProcessing Then
       _requests.Enqueue(New Tuple(Of String, Action)(originID, request))
     End If
+    End SyncLock
   End Sub
 
 End Class
