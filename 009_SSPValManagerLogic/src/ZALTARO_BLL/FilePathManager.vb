@@ -180,6 +180,7 @@ Public Class FilePathManager
                         Catch
                             ' Only lines whose extension cannot be read are dropped from the file.
                             allLinesInFile.RemoveAt(lineNumber)
+                            lineNumber = lineNumber - 1
                         End Try
 
                         lineNumber = lineNumber + 1
