@@ -721,6 +721,12 @@ Public Class ModifyFile
         m_ChannelSSPDenominations(p_NewPos) = m_ChannelSSPDenominations(p_CurPos)
         m_ChannelSSPDenominations(p_CurPos) = 0
 
+        m_ChannelPulses(p_NewPos) = m_ChannelPulses(p_CurPos)
+        m_ChannelPulses(p_CurPos) = 0
+
+        m_ChannelInhibitSettings(p_NewPos) = m_ChannelInhibitSettings(p_CurPos)
+        m_ChannelInhibitSettings(p_CurPos) = 0
+
         m_ChannelCountryCodes(p_NewPos) = m_ChannelCountryCodes(p_CurPos)
         m_ChannelCountryCodes(p_CurPos) = Nothing
 
@@ -753,7 +759,7 @@ Public Class ModifyFile
             Next
 
             'SSPDenom
-            m_ModdedFileDataCopy(m_StartOfDataset + 42 + p_NewPos) = CType(p_NewPos, Byte)
+            m_ModdedFileDataCopy(m_StartOfDataset + 42 + p_NewPos) = m_ModdedFileDataCopy(m_StartOfDataset + 42 + p_CurPos)
             m_ModdedFileDataCopy(m_StartOfDataset + 42 + p_CurPos) = 0
         End If
 
@@ -814,6 +820,8 @@ Public Class ModifyFile
             'Change internally
             m_ChannelSSPDenominations(p_Position) = p_Value
 
+            SetUserModifiedFlag()
+
             Return True
 
         End If
@@ -833,6 +841,8 @@ Public Class ModifyFile
 
         'Change internally: SSP and CvTalk values
         m_ChannelSSPDenominations(p_Position) = p_Value
+
+        SetUserModifiedFlag()
 
         Return True
 
@@ -868,6 +878,7 @@ Public Class ModifyFile
             If m_ModdedFileDataCopy(c + 14) = p_Position + 1 Then
                 m_ModdedFileDataCopy(c + 15) = (BitConverter.GetBytes(p_Pulses))(0)
                 m_ModdedFileDataCopy(c + 16) = (BitConverter.GetBytes(p_Pulses))(1)
+                m_ChannelPulses(p_Position) = p_Pulses
                 changeMade = True
             End If
         Next
@@ -1193,7 +1204,7 @@ Public Class ModifyFile
 
 
         'Calculate EEPROM Checksum here
-        Dim eepromlegnth = m_ModdedFileDataCopy((m_StartOfEEPROM + 1))
+        Dim eepromlegnth = BitConverter.ToUInt16(m_ModdedFileDataCopy, m_StartOfEEPROM + 1)
         checksum = ChecksumTools.CalculateChecksum(m_ModdedFileDataCopy, m_StartOfEEPROM + 5, eepromlegnth - 6, seed)
 
         m_ModdedFileDataCopy(m_StartOfEEPROM + 3) = BitConverter.GetBytes(checksum)(0)
