@@ -413,11 +413,11 @@ Namespace ZALTARO_BLL
                     Else
                         offsetVal = Encoding.ASCII.GetBytes(ch.Country)
                         For cI As Integer = 0 To 2
-                            _datasetConfig(&H14F + (convChannel * 3) + cI) = offsetVal(cI)
+                            _datasetConfig(563 + (convChannel * 3) + cI) = offsetVal(cI)
                         Next
                         offsetVal = BitConverter.GetBytes(ch.Denomination)
                         For cI As Integer = 0 To 3
-                            _datasetConfig(383 + (convChannel * 4) + cI) = offsetVal(cI)
+                            _datasetConfig(VMShared.VM_Shared.VMUtils.CalculatedDenominationStarts(_datasetData.SSPChannels, 0) + (convChannel * 4) + cI) = offsetVal(cI)
                         Next
                     End If
 
@@ -502,7 +502,7 @@ Namespace ZALTARO_BLL
             If IO.File.Exists(path) = False Then Return False
 
             ' The whole file replaces any RAM data loaded before.
-            Using aFile As IO.FileStream = New IO.FileStream(path, IO.FileMode.Open)
+            Using aFile As IO.FileStream = New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read)
 
                 Dim bytesIn As Byte() = New Byte(aFile.Length - 1) {}
                 aFile.Read(bytesIn, 0, aFile.Length)
@@ -661,6 +661,7 @@ Namespace ZALTARO_BLL
 
             ' The block count restarts here, so this must be the first counted read.
             _doneBlocks = 0
+            _eeData.Clear()
 
             With _device.Device
                 .SSPCommand.CommandHeader = &H30
@@ -855,8 +856,10 @@ Namespace ZALTARO_BLL
             If CheckValidChannel(channel, extended) = False Then Return False
 
             ' A channel that passes the bounds check but has no entry makes GetChannelData return
-            ' Nothing, and this assignment then throws.
-            GetChannelData(channel).Country = newCountry
+            ' Nothing, and the method then returns False.
+            Dim chData As ChannelData = GetChannelData(channel)
+            If chData Is Nothing Then Return False
+            chData.Country = newCountry
 
             Return True
 
@@ -869,6 +872,7 @@ Namespace ZALTARO_BLL
             extended = (_datasetData.SSPMultiplier = 0)
 
             If CheckValidChannel(channel, extended) = False Then Return False
+            If GetChannelData(channel) Is Nothing Then Return False
 
             GetChannelData(channel).Inhibited = newInhibit
 
@@ -886,6 +890,7 @@ Namespace ZALTARO_BLL
 
             ' The compact layout stores each denomination in one byte.
             If extended = False AndAlso newValue > 255 Then Return False
+            If GetChannelData(channel) Is Nothing Then Return False
 
             GetChannelData(channel).Denomination = newValue
 
@@ -900,6 +905,7 @@ Namespace ZALTARO_BLL
             extended = (_datasetData.SSPMultiplier = 0)
 
             If CheckValidChannel(channel, extended) = False Then Return False
+            If GetChannelData(channel) Is Nothing Then Return False
 
             GetChannelData(channel).Pulses = newPulses
 
@@ -959,6 +965,7 @@ Namespace ZALTARO_BLL
             If CheckValidChannel(destinationChannel, extended) = False Then Return
 
             sourceData = GetChannelData(sourceChannel)
+            If sourceData Is Nothing Then Return
             sourceData.Channel = destinationChannel
 
             If destinationChannel > _datasetData.SSPChannels Then _datasetData.SSPChannels = destinationChannel
