@@ -42,7 +42,7 @@ Public Class SSPDevInterface
   Public Shared Function Populate(ByRef localInterface As SSPDevInterface, devInterface As ProductOptions) As Object
     If Not IsNothing(localInterface) Then
       localInterface.interface_Desc = devInterface.InterfaceDescription
-      Array.Copy(devInterface.Options, localInterface.interface_Options2, devInterface.Options.Count - 1)
+      Array.Copy(devInterface.Options, localInterface.interface_Options2, devInterface.Options.Count)
 
       ' Options are appended without clearing the list, so call ResetOptions first to avoid
       ' duplicates.
