@@ -35,6 +35,7 @@ Public Class SSPDeviceSystem
     Private _useComsLog As Boolean
 
     Private _newDevicePortName As String
+    Private _newDevice As DLLDevice.SSPDevice
     Private Const DATIntervalTime As Integer = 1
     Private Const DRSIntervalTime As Integer = 300
 
@@ -159,7 +160,8 @@ Public Class SSPDeviceSystem
                 ' Each part is zero-padded to two digits and the year stays four digits, so day 5,
                 ' month 3, 9 seconds give "05_03_yyyy_..._09". The parts are in day, month, year,
                 ' hour, minute, second order.
-                dtLogVal.AddRange(New String() {Now.Day.ToString("00"), Now.Month.ToString("00"), Now.Year.ToString("00"), Now.Hour.ToString("00"), Now.Minute.ToString("00"), Now.Second.ToString("00")})
+                Dim stamp As DateTime = Now
+                dtLogVal.AddRange(New String() {stamp.Day.ToString("00"), stamp.Month.ToString("00"), stamp.Year.ToString("00"), stamp.Hour.ToString("00"), stamp.Minute.ToString("00"), stamp.Second.ToString("00")})
 
                 Dim dateTimeLog As String = String.Join("_", dtLogVal.ToArray())
 
@@ -209,6 +211,7 @@ Public Class SSPDeviceSystem
             Dim returnEnum As DEVICECONNECT_FAILREASON = Nothing
 
             sspDevice = New DLLDevice.SSPDevice(localAppFolder)
+            _newDevice = sspDevice
             ' ForceComPortCloseOnConnectingDevice uses this name.
             _newDevicePortName = portName
             ' The flag is cleared at the start of every attempt, so a cancel from an earlier
@@ -297,6 +300,7 @@ Public Class SSPDeviceSystem
                 _newDevicePortName = ""
             End If
 
+            _newDevice = Nothing
             Return returnEnum
         Catch ex As Exception
             ' An outer exception returns TEST_FAILED without closing the port.
@@ -349,12 +353,8 @@ Public Class SSPDeviceSystem
                 With _attachedDevice
                     ' A device in the reset state is never marked disconnected by this check.
                     If Not .Device.TestConnection() AndAlso .Device.State <> DEVICE_STATE.INITIALISING Then
-                        ' IsDisconnected is not checked first, so every failing tick raises both
-                        ' events again.
-                        _attachedDevice.IsDisconnected = True
-
                         RaiseEvent Inform_TestConnectionFail(sender, New ScanDeviceEventArgs(.Device))
-                        RaiseEvent DeviceDisconnected(_attachedDevice)
+                        DeviceAliveTimerDeviceDisconnected(_attachedDevice)
                     End If
                 End With
             End If
@@ -377,6 +377,8 @@ Public Class SSPDeviceSystem
     End Sub
 
     Public Sub StartSystem()
+        If _deviceAliveTimer IsNot Nothing Then _deviceAliveTimer.StopTimer()
+        If _deviceRequestSystem IsNot Nothing Then _deviceRequestSystem.StopTimer()
         _deviceAliveTimer = New DeviceAliveTimer()
         ' The liveness check runs every 60000 ms, which is 60 s.
         _deviceAliveTimer.SetInterval(60000)
@@ -480,7 +482,7 @@ Public Class SSPDeviceSystem
     Public Sub AddNewSystemRequest(ByVal originID As String, ByVal request As Action)
         ' With no device, or a disconnected one, the request runs at once on the caller's thread
         ' and is not queued.
-        If _attachedDevice IsNot Nothing AndAlso Not _attachedDevice.IsDisconnected Then
+        If _attachedDevice IsNot Nothing AndAlso Not _attachedDevice.IsDisconnected AndAlso _deviceRequestSystem IsNot Nothing Then
             _deviceRequestSystem.AddNewRequest(originID, request)
         Else
             request.Invoke()
@@ -491,8 +493,8 @@ Public Class SSPDeviceSystem
         ' This acts only while the port recorded by ConnectToDevice is still listed. After the
         ' name is cleared, later calls do nothing.
         If SerialPort.GetPortNames.Contains(_newDevicePortName) Then
-            Dim port As New SerialPort(_newDevicePortName)
-            port.Close()
+            Dim connectingDevice As DLLDevice.SSPDevice = _newDevice
+            If connectingDevice IsNot Nothing Then connectingDevice.CloseCom()
             _newDevicePortName = ""
 
             ' ConnectToDevice checks this flag before attaching the device and returns
