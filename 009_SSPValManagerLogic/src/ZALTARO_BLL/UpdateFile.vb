@@ -325,9 +325,8 @@ Namespace ZALTARO_BLL
                     Next
 
                     sb.Append("-- Channel Country Codes (24-1) --" & vbNewLine)
-                    For Each info As String In .m_ChannelCountryCodes
-                        ' As above, equal codes print under the first matching channel number.
-                        Dim i As Integer = .m_ChannelCountryCodes.ToList.IndexOf(info)
+                    For i As Integer = 0 To .m_ChannelCountryCodes.Length - 1
+                        ' Each code prints under its own channel number.
                         sb.Append("channel " & (i + 1).ToString & ": " & vbTab & .m_ChannelCountryCodes(i).ToString & vbNewLine)
                     Next
 
@@ -429,6 +428,12 @@ Namespace ZALTARO_BLL
             m_ccTalkCurrencyStrings(p_NewPos) = m_ccTalkCurrencyStrings(p_CurPos)
             m_ccTalkCurrencyStrings(p_CurPos) = "       "
 
+            ' Pulses and inhibit settings
+            m_ChannelPulses(p_NewPos) = m_ChannelPulses(p_CurPos)
+            m_ChannelPulses(p_CurPos) = 0
+            m_ChannelInhibitSettings(p_NewPos) = m_ChannelInhibitSettings(p_CurPos)
+            m_ChannelInhibitSettings(p_CurPos) = 0
+
             'Code Copy
             If m_SSPDenominationMulti > 0 Then
                 ' In multiplier mode, each channel's denomination is the single byte at +42 + n.
@@ -455,7 +460,7 @@ Namespace ZALTARO_BLL
 
                 ' LoadDataFromTempFile reads pulses and inhibit only for channels whose byte here
                 ' is non-zero.
-                m_ModdedFileDataCopy(m_DenomsStartOffsetMAIN_COPY + 42 + p_NewPos) = p_NewPos
+                m_ModdedFileDataCopy(m_DenomsStartOffsetMAIN_COPY + 42 + p_NewPos) = m_ModdedFileDataCopy(m_DenomsStartOffsetMAIN_COPY + 42 + p_CurPos)
                 m_ModdedFileDataCopy(m_DenomsStartOffsetMAIN_COPY + 42 + p_CurPos) = 0
             End If
 
@@ -575,6 +580,7 @@ Namespace ZALTARO_BLL
                     ' Copy the pulses setting to the pos specified
                     m_ModdedFileDataCopy(CInt(i + 15)) = BitConverter.GetBytes(p_Pulses)(0)
                     m_ModdedFileDataCopy(CInt(i + 16)) = BitConverter.GetBytes(p_Pulses)(1)
+                    m_ChannelPulses(p_Position) = p_Pulses
                     dataChanged = True
                 End If
             Next
