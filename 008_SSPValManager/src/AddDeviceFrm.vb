@@ -253,11 +253,11 @@ Public Class AddDeviceFrm
 
         ' The thread is only started on the add path; the "Done" path closes the dialog without
         ' starting it.
-        Dim TmpThread As New Threading.Thread(AddressOf AddDevice)
+        Dim addDeviceThread As New Threading.Thread(AddressOf AddDevice)
         If (btnAddDevice.Text = "Done") Then ' that was the last option, lets have a nice closedown shall we !
             My.Settings.addDeviceAddressMode = cmbAddressFormat.SelectedIndex
             Me.Close()
-            TmpThread.Abort()
+            addDeviceThread.Abort()
             Return
         End If
 
@@ -266,7 +266,7 @@ Public Class AddDeviceFrm
         m_CanClose = False
         UpdateClose()
 
-        TmpThread.Start()
+        addDeviceThread.Start()
 
     End Sub
 
