@@ -38,13 +38,13 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
     ''' <summary>
     ''' Builds the controls for channel indexes 0 to 16. Each index gets three top controls and
     ''' three bottom controls, stored under that index in the two dictionaries. The list order
-    ''' matters because UpdateDisplay and EnablButtonControls read the controls back by position.
+    ''' matters because UpdateDisplay and EnableButtonControls read the controls back by position.
     ''' </summary>
     Private Sub OnFormLoad(sender As Object, e As EventArgs) Handles MyBase.Load
 
         For channelID As Integer = 0 To 16
 
-            Dim channeLLbl = New Label() With {
+            Dim channelLbl = New Label() With {
                 .TextAlign = ContentAlignment.MiddleCenter,
                 .Top = lblChannelNo.Top,
                 .Text = channelID
@@ -74,11 +74,11 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
             Dim routeChangeBtn = New Button() With {.Anchor = AnchorStyles.None, .Padding = New Padding(1), .Enabled = False}
             AddHandler routeChangeBtn.Click, AddressOf RouteChangedButtonClicked
 
-            tlpChannelDataTop.SetColumn(channeLLbl, channelID)
+            tlpChannelDataTop.SetColumn(channelLbl, channelID)
             tlpChannelDataTop.SetColumn(denominationLbl, channelID)
             tlpChannelDataTop.SetColumn(hardEnabledPicture, channelID)
 
-            tlpChannelDataTop.SetRow(channeLLbl, 0)
+            tlpChannelDataTop.SetRow(channelLbl, 0)
             tlpChannelDataTop.SetRow(denominationLbl, 1)
             tlpChannelDataTop.SetRow(hardEnabledPicture, 2)
 
@@ -90,7 +90,7 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
             tlpChannelDataBottom.SetRow(hostEnableButton, 1)
             tlpChannelDataBottom.SetRow(routeChangeBtn, 2)
 
-            tlpChannelDataTop.Controls.Add(channeLLbl)
+            tlpChannelDataTop.Controls.Add(channelLbl)
             tlpChannelDataTop.Controls.Add(denominationLbl)
             tlpChannelDataTop.Controls.Add(hardEnabledPicture)
 
@@ -101,12 +101,12 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
             ' Order is channel label, denomination label, hardware icon. UpdateDisplay casts items
             ' 0, 1 and 2 to these types.
             Dim controlListTopHalf As New List(Of Control)
-            controlListTopHalf.Add(channeLLbl)
+            controlListTopHalf.Add(channelLbl)
             controlListTopHalf.Add(denominationLbl)
             controlListTopHalf.Add(hardEnabledPicture)
 
             ' Order is host enable button, stored label, route button. HighlightChannelRead and
-            ' EnablButtonControls rely on the buttons being at 0 and 2.
+            ' EnableButtonControls rely on the buttons being at 0 and 2.
             Dim controlListBottomHalf As New List(Of Control)
             controlListBottomHalf.Add(hostEnableButton)
             controlListBottomHalf.Add(storedLbl)
@@ -199,29 +199,29 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
 
                 ' Controls are taken by position within channelsInRange, not by channel number, so
                 ' the first channel in range uses column 0.
-                Dim tc As List(Of Control) = _channelDataTopHalf.Item(I)
+                Dim topControls As List(Of Control) = _channelDataTopHalf.Item(I)
 
-                Dim bc As List(Of Control) = _channelDataBottomHalf.Item(I)
+                Dim bottomControls As List(Of Control) = _channelDataBottomHalf.Item(I)
 
-                Dim topChannelLbl As Label = CType(tc.Item(0), Label)
+                Dim topChannelLbl As Label = CType(topControls.Item(0), Label)
                 topChannelLbl.Text = channelsInRange(I).Channel
 
-                Dim allowedLevelLabel As Label = CType(tc(1), Label)
-                allowedLevelLabel.Text = denomName
+                Dim denominationLabel As Label = CType(topControls(1), Label)
+                denominationLabel.Text = denomName
 
-                Dim hardEnabledIcon As PictureBox = CType(tc(2), PictureBox)
+                Dim hardEnabledIcon As PictureBox = CType(topControls(2), PictureBox)
                 hardEnabledIcon.Image = If(channelsInRange(I).HardwareEnabled, My.Resources.tick, My.Resources.cross)
 
-                Dim hostEnabledIcon As Button = CType(bc(0), Button)
+                Dim hostEnabledIcon As Button = CType(bottomControls(0), Button)
                 hostEnabledIcon.Image = If(channelsInRange(I).HostEnabled, My.Resources.tick, My.Resources.cross)
                 ' The tag holds Channel - 1. The click handlers use it as an index into
                 ' _channelData, which assumes channels were added in order starting at 1.
                 hostEnabledIcon.Tag = channelsInRange(I).Channel - 1
 
-                Dim storedLabel As Label = CType(bc(1), Label)
+                Dim storedLabel As Label = CType(bottomControls(1), Label)
                 storedLabel.Text = channelsInRange(I).StoredCount
 
-                Dim routeToPayoutIcon As Button = CType(bc(2), Button)
+                Dim routeToPayoutIcon As Button = CType(bottomControls(2), Button)
                 routeToPayoutIcon.Image = If(channelsInRange(I).RouteToPayout = RunChannelRoute.Payout, My.Resources.tick, My.Resources.cross)
                 routeToPayoutIcon.Tag = channelsInRange(I).Channel - 1
 
@@ -511,7 +511,7 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
         For Each column In _channelDataBottomHalf.Keys
 
             ' Every column is set, since columns follow the position in the displayed range.
-            EnablButtonControls(column, False)
+            EnableButtonControls(column, False)
 
         Next
 
@@ -528,23 +528,23 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
 
         For Each column In _channelDataBottomHalf.Keys
 
-            EnablButtonControls(column, True)
+            EnableButtonControls(column, True)
 
         Next
 
     End Sub
 
-    Private Sub EnablButtonControls(channel As Integer, isEnabled As Boolean)
+    Private Sub EnableButtonControls(column As Integer, isEnabled As Boolean)
 
         If Me.InvokeRequired Then
 
-            Me.Invoke(New MethodInvoker(Sub() EnablButtonControls(channel, isEnabled)))
+            Me.Invoke(New MethodInvoker(Sub() EnableButtonControls(column, isEnabled)))
             Exit Sub
 
         End If
 
 
-        Dim controlList As List(Of Control) = _channelDataBottomHalf(channel)
+        Dim controlList As List(Of Control) = _channelDataBottomHalf(column)
 
         CType(controlList.Item(0), Button).Enabled = isEnabled
         CType(controlList.Item(2), Button).Enabled = isEnabled
