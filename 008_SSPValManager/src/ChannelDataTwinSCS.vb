@@ -64,10 +64,10 @@ Public Class ChannelDataTwinSCS
     ''' <remarks></remarks>
     Private Sub OnFormLoad(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The loop is inclusive, so 17 slots are created, with keys 0 to 16.
-        Dim totalNumberOfButtons As Integer = 16
+        Dim lastSlot As Integer = 16
 
         'Adds the visual box's to the display for each channel
-        For i = 0 To totalNumberOfButtons
+        For i = 0 To lastSlot
             Dim lblChannel As New Label
             lblChannel.TextAlign = ContentAlignment.MiddleCenter
             lblChannel.Top = lblChannelNo.Top
@@ -193,7 +193,7 @@ Public Class ChannelDataTwinSCS
             Dim payInRouteString As String = "Master"
             Dim payInRoute As Integer = 0
             Dim lateralLevelOfDenomination As Integer = 0
-            Dim storedValue As String = "N-A"
+            Dim lateralLevelText As String = "N-A"
 
             If lastCountry <> countryDenomination Then
                 lastCountry = countryDenomination
@@ -291,12 +291,12 @@ Public Class ChannelDataTwinSCS
                                 ' -1 is the value GetDenominationLateralLevel returns when the
                                 ' query fails.
                                 If (lateralLevelOfDenomination = lateralLevelUnknown) Then
-                                    storedValue = "N-A"
+                                    lateralLevelText = "N-A"
                                 Else
-                                    storedValue = lateralLevelOfDenomination.ToString
+                                    lateralLevelText = lateralLevelOfDenomination.ToString
                                 End If
 
-                                DirectCast(controlListBottomHalf(4), Label).Text = storedValue
+                                DirectCast(controlListBottomHalf(4), Label).Text = lateralLevelText
 
                             End If
 
@@ -439,7 +439,7 @@ Public Class ChannelDataTwinSCS
 
             Dim countryDenomination As String = CStr(cmbCountryFilter.SelectedItem)
             Dim lateralLevelOfDenomination As Integer = 0
-            Dim storedValue As String = "N-A"
+            Dim lateralLevelText As String = "N-A"
 
             If lastCountry <> countryDenomination Then
                 lastCountry = countryDenomination
@@ -501,11 +501,11 @@ Public Class ChannelDataTwinSCS
                             DirectCast(controlListBottomHalf(2), Button).Image = If(data.RouteToPayout = RunChannelRoute.Payout, My.Resources.tick, My.Resources.cross)
                             DirectCast(controlListBottomHalf(2), Button).Tag = data.Channel - 1
                             If (lateralLevelOfDenomination = lateralLevelUnknown) Then
-                                storedValue = "N-A"
+                                lateralLevelText = "N-A"
                             Else
-                                storedValue = lateralLevelOfDenomination.ToString
+                                lateralLevelText = lateralLevelOfDenomination.ToString
                             End If
-                            DirectCast(controlListBottomHalf(4), Label).Text = storedValue
+                            DirectCast(controlListBottomHalf(4), Label).Text = lateralLevelText
 
                             DisplayControls(i)
 
@@ -719,7 +719,7 @@ Public Class ChannelDataTwinSCS
 
             For Each slot As Integer In _channelDataBottomHalf.Keys
                 ' Every display slot is covered, whatever channel it shows.
-                EnablButtonControls(slot, False)
+                EnableButtonControls(slot, False)
             Next
         End If
     End Sub
@@ -730,18 +730,18 @@ Public Class ChannelDataTwinSCS
         Else
 
             For Each slot As Integer In _channelDataBottomHalf.Keys
-                EnablButtonControls(slot, True)
+                EnableButtonControls(slot, True)
             Next
         End If
     End Sub
 
-    Private Sub EnablButtonControls(channel As Integer, isEnabled As Boolean)
+    Private Sub EnableButtonControls(slot As Integer, isEnabled As Boolean)
         If Me.InvokeRequired Then
-            Me.Invoke(Sub() EnablButtonControls(channel, isEnabled))
+            Me.Invoke(Sub() EnableButtonControls(slot, isEnabled))
         Else
 
             ' Called before Load, the dictionary is empty and this throws.
-            Dim controlListBottomHalf As List(Of Control) = _channelDataBottomHalf(channel)
+            Dim controlListBottomHalf As List(Of Control) = _channelDataBottomHalf(slot)
             DirectCast(controlListBottomHalf(0), Button).Enabled = isEnabled
             DirectCast(controlListBottomHalf(2), Button).Enabled = isEnabled
         End If
