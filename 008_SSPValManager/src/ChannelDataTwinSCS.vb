@@ -788,9 +788,7 @@ Public Class ChannelDataTwinSCS
             SSPComm(7) = countryBytes(1) 'middle byte ( "  &H55H, R = &H52H)
             SSPComm(8) = countryBytes(2) 'MSB (eg E = &H45H, U = &H55H, R = &H52H)
 
-            Dim result = VMGlobals.gDeviceSystem.AttachedDevice.Device.SendSSPCommand(SharedEnumsComs.SSP_COMMAND.EXPANSION, SSPComm)
-
-            Dim commandAndResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = result
+            Dim commandAndResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = VMGlobals.gDeviceSystem.AttachedDevice.Device.SendSSPCommand(SharedEnumsComs.SSP_COMMAND.EXPANSION, SSPComm)
 
             If commandAndResponse.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
                 ' Only the first reply byte is used. UpdateDisplay maps 0 to Master and 1 to
@@ -850,9 +848,7 @@ Public Class ChannelDataTwinSCS
             SSPComm(8) = countryBytes(2) 'MSB (eg E = &H45H, U = &H55H, R = &H52H)
             Console.WriteLine("countryBytes(2) " & countryBytes(2).ToString)
 
-            Dim result = VMGlobals.gDeviceSystem.AttachedDevice.Device.SendSSPCommand(SharedEnumsComs.SSP_COMMAND.EXPANSION, SSPComm)
-
-            Dim commandAndResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = result
+            Dim commandAndResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = VMGlobals.gDeviceSystem.AttachedDevice.Device.SendSSPCommand(SharedEnumsComs.SSP_COMMAND.EXPANSION, SSPComm)
 
             If commandAndResponse.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
 
