@@ -325,7 +325,7 @@ Public Class ChannelDataControlNote
                     ' index 7 is "1-4", channels 1 to 4 inclusive are kept. An item shorter than 7
                     ' characters, or one without a "-", throws here and the Catch below swallows
                     ' it, so nothing is redrawn.
-                    Dim selectedChannels As String() = currentCurrency.Substring(7, currentCurrency.Length - 7).Split(CChar("-"))
+                    Dim selectedChannels As String() = currentCurrency.Substring(7, currentCurrency.Length - 7).Split("-"c)
                     Dim displayChannels As List(Of RunChannelData) = New List(Of RunChannelData)
                     'get list of channels matching the selected channel range of that filter
                     For i As Integer = 0 To _channelData.Count - 1
