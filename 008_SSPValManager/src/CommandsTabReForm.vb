@@ -569,9 +569,9 @@ Partial Public Class CommandsTabReForm
     With VMGlobals.gDeviceSystem.AttachedDevice.Device
       Select Case selectedCommand.CommandGroup
         Case SSP_COMMAND_GROUP.COMMUNICATION
-          .Self.SSPComs.SetAddress(CByte(64))
+          .Self.SSPComs.SetAddress(64)
         Case SSP_COMMAND_GROUP.GENERIC
-          .Self.SSPComs.SetAddress(CByte(0))
+          .Self.SSPComs.SetAddress(0)
       End Select
     End With
 
