@@ -130,7 +130,7 @@ Partial Public Class CommandsTabReForm
   ''' <remarks></remarks>
   Public Function SelectBarcodeCmd(command As SSP_COMMAND) As Boolean
     Dim selectedIndex As Integer = -1
-    Dim notInBarcodeFilter As Boolean = False
+    Dim foundInBarcodeFilter As Boolean = False
     Dim success As Boolean
 
     ' Assigning an item that is not in the list leaves the selection as it was, so the check below
@@ -145,12 +145,12 @@ Partial Public Class CommandsTabReForm
         ' CellFormatting.
         If CInt(row.Cells(1).Value) = command Then 'finds the row index of the command in the list
           ' This is set True when the command is found in the filtered list.
-          notInBarcodeFilter = True
+          foundInBarcodeFilter = True
           Exit For
         End If
       Next
 
-      If notInBarcodeFilter = True Then
+      If foundInBarcodeFilter = True Then
         ' Selecting the row raises OnCommandSelected, which fills the boxes as a click would.
         dgvCommandList.Rows(selectedIndex).Selected = True 'select it
         
@@ -595,12 +595,12 @@ Partial Public Class CommandsTabReForm
                                                                            Case SharedEnumsComs.SSP_COMMAND.SET_INHIBITS
                                                                              Dim inhibited As UInteger = 0
                                                                              ' Boxes are read most significant first. For
-                                                                             ' example, "FF" then "0F" gives rButCount 1, shifts
+                                                                             ' example, "FF" then "0F" gives lastBoxIndex 1, shifts
                                                                              ' of 8 and 0, and inhibited = &HFF0F.
-                                                                             Dim rButCount As Integer = parameterBytes.Count - 1
+                                                                             Dim lastBoxIndex As Integer = parameterBytes.Count - 1
 
-                                                                             For i As Integer = 0 To rButCount
-                                                                               Dim shiftAmount As Integer = (rButCount - i) * 8
+                                                                             For i As Integer = 0 To lastBoxIndex
+                                                                               Dim shiftAmount As Integer = (lastBoxIndex - i) * 8
                                                                                Dim iBit As UInteger = Convert.ToUInt32(parameterBytes(i), 16) << shiftAmount
                                                                                inhibited = inhibited Or iBit
                                                                              Next i
