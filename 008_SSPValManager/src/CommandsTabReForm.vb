@@ -82,8 +82,7 @@ Partial Public Class CommandsTabReForm
         If IO.File.Exists(commandConfigFilePath) Then
           ' == Read command data from file and populate the dataset ==
           Dim sspCommandStructure As SSPCommandFormat.SSPCommandStucture = If(VMGlobals.gDeviceSystem.AttachedDevice.Device.SSPComs.GetSSP.MELMELINCommands, New SSPCommandFormat.SSPCommandStucture())
-          Dim commandSetIstializeResponse As String = sspCommandStructure.InitialiseCommandStructure(commandConfigFilePath)
-          If commandSetIstializeResponse = "OK" Then
+          If sspCommandStructure.InitialiseCommandStructure(commandConfigFilePath) = "OK" Then
             _originalCommandData.AddRange(sspCommandStructure.sspCommandData)
             SortCommandData(_originalCommandData)
 
@@ -496,23 +495,17 @@ Partial Public Class CommandsTabReForm
       End If
       If commandDataSelected.UserString = True Then
 
-        Dim stringEncoding As String = commandDataSelected.StringEncoding
-
         ' Only UTF-16 appends the user string, using UnicodeEncoding (little-endian), so "AB" adds
         ' 41 00 42 00. UTF-8 or any other encoding adds no bytes here.
-        Select Case stringEncoding
+        Select Case commandDataSelected.StringEncoding
 
           Case "UTF-8"
 
           Case "UTF-16"
 
-            Dim byteval As Byte()
-
             Dim en As New System.Text.UnicodeEncoding
 
-            byteval = en.GetBytes(txtUserString.Text)
-
-            packetData.AddRange(byteval)
+            packetData.AddRange(en.GetBytes(txtUserString.Text))
 
         End Select
 
