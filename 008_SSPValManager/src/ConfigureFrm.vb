@@ -246,10 +246,8 @@ Public Class ConfigureFrm
         If Not lstBauds.Items.Contains(cmbBauds.SelectedItem.ToString) Then
 
             'value hasn't already been added
-            Dim addedValue As String = cmbBauds.SelectedItem.ToString
-
             Dim tempList As List(Of String) = GetListFromCollection(lstBauds.Items)
-            tempList.Add(addedValue)
+            tempList.Add(cmbBauds.SelectedItem.ToString)
             SortList(tempList)
             RecompileListBoxItems(lstBauds, tempList)
 
@@ -328,9 +326,8 @@ Public Class ConfigureFrm
 #Region "Check for updates"
     Private Sub btnCheckUpdates_Click(sender As Object, e As EventArgs) Handles btnCheckUpdates.Click
 
-        Dim ownerForm As Form = Me.Owner
         ' A False result is reported as already up to date.
-        If VersionParse.Check4IntUpdate(ownerForm) = False Then
+        If VersionParse.Check4IntUpdate(Me.Owner) = False Then
             MessageBox.Show("You are currently up to date with the latest version.", "Validator Manager Update", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
