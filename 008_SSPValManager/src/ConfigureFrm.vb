@@ -351,12 +351,12 @@ Public Class ConfigureFrm
     Private Sub chkEnableComsLog_CheckedChanged(sender As Object, e As EventArgs) Handles chkEnableComsLog.CheckedChanged
         'if the the com log box has been checked then send the options to the panel
 
-        Dim showzControls As Boolean = chkEnableComsLog.Checked
-        btnSetDirectory.Enabled = showzControls
-        chkShowComs.Enabled = showzControls
+        Dim logEnabled As Boolean = chkEnableComsLog.Checked
+        btnSetDirectory.Enabled = logEnabled
+        chkShowComs.Enabled = logEnabled
 
         'check to see if the option is enabled. if yes, disable it
-        If chkShowComs.Checked And Not showzControls Then
+        If chkShowComs.Checked And Not logEnabled Then
             chkShowComs.Checked = False
         End If
 
