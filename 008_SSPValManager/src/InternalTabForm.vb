@@ -217,7 +217,7 @@ Public Class InternalTabForm
         HoverTip.SetToolTip(btnControl, tipText)
     End Sub
 
-    Private Sub getDataAddBtn_Click(sender As Object, e As EventArgs) Handles btnInterfaceSetup.Click, btnProtocolMonitorVB.Click, btnTicketTemplateManager.Click, _
+    Private Sub ToolButton_Click(sender As Object, e As EventArgs) Handles btnInterfaceSetup.Click, btnProtocolMonitorVB.Click, btnTicketTemplateManager.Click, _
         btnNovaGreenManager.Click, btnPIPS.Click, btnSSPTester.Click, btnNV7Tools.Click, btnCPIPS.Click, btnMNF.Click, _
         btnDiagnosticsTool.Click, btnSmartHopper.Click, btnSmartSystemTools.Click, btnSmartSystemConfig.Click, btnCPIPSSCS.Click, _
         btnTwin_SCS_System_Tool.Click, btnTwin_SCS_Configuration_Tool.Click, btnBCVTool.Click, btnSmartPayoutUtilities.Click, _
