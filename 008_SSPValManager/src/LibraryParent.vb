@@ -186,9 +186,7 @@ Public Partial Class LibraryParent
         _ccTalkData.DeviceDataset = _onDeviceDataset
         _mdbData.DeviceDataset = _onDeviceDataset
 
-        ' 31 sets the low five bits (1+2+4+8+16), so every member whose flag lies in those bits is
-        ' shown.
-        ShowTabs(31)
+        ShowTabs(LibraryEnum.LibraryTabs.All)
 
         Me.Enabled = True
     End Sub
@@ -208,7 +206,7 @@ Public Partial Class LibraryParent
         _ccTalkData.ModifyFile = _modifyFile
         _mdbData.ModifyFile = _modifyFile
 
-        ShowTabs(31)
+        ShowTabs(LibraryEnum.LibraryTabs.All)
 
         Me.Enabled = True
     End Sub
@@ -250,7 +248,7 @@ Public Partial Class LibraryParent
             Case "SMART Hopper", "SMART Coin System"
                 ShowTabs(LibraryEnum.LibraryTabs.Details) 'Make the tab "visible"
             Case Else
-                ShowTabs(31) 'Make the tabs "visible"
+                ShowTabs(LibraryEnum.LibraryTabs.All) 'Make the tabs "visible"
         End Select
     End Sub
 
