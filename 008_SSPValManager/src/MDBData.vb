@@ -264,7 +264,7 @@ Public Class MDBData
     ''' <param name="sender">unused</param>
     ''' <param name="e">unused</param>
     ''' <remarks>Stores the current setting</remarks>
-    Private Sub OnMDBDecimalPlacesTextBoxFEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtMDBDecimalPlaces.Enter
+    Private Sub OnMDBDecimalPlacesTextBoxEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtMDBDecimalPlaces.Enter
         _tempData = txtMDBDecimalPlaces.Text
     End Sub
 
@@ -303,7 +303,7 @@ Public Class MDBData
     ''' <param name="sender">unused</param>
     ''' <param name="e">unused</param>
     ''' <remarks>Stores the current setting</remarks>
-    Private Sub OnMDBCountryCodeTextBoxFEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtMDBCountryCode.Enter
+    Private Sub OnMDBCountryCodeTextBoxEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtMDBCountryCode.Enter
         _tempData = txtMDBCountryCode.Text
     End Sub
 
