@@ -154,7 +154,7 @@ Public Class RecyclerControlNV4000
 
         For Each cntrl As KeyValuePair(Of String, Label) In _controlContainer
 
-            If cntrl.Key.ToString = stringID Then
+            If cntrl.Key = stringID Then
                 cntrl.Value.Visible = boolValue
             End If
 
