@@ -104,21 +104,21 @@ Public Class SetLateralLevel
    End Function
 
    Private Sub BuildDenominationLateralLevels()
-      Dim DenominationLateralLevels As New List(Of DenominationLateralLevel)
+      Dim lateralLevels As New List(Of DenominationLateralLevel)
       With ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
          ' find number of channels and scroll through them all...
          For pChan As Integer = 0 To .DeviceDataset.HighestChannel - 1
             Dim country As String = .DeviceDataset.ChannelCodes(pChan)
             Dim value As Integer = .DeviceDataset.ChannelValues(pChan)
             Dim DenominationFormatted As String = ISOCurrency.CurrencyInfo.FormatDenomination(country, value)
-            Dim In32Value As Integer = Me.GetDenominationLateralLevel(pChan, country, value)
+            Dim lateralLevel As Integer = Me.GetDenominationLateralLevel(pChan, country, value)
 
-            DenominationLateralLevels.Add(New DenominationLateralLevel(DenominationFormatted, country, .StoredLevel(pChan), In32Value.ToString()))
+            lateralLevels.Add(New DenominationLateralLevel(DenominationFormatted, country, .StoredLevel(pChan), lateralLevel.ToString()))
          Next
       End With
 
       Me._denominationLateralLevels = New System.ComponentModel.BindingList(Of DenominationLateralLevel)
-      For Each _denoLatLevel In DenominationLateralLevels
+      For Each _denoLatLevel In lateralLevels
          Me._denominationLateralLevels.Add(_denoLatLevel)
       Next
    End Sub
@@ -167,13 +167,13 @@ Public Class SetLateralLevel
 #Region "Context Menu"
    Private Sub OnCMSSetLevel(ByVal sender As Object, ByVal e As System.EventArgs) Handles SetLateralLevelToolStripMenuItem.Click
       ' Get the current lateral level
-      Dim currentLocation As String = "0"
+      Dim currentLevel As String = "0"
       ' With zero or several rows selected, the prompt shows 0.
       If Me.dgvLevels.SelectedRows.Count = 1 Then
-         currentLocation = Me._denominationLateralLevels.Item(Me.dgvLevels.SelectedRows(0).Index).alf
+         currentLevel = Me._denominationLateralLevels.Item(Me.dgvLevels.SelectedRows(0).Index).alf
       End If
       ' Get Lateral Level
-      Dim response As String = InputBox("Set new lateral level for selected channel:", "Set Lateral Level", currentLocation)
+      Dim response As String = InputBox("Set new lateral level for selected channel:", "Set Lateral Level", currentLevel)
       'Do nothing if user hits cancel
       If response = "" Then Return
       Dim responseInt As Integer = 0
