@@ -84,13 +84,13 @@ Public Class SetRCRouteDialog
             Dim tempMainList As New List(Of String)({""})
             tempMainList.Clear()
             With gDeviceSystem.AttachedDevice.Device.DeviceDataset
-                Dim notesInCashBox As Integer = 0
+                Dim denomination As Integer = 0
                 ' Entries are added in channel order, so combo index i matches channel i.
                 For i = 0 To .HighestChannel - 1
                     Dim currencySymbolForChan As String = .ChannelCodes(i)
-                    notesInCashBox = .ChannelValues(i)
-                    Dim totalNumOfNotesInCurrencyAsStringFormatted As String = CurrencyInfo.FormatDenomination(currencySymbolForChan, notesInCashBox)
-                    Dim currencyAndNumericValueToDisplay As String = String.Format("{0} {1}", currencySymbolForChan, totalNumOfNotesInCurrencyAsStringFormatted)
+                    denomination = .ChannelValues(i)
+                    Dim denominationFormatted As String = CurrencyInfo.FormatDenomination(currencySymbolForChan, denomination)
+                    Dim currencyAndNumericValueToDisplay As String = String.Format("{0} {1}", currencySymbolForChan, denominationFormatted)
                     tempMainList.Add(currencyAndNumericValueToDisplay)
                 Next
             End With
