@@ -64,7 +64,7 @@ Public Class SetRCRouteDialog
             ' Only the first open main screen named RunTabFrmNew is refreshed. If none is open,
             ' nothing is updated.
             For Each running As RunTabFrmNew In Application.OpenForms().OfType(Of RunTabFrmNew)()
-                If running.Name.ToString = "RunTabFrmNew" Then
+                If running.Name = "RunTabFrmNew" Then
                     running.UpdateNV4000Counters()
                     Exit For
                 End If
