@@ -178,7 +178,7 @@ Public Class SetRcRouteAndLevelDialog
             'update our status indicator for the method
             For Each RunTabFrmNewInstance As RunTabFrmNew In Application.OpenForms.OfType(Of RunTabFrmNew)()
                 ' Only the first open RunTabFrmNew with this name is refreshed.
-                If RunTabFrmNewInstance.Name.ToString = "RunTabFrmNew" Then
+                If RunTabFrmNewInstance.Name = "RunTabFrmNew" Then
                     RunTabFrmNewInstance.UpdateNV4000Counters()
                     Exit For
                 End If
@@ -314,7 +314,7 @@ Public Class SetRcRouteAndLevelDialog
 
             'update our status indicator for the method
             For Each RunTabFrmNewInstance As RunTabFrmNew In Application.OpenForms.OfType(Of RunTabFrmNew)()
-                If RunTabFrmNewInstance.Name.ToString = "RunTabFrmNew" Then
+                If RunTabFrmNewInstance.Name = "RunTabFrmNew" Then
                     RunTabFrmNewInstance.UpdateNV4000Counters()
                     ' Blocks the UI thread for one second between the counter update and the
                     ' payout control refresh.
@@ -370,7 +370,7 @@ Public Class SetRcRouteAndLevelDialog
 
             'update our status indicator for the method
             For Each RunTabFrmNewInstance As RunTabFrmNew In Application.OpenForms.OfType(Of RunTabFrmNew)()
-                If RunTabFrmNewInstance.Name.ToString = "RunTabFrmNew" Then
+                If RunTabFrmNewInstance.Name = "RunTabFrmNew" Then
                     RunTabFrmNewInstance.UpdateNV4000Counters()
                     Thread.Sleep(1000)
                     RunTabFrmNewInstance.RefreshRCPayoutControl()
