@@ -41,19 +41,19 @@ Public Class SetRcRouteAndLevelDialog
             End If
 
             'see if we can get a new firmware version
-            Dim tmpDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
+            Dim device = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
             'get the device
             Dim nv200Fw_d As Double = 0
             Dim nv200Fw As String = ""
 
 
-            nv200Fw_d = tmpDevice.FirmwareIssue_D
+            nv200Fw_d = device.FirmwareIssue_D
             ' Firmware issue below 4.25 uses the old command sequence and above 4.25 uses the new
             ' one. Exactly 4.25 is decided by the version string.
             If nv200Fw_d < 4.25 Then
                 SetRcRouteandLevelOld()
             ElseIf nv200Fw_d = 4.25 Then
-                nv200Fw = tmpDevice.FirmwareVersion
+                nv200Fw = device.FirmwareVersion
 
                 If (nv200Fw.ToUpper.Contains("NV4K")) Then
                     Dim bcdVersion As String = ""
@@ -92,7 +92,7 @@ Public Class SetRcRouteAndLevelDialog
                 SetRcRouteandLevelNew()
             End If
 
-            tmpDevice = Nothing
+            device = Nothing
 
 
         Catch ex As Exception
@@ -123,9 +123,9 @@ Public Class SetRcRouteAndLevelDialog
 
             ' Relies on the "{currency} {denomination}" format built in the Load handler, with the
             ' currency first and a single space between.
-            Dim tmpSplit() As String = cmbVal.Split(" "c)
-            Dim cmbCurrency = tmpSplit(0)
-            Dim cmbDenomination = tmpSplit(1)
+            Dim valueParts() As String = cmbVal.Split(" "c)
+            Dim cmbCurrency = valueParts(0)
+            Dim cmbDenomination = valueParts(1)
 
             Console.WriteLine("currency " & cmbCurrency & " denominationString " & cmbDenomination)
 
@@ -135,35 +135,35 @@ Public Class SetRcRouteAndLevelDialog
             Console.WriteLine("value " & value.ToString)
 
             'convert
-            Dim UINT32_curr() As Byte = System.Text.Encoding.ASCII.GetBytes(cmbCurrency)
-            Dim lng = BitConverter.GetBytes(value)
+            Dim currencyBytes() As Byte = System.Text.Encoding.ASCII.GetBytes(cmbCurrency)
+            Dim valueBytes = BitConverter.GetBytes(value)
 
             ' BitConverter follows the machine's byte order, so this keeps the value little-endian
             ' on the wire. For example, 500 becomes F4 01 00 00.
             If Not BitConverter.IsLittleEndian Then
-                Array.Reverse(lng)
+                Array.Reverse(valueBytes)
             End If
 
             'setup can payout data
             Const NUM_BYTES_SMALLVALUE As Integer = 9
             ' Byte 0 is 22, bytes 1-4 hold the value and bytes 5-7 hold the currency. Byte 8 is
             ' never assigned and stays zero.
-            Dim tmpCommand(NUM_BYTES_SMALLVALUE - 1) As Byte
+            Dim routeData(NUM_BYTES_SMALLVALUE - 1) As Byte
 
 
-            tmpCommand(0) = 22
+            routeData(0) = 22
 
             'package the value and currency
-            tmpCommand(1) = lng(0)
-            tmpCommand(2) = lng(1)
-            tmpCommand(3) = lng(2)
-            tmpCommand(4) = lng(3)
-            tmpCommand(5) = UINT32_curr(0)
-            tmpCommand(6) = UINT32_curr(1)
-            tmpCommand(7) = UINT32_curr(2)
+            routeData(1) = valueBytes(0)
+            routeData(2) = valueBytes(1)
+            routeData(3) = valueBytes(2)
+            routeData(4) = valueBytes(3)
+            routeData(5) = currencyBytes(0)
+            routeData(6) = currencyBytes(1)
+            routeData(7) = currencyBytes(2)
 
 
-            Dim sendResponse = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SendSSPCommand_ENCRYPT(SSP_COMMAND.SET_ROUTE, tmpCommand)
+            Dim sendResponse = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SendSSPCommand_ENCRYPT(SSP_COMMAND.SET_ROUTE, routeData)
 
             ' DirectCast throws if the device returns any other type, and the catch then logs it
             ' and returns False.
@@ -201,22 +201,22 @@ Public Class SetRcRouteAndLevelDialog
 
         Dim result = SetRcRoute()
 
-        Dim tmpDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
+        Dim device = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
 
         If result Then
             'set the inhibits for the device
-            tmpDevice.SetInhibits(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.InhibitedChannels)
+            device.SetInhibits(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.InhibitedChannels)
 
             'send the highest protocol version command
-            tmpDevice.SetHighestProtocolVersion()
+            device.SetHighestProtocolVersion()
 
             'enable reciplcator
-            tmpDevice.SendSSPCommand(SSP_COMMAND.ENABLE_PAYOUT_DEVICE)
+            device.SendSSPCommand(SSP_COMMAND.ENABLE_PAYOUT_DEVICE)
             'set the level
             SetRcLevel()
         End If
 
-        tmpDevice = Nothing
+        device = Nothing
 
     End Sub
 
@@ -235,9 +235,9 @@ Public Class SetRcRouteAndLevelDialog
                 MessageBox.Show("Could not retrieve Currency/Denomination", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
 
-            Dim tmpSplit() As String = cmbVal.Split(" "c)
-            Dim cmbCurrency = tmpSplit(0)
-            Dim cmbDenomination = tmpSplit(1)
+            Dim valueParts() As String = cmbVal.Split(" "c)
+            Dim cmbCurrency = valueParts(0)
+            Dim cmbDenomination = valueParts(1)
 
             Console.WriteLine("currency " & cmbCurrency & " denominationString " & cmbDenomination)
 
@@ -245,60 +245,60 @@ Public Class SetRcRouteAndLevelDialog
             Dim value As Integer
             value = CurrencyInfo.UnFormatDenomination(cmbCurrency, cmbDenomination)
             Console.WriteLine("value " & value.ToString)
-            Dim UINT32_curr() As Byte = System.Text.Encoding.ASCII.GetBytes(cmbCurrency)
-            Dim currency_d_int = BitConverter.GetBytes(value)
+            Dim currencyBytes() As Byte = System.Text.Encoding.ASCII.GetBytes(cmbCurrency)
+            Dim valueBytes = BitConverter.GetBytes(value)
 
             If Not BitConverter.IsLittleEndian Then
-                Array.Reverse(currency_d_int)
+                Array.Reverse(valueBytes)
             End If
             Const NUM_BYTES_SMALLVALUE As Integer = 7
-            Dim tmpCommand(NUM_BYTES_SMALLVALUE - 1) As Byte
+            Dim valueAndCurrency(NUM_BYTES_SMALLVALUE - 1) As Byte
 
 
             'package the value and currency
-            tmpCommand(0) = currency_d_int(0)
-            tmpCommand(1) = currency_d_int(1)
-            tmpCommand(2) = currency_d_int(2)
-            tmpCommand(3) = currency_d_int(3)
+            valueAndCurrency(0) = valueBytes(0)
+            valueAndCurrency(1) = valueBytes(1)
+            valueAndCurrency(2) = valueBytes(2)
+            valueAndCurrency(3) = valueBytes(3)
 
 
-            tmpCommand(4) = UINT32_curr(0)
-            tmpCommand(5) = UINT32_curr(1)
-            tmpCommand(6) = UINT32_curr(2)
+            valueAndCurrency(4) = currencyBytes(0)
+            valueAndCurrency(5) = currencyBytes(1)
+            valueAndCurrency(6) = currencyBytes(2)
 
             'get the device
-            Dim tmpDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
+            Dim device = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
 
             'set the inhibits for the device
-            tmpDevice.SetInhibits(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.InhibitedChannels)
+            device.SetInhibits(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.InhibitedChannels)
 
             'send the highest protocol version command
-            tmpDevice.SetHighestProtocolVersion()
+            device.SetHighestProtocolVersion()
 
             'enable reciplcator
-            tmpDevice.SendSSPCommand(SSP_COMMAND.ENABLE_PAYOUT_DEVICE)
+            device.SendSSPCommand(SSP_COMMAND.ENABLE_PAYOUT_DEVICE)
 
             ' Nine bytes: the level as two bytes little-endian, then the four value bytes and the
-            ' three currency bytes from tmpCommand. For example, level 300 gives 2C 01.
-            Dim tmpLevelParam(8) As Byte
+            ' three currency bytes from valueAndCurrency. For example, level 300 gives 2C 01.
+            Dim levelData(8) As Byte
             'set index 0
-            Dim tmpLevel = BitConverter.GetBytes(levelInteger)
+            Dim levelBytes = BitConverter.GetBytes(levelInteger)
             If Not BitConverter.IsLittleEndian Then
-                Array.Reverse(tmpLevel)
+                Array.Reverse(levelBytes)
             End If
 
-            tmpLevelParam(0) = tmpLevel(0)
-            tmpLevelParam(1) = tmpLevel(1)
-            tmpLevelParam(2) = tmpCommand(0)
-            tmpLevelParam(3) = tmpCommand(1)
-            tmpLevelParam(4) = tmpCommand(2)
-            tmpLevelParam(5) = tmpCommand(3)
-            tmpLevelParam(6) = tmpCommand(4)
-            tmpLevelParam(7) = tmpCommand(5)
-            tmpLevelParam(8) = tmpCommand(6)
+            levelData(0) = levelBytes(0)
+            levelData(1) = levelBytes(1)
+            levelData(2) = valueAndCurrency(0)
+            levelData(3) = valueAndCurrency(1)
+            levelData(4) = valueAndCurrency(2)
+            levelData(5) = valueAndCurrency(3)
+            levelData(6) = valueAndCurrency(4)
+            levelData(7) = valueAndCurrency(5)
+            levelData(8) = valueAndCurrency(6)
 
             'send the level
-            Dim sendResponse = tmpDevice.SendSSPCommand_ENCRYPT(SSP_COMMAND.SET_DENOMINATION_LEVEL, tmpLevelParam)
+            Dim sendResponse = device.SendSSPCommand_ENCRYPT(SSP_COMMAND.SET_DENOMINATION_LEVEL, levelData)
             'convert to a response data and check
             Dim sendResponseData = DirectCast(sendResponse, KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()))
 
@@ -310,7 +310,7 @@ Public Class SetRcRouteAndLevelDialog
                 Return
             End If
 
-            tmpDevice = Nothing
+            device = Nothing
 
             'update our status indicator for the method
             For Each RunTabFrmNewInstance As RunTabFrmNew In Application.OpenForms.OfType(Of RunTabFrmNew)()
@@ -327,7 +327,7 @@ Public Class SetRcRouteAndLevelDialog
         Catch ex As Exception
             LogException(ex, Nothing)
 
-            Dim tmpDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
+            Dim device = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
             Throw
         End Try
     End Sub
@@ -338,22 +338,22 @@ Public Class SetRcRouteAndLevelDialog
     Public Sub SetRcLevel()
 
         Try
-            Dim tmpDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
+            Dim device = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
             'set the level
-            Dim tmpLevelParam(2) As Byte
+            Dim levelData(2) As Byte
             'set index 0
-            Dim tmpLevel = BitConverter.GetBytes(levelInteger)
+            Dim levelBytes = BitConverter.GetBytes(levelInteger)
 
             If Not BitConverter.IsLittleEndian Then
-                Array.Reverse(tmpLevel)
+                Array.Reverse(levelBytes)
             End If
 
-            tmpLevelParam(0) = tmpLevel(0)
-            tmpLevelParam(1) = tmpLevel(1)
+            levelData(0) = levelBytes(0)
+            levelData(1) = levelBytes(1)
 
 
             'send the level
-            Dim sendResponse = tmpDevice.SendSSPCommand_ENCRYPT(SSP_COMMAND.SET_DENOMINATION_LEVEL, tmpLevelParam)
+            Dim sendResponse = device.SendSSPCommand_ENCRYPT(SSP_COMMAND.SET_DENOMINATION_LEVEL, levelData)
             'convert to a response data and check
             Dim sendResponseData = DirectCast(sendResponse, KeyValuePair(Of SSP_COMMAND_RESPONSE, Byte()))
 
@@ -366,7 +366,7 @@ Public Class SetRcRouteAndLevelDialog
             End If
 
 
-            tmpDevice = Nothing
+            device = Nothing
 
             'update our status indicator for the method
             For Each RunTabFrmNewInstance As RunTabFrmNew In Application.OpenForms.OfType(Of RunTabFrmNew)()
@@ -382,7 +382,7 @@ Public Class SetRcRouteAndLevelDialog
         Catch ex As Exception
             LogException(ex, Nothing)
 
-            Dim tmpDevice = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
+            Dim device = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
             Throw
 
         End Try
@@ -409,27 +409,27 @@ Public Class SetRcRouteAndLevelDialog
             Dim cmdValues As List(Of String)
 
             'get the device dataset
-            Dim gDeviceDataset As ObteDor.dataset = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.DeviceDataset
+            Dim deviceDataset As ObteDor.dataset = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.DeviceDataset
 
             Dim cmbCurrency As String
             Dim cmbDenomination As String
             Dim valuePair As String
 
-            Dim i_DenomValue = 0
+            Dim channelValue = 0
 
             ' Channel arrays are read from index 0 to HighestChannel - 1, one combo entry per
             ' channel. With HighestChannel 0 the list stays empty, and setting SelectedIndex to 0
             ' throws, which the catch logs.
-            For i As Integer = 0 To gDeviceDataset.HighestChannel - 1
+            For i As Integer = 0 To deviceDataset.HighestChannel - 1
                 'loop thru channels and populate currency/denomination lists
-                cmbCurrency = gDeviceDataset.ChannelCodes(i)
-                i_DenomValue = gDeviceDataset.ChannelValues(i)
-                cmbDenomination = CurrencyInfo.FormatDenomination(cmbCurrency, i_DenomValue)
+                cmbCurrency = deviceDataset.ChannelCodes(i)
+                channelValue = deviceDataset.ChannelValues(i)
+                cmbDenomination = CurrencyInfo.FormatDenomination(cmbCurrency, channelValue)
                 valuePair = String.Format("{0} {1}", cmbCurrency, cmbDenomination)
                 countryValuePairs.Add(valuePair)
             Next
 
-            gDeviceDataset = Nothing
+            deviceDataset = Nothing
 
             comboValues = New Dictionary(Of SSP_COMMAND, List(Of String))
             comboValues.Clear()
