@@ -33,13 +33,13 @@ Public Class SHSetLevelDialog
         With ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
             ' Channels run from 0 to HighestChannel - 1. If HighestChannel is 0, the grid is
             ' empty.
-            For countryIndex As Integer = 0 To .DeviceDataset.HighestChannel - 1
+            For channel As Integer = 0 To .DeviceDataset.HighestChannel - 1
 
-                Dim isoCode As String = .DeviceDataset.ChannelCodes(countryIndex)
-                Dim multiplier As Integer = .DeviceDataset.ChannelValues(countryIndex)
-                Dim denominationN As String = CurrencyInfo.FormatDenomination(isoCode, multiplier)
+                Dim isoCode As String = .DeviceDataset.ChannelCodes(channel)
+                Dim channelValue As Integer = .DeviceDataset.ChannelValues(channel)
+                Dim denominationText As String = CurrencyInfo.FormatDenomination(isoCode, channelValue)
 
-                denominationLevels.Add(New DenominationLevel(denominationN, isoCode, .Route(countryIndex), .StoredLevel(countryIndex)))
+                denominationLevels.Add(New DenominationLevel(denominationText, isoCode, .Route(channel), .StoredLevel(channel)))
 
             Next
 
@@ -88,13 +88,13 @@ Public Class SHSetLevelDialog
 
     Private Sub btnSetLevels_Click(sender As Object, e As EventArgs) Handles btnSetLevels.Click
 
-        For Each denom As DataGridViewRow In dgvLevels.Rows
+        For Each row As DataGridViewRow In dgvLevels.Rows
             ' Rows are matched by the item each row is bound to, so items that share a
             ' denomination are each updated from their own row.
             For Each denomLevel In _denominationLevels
-                If denomLevel Is denom.DataBoundItem Then
-                    denomLevel.ChangeLevel(denom.Cells("dgvcolLevel").Value)
-                    denomLevel.ChangeRoute(denom.Cells("dgvcolRoute").Value)
+                If denomLevel Is row.DataBoundItem Then
+                    denomLevel.ChangeLevel(row.Cells("dgvcolLevel").Value)
+                    denomLevel.ChangeRoute(row.Cells("dgvcolRoute").Value)
                     Exit For
                 End If
             Next
