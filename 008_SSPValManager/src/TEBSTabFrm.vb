@@ -17,7 +17,7 @@ Public Class TEBSTabFrm
         ' This call is required by the designer.
         InitializeComponent()
 
-        _currentPage = 1
+        _currentPage = MinPage
 
         _transactionData = New List(Of BRIVOVIK.TEBS.TransactionData)
         _transactionData.AddRange(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.TEBSTransactionData)
@@ -55,8 +55,8 @@ Public Class TEBSTabFrm
 
         'setup page control
         lblCurrentMaxPage.Text = String.Format("{0} / {1}", _currentPage, MaxPage)
-        btnFirst.Enabled = _currentPage <> 1
-        btnPrev.Enabled = _currentPage <> 1
+        btnFirst.Enabled = _currentPage <> MinPage
+        btnPrev.Enabled = _currentPage <> MinPage
         btnNext.Enabled = _currentPage <> MaxPage
         btnLast.Enabled = _currentPage <> MaxPage
     End Sub
@@ -123,7 +123,7 @@ Public Class TEBSTabFrm
                                                        ' response, so a failed read keeps what was shown.
                                                        _transactionData.Clear()
                                                        _transactionData.AddRange(ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.TEBSTransactionData)
-                                                       _currentPage = 1
+                                                       _currentPage = MinPage
                                                        ucwait.SetMessage("Data  collection  complete")
                                                    Else
                                                        ucwait.SetMessage("Data could not be collected")
