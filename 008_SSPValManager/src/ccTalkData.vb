@@ -142,7 +142,7 @@ Public Class ccTalkData
     End Sub
 
     Public Sub RefreshTableWithDeviceDataset()
-        RefreshCCTPreviousTable()
+        RefreshCCTPreviewTable()
 
         ' The flag is reset each time a device dataset is set, so the settings grid is filled once
         ' per dataset. Rebuilds after an edit refresh the preview but not the settings.
@@ -172,7 +172,7 @@ Public Class ccTalkData
         Next
     End Sub
 
-    Private Sub RefreshCCTPreviousTable()
+    Private Sub RefreshCCTPreviewTable()
         ' The preview is cleared on every refresh, unlike the settings grid on this path.
         dgvccTalkPreview.Rows.Clear()
         For Each channelData As ChannelData In _deviceDataset.ChannelData
