@@ -417,16 +417,14 @@ Public Class ccTalkData
     Private Sub ccTalkSettingsDataGridView_CellValidating(ByVal sender As Object, ByVal e As DataGridViewCellValidatingEventArgs) Handles dgvccTalkSettings.CellValidating
         'check range vals too
         If e.ColumnIndex = 1 And (Not IsNothing(dgvccTalkSettings.EditingControl)) Then
-            Dim tempStrVar As String = dgvccTalkSettings.EditingControl.Text
             Dim tempVal As UInt16 = 0
-            If Not UInt16.TryParse(tempStrVar, tempVal) Then
+            If Not UInt16.TryParse(dgvccTalkSettings.EditingControl.Text, tempVal) Then
                 MessageBox.Show(Me, "Multiplier value entered is out of range." & Environment.NewLine & "Please enter a new value!", "Out of range value", MessageBoxButtons.OK)
                 dgvccTalkSettings.EditingControl.Text = dgvccTalkSettings.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
             End If
         ElseIf e.ColumnIndex = 2 And (Not IsNothing(dgvccTalkSettings.EditingControl)) Then
-            Dim tempStrVar As String = dgvccTalkSettings.EditingControl.Text
             Dim tempVal As Byte = 0
-            If Not Byte.TryParse(tempStrVar, tempVal) Then
+            If Not Byte.TryParse(dgvccTalkSettings.EditingControl.Text, tempVal) Then
                 MessageBox.Show(Me, "Decimal place entered is out of range." & Environment.NewLine & " Please enter a new value!", "Out of range value", MessageBoxButtons.OK)
                 dgvccTalkSettings.EditingControl.Text = dgvccTalkSettings.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
             End If
