@@ -154,22 +154,22 @@ Public Class ScanDevicesFrm
         Dim connectResult As SharedEnums.DEVICECONNECT_FAILREASON
         _isScanning = True
 
-        For Each p In ports
-            For Each a In addresses
-                For Each b In baudRates
-                    UpdateLog(String.Format("Connecting..." & vbNewLine & "Port: {0}" & vbNewLine & "Address: {1}", p, a))
+        For Each port In ports
+            For Each address In addresses
+                For Each baudRate In baudRates
+                    UpdateLog(String.Format("Connecting..." & vbNewLine & "Port: {0}" & vbNewLine & "Address: {1}", port, address))
 
                     ' Address text must convert to a byte (0–255) and baud text to Int32, or
                     ' Convert throws on this thread.
-                    connectResult = VMGlobals.gDeviceSystem.ConnectToDevice(VMGlobals.APP_LOCATION, p, Convert.ToByte(a), Convert.ToInt32(b), My.Settings.hostESSPKey)
+                    connectResult = VMGlobals.gDeviceSystem.ConnectToDevice(VMGlobals.APP_LOCATION, port, Convert.ToByte(address), Convert.ToInt32(baudRate), My.Settings.hostESSPKey)
                     If VMGlobals.gDeviceSystem.CancelAddDevice Then Exit For
 
                     Select Case connectResult
                         Case SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS, SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION
                             UpdateLog(String.Format("Device found: {0}", VMGlobals.gDeviceSystem.AttachedDevice.DeviceName))
-                            My.Settings.lastConnectedPort = p
-                            My.Settings.lastConnectedAddress = a
-                            My.Settings.lastConnectedBaud = b
+                            My.Settings.lastConnectedPort = port
+                            My.Settings.lastConnectedAddress = address
+                            My.Settings.lastConnectedBaud = baudRate
 
                             Exit For
 
@@ -178,14 +178,14 @@ Public Class ScanDevicesFrm
                             ' success checks below also stop the address and port loops.
                             connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION
                             UpdateLog(String.Format("Limited device found: {0}", VMGlobals.gDeviceSystem.AttachedDevice.DeviceName))
-                            My.Settings.lastConnectedPort = p
-                            My.Settings.lastConnectedAddress = a
-                            My.Settings.lastConnectedBaud = b
+                            My.Settings.lastConnectedPort = port
+                            My.Settings.lastConnectedAddress = address
+                            My.Settings.lastConnectedBaud = baudRate
 
                             Exit For
 
                         Case SharedEnums.DEVICECONNECT_FAILREASON.TEST_FAILED, SharedEnums.DEVICECONNECT_FAILREASON.UNABLETO_OPENPORT
-                            UpdateLog(String.Format("No Device found on port {0}", p))
+                            UpdateLog(String.Format("No Device found on port {0}", port))
 
                     End Select
 
