@@ -21,7 +21,7 @@ Public Class OptionsTabFunctions
         Dim cc As String
         Dim cs As New ContextMenuStrip()
         Dim tmp As String = String.Copy(value)
-        Dim td() As String = value.Split(CType(",", Char))
+        Dim td() As String = value.Split(","c)
         Dim chFound As Boolean
         ' Always builds 16 items. Channels above HighestChannel are labelled "Not Used" but can
         ' still be checked. For example, with value "2,5" and HighestChannel 4, items 1-4 show
