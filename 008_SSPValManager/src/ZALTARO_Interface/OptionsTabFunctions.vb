@@ -104,7 +104,7 @@ Public Class OptionsTabFunctions
         Return eSSPKeySetSuccess
     End Function
 
-    Public Function SendOptions2() As Boolean
+    Public Function SendOptionChanges() As Boolean
 
         Try
             Dim giorsp As SharedEnumsComs.SSP_COMMAND_RESPONSE
@@ -133,7 +133,7 @@ Public Class OptionsTabFunctions
     ''' The result is True only when the key change ran and succeeded, so it is False whenever
     ''' changeSSPRequired is False.
     ''' </summary>
-    Public Function SendOptions3(ByVal UI_ESSPKey As String, ByVal interfaceName2chg2 As String, ByVal doInterfaceChange As Boolean, ByVal changeSSPRequired As Boolean) As Boolean
+    Public Function ChangeInterfaceKeyAndReset(ByVal UI_ESSPKey As String, ByVal newInterfaceName As String, ByVal doInterfaceChange As Boolean, ByVal changeSSPRequired As Boolean) As Boolean
         Dim sendOptionsSuccessful As Boolean = False
         Try
             Dim device As DLLDevice.SSPDevice = VMGlobals.gDeviceSystem.AttachedDevice.Device
@@ -141,13 +141,13 @@ Public Class OptionsTabFunctions
             ' Once the interface change has been sent, the steps below carry on whatever it
             ' returned.
             If doInterfaceChange = True Then
-                ChangeInterface(interfaceName2chg2)
+                ChangeInterface(newInterfaceName)
                 System.Threading.Thread.Sleep(1000)
 
             End If
             If changeSSPRequired = True Then
                 sendOptionsSuccessful = ChangeESSPKey(VMGlobals.gDeviceSystem.AttachedDevice.Device, UI_ESSPKey)
-                If (doInterfaceChange = True) AndAlso (interfaceName2chg2 <> "SSP") Then
+                If (doInterfaceChange = True) AndAlso (newInterfaceName <> "SSP") Then
                     MessageBox.Show("Important Warning:" & vbCrLf & vbCrLf _
                                     & "You have changed the Fixed eSSP Key of the device.", "eSSP Key Change", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
@@ -157,7 +157,7 @@ Public Class OptionsTabFunctions
             ' After a switch to a non-SSP interface, the device is reported as disconnected
             ' instead of being reconnected.
             If doInterfaceChange = True Then
-                If interfaceName2chg2 <> "SSP" Then
+                If newInterfaceName <> "SSP" Then
                     OnDisconnectedDevice()
                     ' This returns sendOptionsSuccessful, the result of the key change.
                     ' No e_ReEnableButtons is raised on this path.
@@ -198,30 +198,30 @@ Public Class OptionsTabFunctions
     End Function
 
     ''' <summary>
-    ''' Applies the options tab: the options and ccTalk keys are written (SendOptions2); then, with
+    ''' Applies the options tab: the options and ccTalk keys are written (SendOptionChanges); then, with
     ''' restart or a changed eSSP key, the device takes the interface ticked on the tab (with
-    ''' restart), the new key, is reset and, in SSP, reconnected (SendOptions3).
+    ''' restart), the new key, is reset and, in SSP, reconnected (ChangeInterfaceKeyAndReset).
     ''' </summary>
     Public Sub ChangeSelectedInterfaceAttemptReset(ByVal interfaceName As String, ByVal restart As Boolean, Optional ByVal eSSPKey As String = Nothing)
-        If Not SendOptions2() Then Return
+        If Not SendOptionChanges() Then Return
         Dim keyChanged As Boolean = eSSPKey IsNot Nothing AndAlso eSSPKey <> VMGlobals.gDeviceSystem.AttachedDevice.Device.NewKeys.GetSSPDeviceKey().Replace("-", "")
         If restart OrElse keyChanged Then
-            If SendOptions3(eSSPKey, interfaceName, restart, keyChanged) Then OneSSPKeySetSuccess()
+            If ChangeInterfaceKeyAndReset(eSSPKey, interfaceName, restart, keyChanged) Then OneSSPKeySetSuccess()
         Else
             OnOptionsSetSuccess()
         End If
     End Sub
 
     Private _lastInterfaceName As String
-    Public Sub ChangeInterface(ByVal interfaceName2chg2 As String)
+    Public Sub ChangeInterface(ByVal newInterfaceName As String)
 
         Dim generr As SharedEnumsComs.SSP_COMMAND_RESPONSE
-        generr = VMGlobals.gDeviceSystem.AttachedDevice.Device.SetInterface(interfaceName2chg2)
+        generr = VMGlobals.gDeviceSystem.AttachedDevice.Device.SetInterface(newInterfaceName)
 
         If generr = SSP_COMMAND_RESPONSE.OK Then
             ' IsInSSP is cleared only when the device accepted a switch away from SSP.
-            If interfaceName2chg2 <> "SSP" Then
-                MessageBox.Show(String.Format("Options set successfully and validator interface changed. Device will restart in {0}.", interfaceName2chg2), _
+            If newInterfaceName <> "SSP" Then
+                MessageBox.Show(String.Format("Options set successfully and validator interface changed. Device will restart in {0}.", newInterfaceName), _
                                 "Interface Changed", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 VMGlobals.gDeviceSystem.AttachedDevice.IsInSSP = False
             End If
