@@ -241,11 +241,9 @@ Namespace ZALTARO_Interface
         Public Sub GenerateFile()
             If File.Exists(_fileLocation) Then
                 If _fgMasterFileLocation <> "" Then
-                    Dim myUpdateFile As UpdateFile = New UpdateFile(_fileLocation, _fgMasterFileLocation)
-                    Me.CreateFromFile(myUpdateFile)
+                    Me.CreateFromFile(New UpdateFile(_fileLocation, _fgMasterFileLocation))
                 Else
-                    Dim myUpdateFile As UpdateFile = New UpdateFile(_fileLocation)
-                    Me.CreateFromFile(myUpdateFile)
+                    Me.CreateFromFile(New UpdateFile(_fileLocation))
                 End If
             End If
         End Sub
@@ -256,8 +254,7 @@ Namespace ZALTARO_Interface
         ''' </summary>
         Public Sub GenerateFile(inFileLocation As String)
             If File.Exists(inFileLocation) Then
-                Dim myUpdateFile As UpdateFile = New UpdateFile(inFileLocation)
-                Me.CreateFromFile(myUpdateFile)
+                Me.CreateFromFile(New UpdateFile(inFileLocation))
             End If
         End Sub
 
