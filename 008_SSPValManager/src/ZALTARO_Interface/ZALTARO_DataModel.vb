@@ -320,7 +320,7 @@ Namespace ZALTARO_Interface
         ''' Nothing.
         ''' </summary>
         Private Function BuildStringFromArray(array As String(), separator As String) As String
-            Dim tempString As String = ""
+            Dim joined As String = ""
             Dim currenciesAdded As New List(Of String)
             Dim first As Boolean = True
 
@@ -337,11 +337,11 @@ Namespace ZALTARO_Interface
 
                 ' The separator goes before every item except the first, so there is never a
                 ' leading or trailing separator.
-                tempString &= If(first, "", separator) & item
+                joined &= If(first, "", separator) & item
                 first = False
             Next
 
-            Return tempString
+            Return joined
         End Function
 #End Region
     End Class
