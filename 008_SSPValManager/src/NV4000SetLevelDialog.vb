@@ -38,24 +38,24 @@ Public Class NV4000SetLevelDialog
 #End Region
 
     Private Sub BuildDenominationLevels()
-        Dim tempDenominationLevels As New List(Of DenominationLevel)
+        Dim levels As New List(Of DenominationLevel)
 
         With VMGlobals.gDeviceSystem.AttachedDevice.Device
             ' Index i must address the same channel in ChannelCodes, ChannelValues, Route and
             ' StoredLevel. If HighestChannel is 0 the loop never runs and the grid is empty.
             For i = 0 To (.DeviceDataset.HighestChannel - 1)
 
-                Dim tempCountryCode As String = .DeviceDataset.ChannelCodes(i)
-                Dim tempDenomination As Integer = .DeviceDataset.ChannelValues(i)
+                Dim countryCode As String = .DeviceDataset.ChannelCodes(i)
+                Dim channelValue As Integer = .DeviceDataset.ChannelValues(i)
 
                 'Format the denomination string
-                Dim tempDenominationString As String = _
-                    ISOCurrency.CurrencyInfo.FormatDenomination(tempCountryCode, tempDenomination)
+                Dim denominationText As String = _
+                    ISOCurrency.CurrencyInfo.FormatDenomination(countryCode, channelValue)
 
-                tempDenominationLevels.Add(New DenominationLevel(tempDenominationString, _
-                                                                 tempCountryCode, _
-                                                                 .Route(i), _
-                                                                 .StoredLevel(i)))
+                levels.Add(New DenominationLevel(denominationText, _
+                                                 countryCode, _
+                                                 .Route(i), _
+                                                 .StoredLevel(i)))
             Next
         End With
 
@@ -64,7 +64,7 @@ Public Class NV4000SetLevelDialog
         _denominationLevels = New BindingList(Of DenominationLevel)()
 
         'Add the denominations in order
-        For Each denom In tempDenominationLevels
+        For Each denom In levels
             _denominationLevels.Add(denom)
         Next
 
