@@ -100,8 +100,7 @@ Public Class PrileLia
         If requestMade = True Then
             requestTimeout.Stop()
 
-            Dim newSversionResponse As String = _dataStreamReader.ReadToEnd
-            Me._serverVersion = newSversionResponse.TrimEnd(ControlChars.CrLf)
+            Me._serverVersion = _dataStreamReader.ReadToEnd().TrimEnd(ControlChars.CrLf)
 
             _isUpdateAvailable = False
 
@@ -142,8 +141,7 @@ Public Class PrileLia
     Public Function GetReplyAndTrim(sourceLocation As String) As String
         Dim response As String = ""
         If DoSetupRequest(sourceLocation) = True Then
-            Dim newSversionResponse As String = _dataStreamReader.ReadToEnd
-            response = newSversionResponse.TrimEnd(ControlChars.CrLf)
+            response = _dataStreamReader.ReadToEnd().TrimEnd(ControlChars.CrLf)
         End If
         CloseRequest()
         Return response
@@ -183,8 +181,7 @@ Public Class PrileLia
             VerifyDestinationFilePath(destinationDirectory) = True Then
 
             If DoSetupRequest(serverURI) = True Then
-                Dim replyURI As String = _dataStreamReader.ReadToEnd
-                Dim responseURI As String = replyURI.TrimEnd(ControlChars.CrLf)
+                Dim responseURI As String = _dataStreamReader.ReadToEnd().TrimEnd(ControlChars.CrLf)
 
                 If responseURI = NoUpdateMessage Then
                 Else
