@@ -29,9 +29,7 @@ Public Class Database
     Public Shared Function ChangeCurrencyName(cinfo As CurrencyInfo, newName As String) As Boolean
         Dim result As Boolean = False
         If _data.ContainsKey(cinfo.ThreeLetterCode) Then
-            Dim myCInfo As CurrencyInfo
-            myCInfo = _data.Item(cinfo.ThreeLetterCode)
-            myCInfo.FullName = newName
+            _data.Item(cinfo.ThreeLetterCode).FullName = newName
             result = True
         End If
         Return result
@@ -257,9 +255,7 @@ Public Class Database
     ''' </summary>
     Friend Shared Sub AddNew(ByVal fullName As String, ByVal threeLetter As String, ByVal twoLetter As String, exponent As Integer, Optional isISOStandard As Boolean = True)
         If Not _data.ContainsKey(threeLetter) Then
-            Dim newInfo As CurrencyInfo
-            newInfo = New CurrencyInfo(fullName, threeLetter, twoLetter, exponent, isISOStandard)
-            _data.Add(threeLetter, newInfo)
+            _data.Add(threeLetter, New CurrencyInfo(fullName, threeLetter, twoLetter, exponent, isISOStandard))
         End If
     End Sub
     ''' <summary>
@@ -268,9 +264,7 @@ Public Class Database
     ''' </summary>
     Friend Shared Sub AddNew(ByVal fullName As String, ByVal threeLetter As String, ByVal twoLetter As String, exponent As Integer, radix As String, separator As String, Optional isISOStandard As Boolean = True)
         If Not _data.ContainsKey(threeLetter) Then
-            Dim newInfo As CurrencyInfo
-            newInfo = New CurrencyInfo(fullName, threeLetter, twoLetter, exponent, isISOStandard, radix, separator)
-            _data.Add(threeLetter, newInfo)
+            _data.Add(threeLetter, New CurrencyInfo(fullName, threeLetter, twoLetter, exponent, isISOStandard, radix, separator))
         End If
     End Sub
 End Class
