@@ -24,7 +24,7 @@ Module ChecksumTools
     If p_Length = 0 Then Return p_Checksum
     For i As UInt32 = p_StartIndex To p_StartIndex + p_Length - 1
       ' Each byte is folded into the high byte before its eight shift steps.
-      p_Checksum = p_Checksum Xor CType(CType(p_Array(i), UInt16) << 8, UInt16)
+      p_Checksum = p_Checksum Xor (CType(p_Array(i), UInt16) << 8)
       For j As Integer = 0 To 7
         If ((p_Checksum And &H8000US) <> 0) Then
           p_Checksum = (p_Checksum << 1) Xor &H8005US
