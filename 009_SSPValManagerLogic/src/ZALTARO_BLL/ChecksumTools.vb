@@ -46,8 +46,7 @@ Module ChecksumTools
   ''' <returns>Calculated CRC for the block.</returns>
   Public Function CalculateChecksum(p_List As List(Of Byte), p_StartIndex As UInt32, p_Length As UInteger, Optional p_Seed As UInt16 = CHECKSUM_SEED_DEFAULT) As UInt16
     ' Copies the list to an array, so the same range rules apply to the list.
-    Dim p_Array As Byte() = p_List.ToArray()
-    Return CalculateChecksum(p_Array, p_StartIndex, p_Length, p_Seed)
+    Return CalculateChecksum(p_List.ToArray(), p_StartIndex, p_Length, p_Seed)
   End Function
 
 #End Region
