@@ -176,8 +176,7 @@ Namespace ZALTARO_BLL
                     "If this issue continues contact VTX Support at mailto:support@vtx.example?subject=Validator Manager Error, RAM_CHECKSUM_FAIL"
 
                 Case DOWNLOAD_STATUS_ENUM.RAM_CHECKSUM_TIMEOUT
-                    Dim errorDetails As String = "Please reset the device and attempt to re-load into programming mode. Should this error persist please contact VTX for support."
-                    Return errorDetails
+                    Return "Please reset the device and attempt to re-load into programming mode. Should this error persist please contact VTX for support."
 
 
                 Case DOWNLOAD_STATUS_ENUM.RAM_FILE_UPDATE
@@ -195,10 +194,8 @@ Namespace ZALTARO_BLL
 
                 Case DOWNLOAD_STATUS_ENUM.UPDATE_CODE_TIMEOUT
 
-                    Dim errorDetails As String = "Device took too long to respond to the start programming code. " & _
+                    Return "Device took too long to respond to the start programming code. " & _
                     "Please reset the device and attempt to re-load into programming mode. Should this error persist please contact VTX for support."
-
-                    Return errorDetails
 
 
                 Case DOWNLOAD_STATUS_ENUM.UPDATE_HEADER_FAIL
@@ -207,11 +204,9 @@ Namespace ZALTARO_BLL
 
                 Case DOWNLOAD_STATUS_ENUM.UPDATE_HEADER_TIMEOUT
 
-                    Dim errorDetails As String = "Device took too long to respond to the header data (software gives 1 second - unless something is wrong, " & _
+                    Return "Device took too long to respond to the header data (software gives 1 second - unless something is wrong, " & _
                     "this should be almost instant). " & Environment.NewLine & _
                     "Please reset the device and attempt to re-load into programming mode. Should this error persist please contact VTX for support."
-
-                    Return errorDetails
 
 
                 Case DOWNLOAD_STATUS_ENUM.UPDATE_SECTION_CHECKSUM_FAIL
