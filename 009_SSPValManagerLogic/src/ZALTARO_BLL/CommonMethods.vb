@@ -507,8 +507,8 @@ Namespace ZALTARO_BLL
         ''' Determines if the device is a printer
         ''' </summary>
         ''' <returns>True or False</returns>
-        Public Shared Function IsPrinter(ByVal deviceCode As DEVICE_CODE, Optional ByVal printer2L8k As ISPRINTER? = Nothing) As Boolean
-            Return UtilsDLL.Is_Printer(deviceCode, printer2L8k)
+        Public Shared Function IsPrinter(ByVal deviceCode As DEVICE_CODE, Optional ByVal printer2Look As ISPRINTER? = Nothing) As Boolean
+            Return UtilsDLL.Is_Printer(deviceCode, printer2Look)
         End Function
 
         ''' <summary>
