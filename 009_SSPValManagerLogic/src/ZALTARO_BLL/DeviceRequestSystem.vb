@@ -76,8 +76,7 @@ Friend Class DeviceRequestSystem
 
     SyncLock _syncRoot
     If _requests.Count > 0 Then
-      Dim currentRequest = _requests.Dequeue()
-      Dim requestAction = currentRequest.Item2
+      Dim requestAction = _requests.Dequeue().Item2
 
       Dim actionThread = New Threading.Thread(
         Sub()
