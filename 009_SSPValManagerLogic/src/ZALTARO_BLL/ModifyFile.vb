@@ -592,7 +592,7 @@ Public Class ModifyFile
 
         For i = 0 To 2
             ' Three bytes at 38 to 40, most significant first. Example: 00 01 F4 gives 500.
-            m_SSPDenominationMulti += (CDbl(m_FileDataCopy(m_StartOfDataset + 38 + (2 - i))) * CDbl(2 ^ (i * 8)))
+            m_SSPDenominationMulti += (CDbl(m_FileDataCopy(m_StartOfDataset + 38 + (2 - i))) * (2 ^ (i * 8)))
         Next
 
 
@@ -659,7 +659,7 @@ Public Class ModifyFile
         For i = 0 To 1
             ' Byte 228 is the high byte. Example: 01 02 gives 258. The multiplier read just below
             ' is little-endian by contrast.
-            m_MdbCountryCode += CDbl(m_FileDataCopy(m_StartOfDataset + 228 + (1 - i))) * CDbl(2 ^ (i * 8))
+            m_MdbCountryCode += CDbl(m_FileDataCopy(m_StartOfDataset + 228 + (1 - i))) * (2 ^ (i * 8))
         Next
 
         m_MdbValueMultiplier = BitConverter.ToUInt16(m_FileDataCopy, m_StartOfDataset + 230)
@@ -1177,7 +1177,7 @@ Public Class ModifyFile
     Public Sub ChecksumifyModdedData()
 
         'Calculate checksum Dataset
-        Dim seed = CType(UInt16.MaxValue, UInt16)
+        Dim seed = UInt16.MaxValue
         ' The length comes from bytes 1 and 2. The checksum covers byte 5 to the end and goes
         ' little-endian into bytes 3 and 4.
         Dim DatasetLength = BitConverter.ToUInt16(m_ModdedFileDataCopy, m_StartOfDataset + 1)
