@@ -197,9 +197,9 @@ Public Class ModifyFile
         Dim FS As FileStream
         ' The RAM file is looked up under res in the application directory. If it is missing, the
         ' method returns False before any device traffic.
-        Dim tempfileName = "res\" & BLLUtils.GetRAM_fileName(attachedDevice.Device, True)
-        If File.Exists(AppDomain.CurrentDomain.BaseDirectory() & tempfileName) Then
-            FS = New FileStream(AppDomain.CurrentDomain.BaseDirectory() & tempfileName, FileMode.Open)
+        Dim ramFileName = "res\" & BLLUtils.GetRAM_fileName(attachedDevice.Device, True)
+        If File.Exists(AppDomain.CurrentDomain.BaseDirectory() & ramFileName) Then
+            FS = New FileStream(AppDomain.CurrentDomain.BaseDirectory() & ramFileName, FileMode.Open)
             ReDim RamUpdateData(0 To FS.Length - 1)
             FS.Read(RamUpdateData, 0, FS.Length)
             FS.Close()
@@ -371,12 +371,12 @@ Public Class ModifyFile
         Next
 
 
-        Dim datasetInterrestEEpromAddress As UInt32
+        Dim datasetEEpromOffset As UInt32
         ' Bytes 7 to 10 of the core interface block hold the dataset offset relative to the EEPROM
         ' base address, not an absolute address.
-        datasetInterrestEEpromAddress = BitConverter.ToUInt32(coreintInfo, 7)
+        datasetEEpromOffset = BitConverter.ToUInt32(coreintInfo, 7)
 
-        Dim datasetEEpromAddress = EEPromAddress + datasetInterrestEEpromAddress
+        Dim datasetEEpromAddress = EEPromAddress + datasetEEpromOffset
 
         Dim datasetInfo(128 - 1) As Byte
         'setup the final commands to run (dataset version and eeprom address
@@ -772,15 +772,15 @@ Public Class ModifyFile
         m_ModdedFileDataCopy(m_StartOfDataset + 58 + p_CurPos) = 2
 
         ' Retags the matching quick test line so pulses and inhibit stay with the moved channel.
-        Dim numchans1 As Integer = m_FileDataCopy(m_StartOfDataset + 19)
+        Dim numchans As Integer = m_FileDataCopy(m_StartOfDataset + 19)
         'Now the start of that coin data...
-        Dim StartOfQuickTestData1 As UInt32 = m_StartOfQuickTest + 5
-        Dim SizeOfQTLines1 As UInt16 = BitConverter.ToUInt16(m_ModdedFileDataCopy, m_StartOfQuickTest + 3)
+        Dim StartOfQuickTestData As UInt32 = m_StartOfQuickTest + 5
+        Dim SizeOfQTLines As UInt16 = BitConverter.ToUInt16(m_ModdedFileDataCopy, m_StartOfQuickTest + 3)
 
         'Now the additional bytes are..
-        Dim AdditionalBytesAddress1 As Int64 = StartOfQuickTestData1 + ((numchans1 - 1) * SizeOfQTLines1)
+        Dim AdditionalBytesAddress As Int64 = StartOfQuickTestData + ((numchans - 1) * SizeOfQTLines)
 
-        For c = StartOfQuickTestData1 To AdditionalBytesAddress1 Step SizeOfQTLines1
+        For c = StartOfQuickTestData To AdditionalBytesAddress Step SizeOfQTLines
             If m_ModdedFileDataCopy(c + 14) = p_CurPos + 1 Then
                 m_ModdedFileDataCopy(c + 14) = p_NewPos + 1
             End If
@@ -1204,8 +1204,8 @@ Public Class ModifyFile
 
 
         'Calculate EEPROM Checksum here
-        Dim eepromlegnth = BitConverter.ToUInt16(m_ModdedFileDataCopy, m_StartOfEEPROM + 1)
-        checksum = ChecksumTools.CalculateChecksum(m_ModdedFileDataCopy, m_StartOfEEPROM + 5, eepromlegnth - 6, seed)
+        Dim eepromLength = BitConverter.ToUInt16(m_ModdedFileDataCopy, m_StartOfEEPROM + 1)
+        checksum = ChecksumTools.CalculateChecksum(m_ModdedFileDataCopy, m_StartOfEEPROM + 5, eepromLength - 6, seed)
 
         m_ModdedFileDataCopy(m_StartOfEEPROM + 3) = BitConverter.GetBytes(checksum)(0)
         m_ModdedFileDataCopy(m_StartOfEEPROM + 4) = BitConverter.GetBytes(checksum)(1)
