@@ -377,9 +377,7 @@ Namespace ZALTARO_BLL
                             ' by the current Channel number, so a renumbered channel writes the
                             ' slot of its new number. Slots owned by no channel keep the bytes
                             ' that were read.
-                            Dim CCTValString As String = ch.GetCCTString
-
-                            offsetVal = Encoding.ASCII.GetBytes(CCTValString)
+                            offsetVal = Encoding.ASCII.GetBytes(ch.GetCCTString)
                             For cK As Integer = 0 To 6
                                 _datasetConfig(106 + ((cJ - 1) * 7) + cK) = offsetVal(cK)
                             Next
