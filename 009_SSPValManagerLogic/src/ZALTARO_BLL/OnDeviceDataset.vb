@@ -428,10 +428,10 @@ Namespace ZALTARO_BLL
 
             ' Must run after every field write above. The checksum covers the data from byte 5 and
             ' is stored little-endian in bytes 3 to 4.
-            Dim ibChecksumPosition As UInt16 = ChecksumTools.CalculateChecksum(_datasetConfig, 5, _datasetConfigSize - 5, UInt16.MaxValue)
+            Dim datasetChecksum As UInt16 = ChecksumTools.CalculateChecksum(_datasetConfig, 5, _datasetConfigSize - 5, UInt16.MaxValue)
 
-            _datasetConfig(3) = BitConverter.GetBytes(ibChecksumPosition)(0)
-            _datasetConfig(4) = BitConverter.GetBytes(ibChecksumPosition)(1)
+            _datasetConfig(3) = BitConverter.GetBytes(datasetChecksum)(0)
+            _datasetConfig(4) = BitConverter.GetBytes(datasetChecksum)(1)
 
         End Sub
 
