@@ -48,9 +48,9 @@ Public Class SSPDevInterface
       ' duplicates.
       For Each myOpt In devInterface.Options
         With myOpt
-          Dim options = New SSPDevInterfaceOption(.ProdOption_Name, .Type, .GetDefaultValue)
-          SSPDevInterfaceOption.Populate(options, myOpt)
-          localInterface.interface_Options.Add(options)
+          Dim interfaceOption = New SSPDevInterfaceOption(.ProdOption_Name, .Type, .GetDefaultValue)
+          SSPDevInterfaceOption.Populate(interfaceOption, myOpt)
+          localInterface.interface_Options.Add(interfaceOption)
         End With
       Next
     End If
