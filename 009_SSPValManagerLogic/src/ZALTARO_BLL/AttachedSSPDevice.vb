@@ -306,10 +306,10 @@ Public Class AttachedSSPDevice
       Dim realSer As UInt32 = 0
       Dim realProdCode As DEVICE_CODE = 0
 
-      Dim loadResult1 = .SendSSPCommand(SharedEnumsComs.SSP_COMMAND.GET_SERIAL_NUMBER)
+      Dim serialResult = .SendSSPCommand(SharedEnumsComs.SSP_COMMAND.GET_SERIAL_NUMBER)
       ' A Nothing result is replaced with a default pair, so the key check below runs instead of a
       ' null dereference.
-      Dim serialResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = If(loadResult1, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())())
+      Dim serialResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = If(serialResult, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())())
       ' If the command is not OK, realSer stays 0 and the comparison below decides the result.
       If serialResponse.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
         'serial value is big endian
@@ -322,8 +322,8 @@ Public Class AttachedSSPDevice
         'device has failed on us
       End If
 
-      Dim loadResult2 = .SendEXPANSIONCommand(SharedEnumsComs.SSP_EXP_COMMAND.GET_SENSOR_TYPE)
-      Dim productResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = If(loadResult2, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())())
+      Dim productResult = .SendEXPANSIONCommand(SharedEnumsComs.SSP_EXP_COMMAND.GET_SENSOR_TYPE)
+      Dim productResponse As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()) = If(productResult, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())())
 
       If productResponse.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK Then
         ' Only the first response byte is taken as the device code.
@@ -363,11 +363,11 @@ Public Class AttachedSSPDevice
         For i As Integer = 0 To item.Options.Count - 1
           Dim myOpt = item.Options(i)
           With myOpt
-            Dim options = New SSPDevInterfaceOption(.ProdOption_Name, .Type, .GetDefaultValue())
+            Dim interfaceOption = New SSPDevInterfaceOption(.ProdOption_Name, .Type, .GetDefaultValue())
             ' Overwrites the option's value and metadata from the device option, keeping the name
             ' and default given to the constructor.
-            SSPDevInterfaceOption.Populate(options, myOpt)
-            localInterface.interface_Options.Add(options)
+            SSPDevInterfaceOption.Populate(interfaceOption, myOpt)
+            localInterface.interface_Options.Add(interfaceOption)
           End With
         Next
         myList.Add(localInterface)
