@@ -139,10 +139,7 @@ Public Class SSPDeviceSystem
 
     'Check GetDeviceInfo command works
     Private Function GetDeviceInfo(ByVal device As DLLDevice.SSPDevice) As Boolean
-        Dim encryptRes As SharedEnumsComs.SSP_COMMAND_RESPONSE = SharedEnumsComs.SSP_COMMAND_RESPONSE.COMMAND_NOT_KNOWN
-        encryptRes = device.GetDeviceInfo()
-        Dim testConnectionSuccess As Boolean = (encryptRes = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK)
-        Return testConnectionSuccess
+        Return (device.GetDeviceInfo() = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK)
     End Function
 
     Public Function SetupDeviceLog(ByRef device As DLLDevice.SSPDevice, Optional ByVal isDevUpdate As Boolean = False) As Boolean
