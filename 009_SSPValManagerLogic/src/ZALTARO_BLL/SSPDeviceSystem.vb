@@ -242,7 +242,7 @@ Public Class SSPDeviceSystem
                 If returnEnum = Nothing Then
                     Dim unsupported As Boolean = False
 
-                    Dim encryptRes As SharedEnumsComs.SSP_COMMAND_RESPONSE = sspDevice.GetDeviceInfo()
+                    Dim deviceInfoRes As SharedEnumsComs.SSP_COMMAND_RESPONSE = sspDevice.GetDeviceInfo()
                     Dim encryptSupport As Boolean = TestWithEncryption(sspDevice)
 
                     ' These events fire before the info result is checked, so an unsupported
@@ -254,14 +254,14 @@ Public Class SSPDeviceSystem
                     End If
 
                     ' A bad-value reply counts as a supported device, the same as OK.
-                    If encryptRes = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK OrElse encryptRes = SharedEnumsComs.SSP_COMMAND_RESPONSE.PARAMETER_OUT_OF_RANGE Then
+                    If deviceInfoRes = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK OrElse deviceInfoRes = SharedEnumsComs.SSP_COMMAND_RESPONSE.PARAMETER_OUT_OF_RANGE Then
                         If encryptSupport Then
                             returnEnum = DEVICECONNECT_FAILREASON.SUCCESS
                         Else
                             returnEnum = DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION
                         End If
                     Else
-                        Console.WriteLine("Reason for unsupported Device Error message: " + encryptRes.ToString)
+                        Console.WriteLine("Reason for unsupported Device Error message: " + deviceInfoRes.ToString)
                         returnEnum = DEVICECONNECT_FAILREASON.UNSUPPORTED_DEVICE
 
                         RaiseEvent Inform_UnsupportedDevice(Me, New ScanDeviceEventArgs(sspDevice))
