@@ -129,8 +129,7 @@ Public Class DownloadHistory
             ' a, c].
             updatedFilePaths.Insert(0, filePath)
             If updatedFilePaths.Count > MaxFilePathsToStore Then
-                Dim toRemove = updatedFilePaths.Count - MaxFilePathsToStore
-                updatedFilePaths.RemoveRange(MaxFilePathsToStore, toRemove)
+                updatedFilePaths.RemoveRange(MaxFilePathsToStore, updatedFilePaths.Count - MaxFilePathsToStore)
             End If
 
             ' The history is rebuilt in its new order. Each add also saves the file.
