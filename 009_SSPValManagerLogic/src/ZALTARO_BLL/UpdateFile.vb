@@ -980,11 +980,9 @@ Namespace ZALTARO_BLL
         End Function
 
         Public Function HasUserModifiedData() As Boolean
-            Dim dataSetStart = Me.GetDatasetStartAddress()
-
             ' Byte +24 of the dataset is 255 once any edit method has run. ClearUserModifiedFlag
             ' resets it to 0.
-            If Me.m_ModdedFileDataCopy(dataSetStart + 24) = 255 Then Return True Else Return False
+            If Me.m_ModdedFileDataCopy(Me.GetDatasetStartAddress() + 24) = 255 Then Return True Else Return False
         End Function
 
         Public Function GetDatasetStartAddress() As Integer
@@ -1006,9 +1004,7 @@ Namespace ZALTARO_BLL
 
         Public Sub CreateFile(ByVal p_FileLocation As String)
             ' Set Type Var as BV1/CF1/ etc
-            Dim isLoaded As Boolean = LoadInFileData(p_FileLocation)
-
-            If isLoaded Then
+            If LoadInFileData(p_FileLocation) Then
                 m_FileExtension = System.IO.Path.GetExtension(p_FileLocation)
 
                 ' Only these extensions are loaded. Any other leaves _fileCreated False and
@@ -1246,13 +1242,11 @@ Namespace ZALTARO_BLL
         End Function
 
         Public Sub SetUserModifiedFlag()
-            Dim dataSetStart = Me.GetDatasetStartAddress()
-            m_ModdedFileDataCopy(dataSetStart + 24) = 255
+            m_ModdedFileDataCopy(Me.GetDatasetStartAddress() + 24) = 255
         End Sub
 
         Public Sub ClearUserModifiedFlag()
-            Dim dataSetStart = Me.GetDatasetStartAddress()
-            m_ModdedFileDataCopy(dataSetStart + 24) = 0
+            m_ModdedFileDataCopy(Me.GetDatasetStartAddress() + 24) = 0
         End Sub
 
         ''' <summary>
