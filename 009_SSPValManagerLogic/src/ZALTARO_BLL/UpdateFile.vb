@@ -483,13 +483,13 @@ Namespace ZALTARO_BLL
 
             ' Find out how many bytes to add to the chan array start
             ' to skip forward past all the preceeding datasets
-            Dim m_CCodeStartOffset_ As UInt32 = m_DenomsStartOffsetMAIN_COPY + BitConverter.ToUInt32(m_ModdedFileDataCopy, CInt(m_DenomsStartOffsetMAIN_COPY + 11))
+            Dim chanArrayStart As UInt32 = m_DenomsStartOffsetMAIN_COPY + BitConverter.ToUInt32(m_ModdedFileDataCopy, CInt(m_DenomsStartOffsetMAIN_COPY + 11))
 
             ' array start + dtstart len, to point to the first chan
-            Dim chanStartOff As UInt32 = m_CCodeStartOffset_ + 5
+            Dim chanStartOff As UInt32 = chanArrayStart + 5
             ' The record length is a little-endian UInt16 at array +3, and the first record begins
             ' at array +5.
-            Dim chanDataLen As UInt16 = BitConverter.ToUInt16(m_ModdedFileDataCopy, CInt(m_CCodeStartOffset_ + 3))
+            Dim chanDataLen As UInt16 = BitConverter.ToUInt16(m_ModdedFileDataCopy, CInt(chanArrayStart + 3))
 
             '--------------------------- PREPARE CHANNELS DATA ------------------------------
             For i As UInt32 = chanStartOff To (chanStartOff + ((nOfChans - 1) * chanDataLen)) Step chanDataLen
@@ -528,13 +528,13 @@ Namespace ZALTARO_BLL
 
             Else
                 ' No multiplier so four byte denomination
-                Dim m_DenomsCcodeStartOffset As UInt32 = (m_DenomsStartOffsetMAIN_COPY + 255 + 80 + 216 + 12 + 48)
+                Dim m_DenomsOffsetMult As UInt32 = (m_DenomsStartOffsetMAIN_COPY + 255 + 80 + 216 + 12 + 48)
                 ' Without a multiplier the value is stored as four little-endian bytes at +611 +
                 ' position * 4. For example, 500 is stored as F4 01 00 00.
                 Dim newVal As Byte() = BitConverter.GetBytes(p_Value)
 
                 For i As Integer = 0 To 3
-                    m_ModdedFileDataCopy(CInt(m_DenomsCcodeStartOffset + (p_Position * 4) + i)) = newVal(i)
+                    m_ModdedFileDataCopy(CInt(m_DenomsOffsetMult + (p_Position * 4) + i)) = newVal(i)
                 Next
             End If
 
@@ -564,11 +564,11 @@ Namespace ZALTARO_BLL
 
             ' Find out how many bytes to add to the chan array start
             ' to skip forward past all the preceeding datasets
-            Dim ccodeStartOffset As UInt32 = DenomsStartOffset + BitConverter.ToUInt32(m_ModdedFileDataCopy, CInt(DenomsStartOffset + 11))
+            Dim chanArrayStart As UInt32 = DenomsStartOffset + BitConverter.ToUInt32(m_ModdedFileDataCopy, CInt(DenomsStartOffset + 11))
 
             ' array start + dtstart len, to point to the first chan
-            Dim chanStartOff As UInt32 = ccodeStartOffset + 5
-            Dim chanDataLen As UInt16 = BitConverter.ToUInt16(m_ModdedFileDataCopy, CInt(ccodeStartOffset + 3))
+            Dim chanStartOff As UInt32 = chanArrayStart + 5
+            Dim chanDataLen As UInt16 = BitConverter.ToUInt16(m_ModdedFileDataCopy, CInt(chanArrayStart + 3))
             Dim dataChanged As Boolean = False
 
             '--------------------------- PREPARE CHANNELS DATA ------------------------------
@@ -623,11 +623,11 @@ Namespace ZALTARO_BLL
 
             ' Find out how many bytes to add to the chan array start
             ' to skip forward past all the preceeding datasets
-            Dim ccodeStartOffset As UInt32 = DenomsStartOffset + BitConverter.ToUInt32(m_ModdedFileDataCopy, CInt(DenomsStartOffset + 11))
+            Dim chanArrayStart As UInt32 = DenomsStartOffset + BitConverter.ToUInt32(m_ModdedFileDataCopy, CInt(DenomsStartOffset + 11))
 
             ' array start + dtstart len, to point to the first chan
-            Dim chanStartOff As UInt32 = ccodeStartOffset + 5
-            Dim chanDataLen As UInt16 = BitConverter.ToUInt16(m_ModdedFileDataCopy, CInt(ccodeStartOffset + 3))
+            Dim chanStartOff As UInt32 = chanArrayStart + 5
+            Dim chanDataLen As UInt16 = BitConverter.ToUInt16(m_ModdedFileDataCopy, CInt(chanArrayStart + 3))
             Dim dataChanged As Boolean = False
 
             '--------------------------- PREPARE CHANNELS DATA ------------------------------
@@ -1121,11 +1121,11 @@ Namespace ZALTARO_BLL
 
                 ' Find out how many bytes to add to the chan array start
                 ' to skip forward past all the preceeding datasets
-                Dim ccodeStartOffset As UInt32 = DenomsStartOffset + BitConverter.ToUInt32(m_FileDataCopy, CInt(DenomsStartOffset + 11))
+                Dim chanArrayStart As UInt32 = DenomsStartOffset + BitConverter.ToUInt32(m_FileDataCopy, CInt(DenomsStartOffset + 11))
 
                 ' array start + dtstart len, to point to the first chan
-                Dim chanStartOff As UInt32 = ccodeStartOffset + 5
-                Dim chanDataLen As UInt16 = BitConverter.ToUInt16(m_FileDataCopy, CInt(ccodeStartOffset + 3))
+                Dim chanStartOff As UInt32 = chanArrayStart + 5
+                Dim chanDataLen As UInt16 = BitConverter.ToUInt16(m_FileDataCopy, CInt(chanArrayStart + 3))
 
                 ' First initialise channel values
                 For i As Integer = 0 To 23
@@ -1255,7 +1255,7 @@ Namespace ZALTARO_BLL
         ''' span from 0x80 to the end includes the bytes where the other checksums are stored.
         ''' </summary>
         Public Sub ChecksumifyModdedData()
-            Dim checksumMask As UInt16 = &HFFFF
+            Dim checksumSeed As UInt16 = &HFFFF
 
             Dim DenomsStartOffsetMAIN As UInt32 = 0
 
@@ -1267,7 +1267,7 @@ Namespace ZALTARO_BLL
             Dim datasetsLenght As UInt16 = BitConverter.ToUInt16(m_ModdedFileDataCopy, CInt(DenomsStartOffsetMAIN + 1))
 
             ' update dataset checksum in file data
-            Dim newChecksum As UInt16 = ChecksumTools.CalculateChecksum(m_ModdedFileDataCopy, CType(DenomsStartOffsetMAIN + 5, UInt32), CType(datasetsLenght - 5, UInt32), checksumMask)
+            Dim newChecksum As UInt16 = ChecksumTools.CalculateChecksum(m_ModdedFileDataCopy, CType(DenomsStartOffsetMAIN + 5, UInt32), CType(datasetsLenght - 5, UInt32), checksumSeed)
             m_ModdedFileDataCopy(CInt(DenomsStartOffsetMAIN + 3)) = BitConverter.GetBytes(newChecksum)(0)
             m_ModdedFileDataCopy(CInt(DenomsStartOffsetMAIN + 4)) = BitConverter.GetBytes(newChecksum)(1)
 
@@ -1281,10 +1281,10 @@ Namespace ZALTARO_BLL
             For i As UInt32 = DatStart To (DatStart + ((nOfChans - 1) * datalen)) Step datalen
                 ' Each channel record starts with its own 2-byte checksum over the rest of the
                 ' record. With a record length of 32, it covers 30 bytes from i + 2.
-                Dim newChecksum2 As UInt16 = ChecksumTools.CalculateChecksum(m_ModdedFileDataCopy, CType(i + 2, UInt32), CType(datalen - 2, UInt32), checksumMask)
+                Dim newRecordChecksum As UInt16 = ChecksumTools.CalculateChecksum(m_ModdedFileDataCopy, CType(i + 2, UInt32), CType(datalen - 2, UInt32), checksumSeed)
 
-                m_ModdedFileDataCopy(CInt(i)) = BitConverter.GetBytes(newChecksum2)(0)
-                m_ModdedFileDataCopy(CInt(i + 1)) = BitConverter.GetBytes(newChecksum2)(1)
+                m_ModdedFileDataCopy(CInt(i)) = BitConverter.GetBytes(newRecordChecksum)(0)
+                m_ModdedFileDataCopy(CInt(i + 1)) = BitConverter.GetBytes(newRecordChecksum)(1)
 
             Next
 
@@ -1299,21 +1299,21 @@ Namespace ZALTARO_BLL
             Dim modDefaultDatasetLen As Byte = m_ModdedFileDataCopy(CInt(modDefaultDatasetChecksumPointer + 1))
             ' The defaults dataset length is a single byte at +1. Its checksum covers length - 6
             ' bytes from +5 and is stored at +3..4.
-            Dim newChecksum4 As UInt16 = ChecksumTools.CalculateChecksum(m_ModdedFileDataCopy, CType(modDefaultDatasetChecksumPointer + 5, UInt32), CType(modDefaultDatasetLen - 6, UInt32), checksumMask)
+            Dim newDefaultsChecksum As UInt16 = ChecksumTools.CalculateChecksum(m_ModdedFileDataCopy, CType(modDefaultDatasetChecksumPointer + 5, UInt32), CType(modDefaultDatasetLen - 6, UInt32), checksumSeed)
             ' update checksum in modded data
-            m_ModdedFileDataCopy(CInt(modDefaultDatasetChecksumPointer + 3)) = BitConverter.GetBytes(newChecksum4)(0)
-            m_ModdedFileDataCopy(CInt(modDefaultDatasetChecksumPointer + 4)) = BitConverter.GetBytes(newChecksum4)(1)
+            m_ModdedFileDataCopy(CInt(modDefaultDatasetChecksumPointer + 3)) = BitConverter.GetBytes(newDefaultsChecksum)(0)
+            m_ModdedFileDataCopy(CInt(modDefaultDatasetChecksumPointer + 4)) = BitConverter.GetBytes(newDefaultsChecksum)(1)
 
             ' Now recalculate and update checksums
             Dim ModdedDataLen As UInt32 = m_ModdedFileDataCopy.Length
 
-            Dim newChecksum3 As UInt16
+            Dim newFileChecksum As UInt16
             ' The whole-file checksum covers everything from 0x80 to the end and is stored
             ' little-endian at bytes 27..28. For a 4096-byte file that is 3968 bytes.
-            newChecksum3 = ChecksumTools.CalculateChecksum(m_ModdedFileDataCopy, &H80, CType(ModdedDataLen - &H80, UInt32), checksumMask)
+            newFileChecksum = ChecksumTools.CalculateChecksum(m_ModdedFileDataCopy, &H80, CType(ModdedDataLen - &H80, UInt32), checksumSeed)
 
-            m_ModdedFileDataCopy(27) = BitConverter.GetBytes(newChecksum3)(0)
-            m_ModdedFileDataCopy(28) = BitConverter.GetBytes(newChecksum3)(1)
+            m_ModdedFileDataCopy(27) = BitConverter.GetBytes(newFileChecksum)(0)
+            m_ModdedFileDataCopy(28) = BitConverter.GetBytes(newFileChecksum)(1)
         End Sub
     End Class
 End Namespace
