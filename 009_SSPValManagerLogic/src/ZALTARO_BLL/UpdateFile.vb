@@ -1255,7 +1255,7 @@ Namespace ZALTARO_BLL
         ''' span from 0x80 to the end includes the bytes where the other checksums are stored.
         ''' </summary>
         Public Sub ChecksumifyModdedData()
-            Dim checksumSeed As UInt16 = &HFFFF
+            Dim checksumSeed As UInt16 = ChecksumTools.CHECKSUM_SEED_DEFAULT
 
             Dim DenomsStartOffsetMAIN As UInt32 = 0
 
