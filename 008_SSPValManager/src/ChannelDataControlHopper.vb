@@ -407,15 +407,15 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
 
         End If
 
+        ' The column shown for channel is found by the Tag that UpdateDisplay gives its host enable
+        ' button.
+        Dim controlList As List(Of Control) = _channelDataBottomHalf.Values.FirstOrDefault(Function(slot) slot(0).Visible AndAlso slot(0).Tag IsNot Nothing AndAlso CInt(slot(0).Tag) = channel)
+        If controlList Is Nothing Then Exit Sub
+        Dim button As Button = CType(controlList(0), Button)
+
         ' Flashes the host enable button with tick2 for 250 ms, then back to tick or cross. The
         ' wait runs on a background thread so the UI thread is not blocked.
         Dim displayDefaultImageEvent As New AutoResetEvent(False)
-
-        ' The control column is the channel's position within the displayed range.
-        Dim column As Integer = GetDisplayColumn(channel)
-        If column < 0 OrElse Not _channelDataBottomHalf.ContainsKey(column) Then displayDefaultImageEvent.Dispose() : Exit Sub
-        Dim controlList As List(Of Control) = (_channelDataBottomHalf(column))
-        Dim button As Button = CType(controlList(0), Button)
 
         Dim t As New System.Timers.Timer(250) With {.AutoReset = False}
         AddHandler t.Elapsed, Sub() displayDefaultImageEvent.Set()
@@ -436,29 +436,6 @@ Public Class ChannelDataControlHopper : Implements IRunTabChannelData
         highlightThread.Start()
 
     End Sub
-
-    Private Function GetDisplayColumn(channel As Integer) As Integer
-
-        Dim selected As String = cmbCountryFilter.SelectedItem
-        If selected Is Nothing Then Return -1
-
-        Dim country As String = selected.Substring(0, 3)
-        Dim indexes As String() = selected.Substring(7, selected.Length - 7).Split("-"c)
-        Dim column As Integer = 0
-
-        For I As Integer = 0 To _channelData.Count - 1
-
-            If Not _channelData(I).Channel >= indexes(0) Then Continue For
-            If Not _channelData(I).Channel <= indexes(1) Then Continue For
-
-            If I = channel Then Return If(_channelData(I).Country = country AndAlso _channelData(I).Denomination > 0, column, -1)
-            column += 1
-
-        Next
-
-        Return -1
-
-    End Function
 
     Public Sub ChangeChannelStoredCount(channel As Integer, amount As Integer) Implements IRunTabChannelData.ChangeChannelStoredCount
 
