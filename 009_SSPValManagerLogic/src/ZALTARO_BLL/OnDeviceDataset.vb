@@ -870,9 +870,9 @@ Namespace ZALTARO_BLL
             extended = (_datasetData.SSPMultiplier = 0)
 
             If CheckValidChannel(channel, extended) = False Then Return False
-            If GetChannelData(channel) Is Nothing Then Return False
-
-            GetChannelData(channel).Inhibited = newInhibit
+            Dim chData As ChannelData = GetChannelData(channel)
+            If chData Is Nothing Then Return False
+            chData.Inhibited = newInhibit
 
             Return True
 
@@ -888,9 +888,9 @@ Namespace ZALTARO_BLL
 
             ' The compact layout stores each denomination in one byte.
             If extended = False AndAlso newValue > 255 Then Return False
-            If GetChannelData(channel) Is Nothing Then Return False
-
-            GetChannelData(channel).Denomination = newValue
+            Dim chData As ChannelData = GetChannelData(channel)
+            If chData Is Nothing Then Return False
+            chData.Denomination = newValue
 
             Return True
 
@@ -903,9 +903,9 @@ Namespace ZALTARO_BLL
             extended = (_datasetData.SSPMultiplier = 0)
 
             If CheckValidChannel(channel, extended) = False Then Return False
-            If GetChannelData(channel) Is Nothing Then Return False
-
-            GetChannelData(channel).Pulses = newPulses
+            Dim chData As ChannelData = GetChannelData(channel)
+            If chData Is Nothing Then Return False
+            chData.Pulses = newPulses
 
             Return True
 
