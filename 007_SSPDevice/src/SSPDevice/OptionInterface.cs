@@ -985,17 +985,16 @@ namespace SSPDevice
                     break;
 
                 case "PSU monitor":
-                    // This case tests "Disabled" rather than "Enabled", so it works the other way:
-                    // passing "Disabled" stores 1 and keeps "Disabled". Any other value stores 0
-                    // and returns "Enabled".
+                    // This case tests "Disabled" rather than "Enabled": passing "Disabled" stores
+                    // 1 and returns "Enabled". Any other value stores 0 and returns "Disabled".
                     if (parameter == "Disabled")
                     {
-                        newParamValue = "Disabled";
+                        newParamValue = "Enabled";
                         op1[39] = 1;
                     }
                     else
                     {
-                        newParamValue = "Enabled";
+                        newParamValue = "Disabled";
                         op1[39] = 0;
                     }
                     break;
@@ -1014,12 +1013,12 @@ namespace SSPDevice
                     if (parameter == "Enabled")
                     {
                         newParamValue = "Disabled";
-                        op3[23] = 1;
+                        op3[23] = 0;
                     }
                     else
                     {
                         newParamValue = "Enabled";
-                        op3[23] = 0;
+                        op3[23] = 1;
                     }
                     break;
 
@@ -1160,8 +1159,6 @@ namespace SSPDevice
 
                         newParamValue = parameter;
                     }
-                    // This case adds a parameter to the list even when the key was not written.
-                    AddParameter(OPTION_TYPE.STRING, "BNV key", op1, 7, 6);
                     break;
 
                 case "16 Bit Packet checksum":
@@ -1467,12 +1464,12 @@ namespace SSPDevice
                     if (parameter == "Enabled")
                     {
                         newParamValue = "Disabled";
-                        op5[44] &= 0xFE;
+                        op5[44] |= 0x01;
                     }
                     else
                     {
                         newParamValue = "Enabled";
-                        op5[44] |= 0x01;
+                        op5[44] &= 0xFE;
                     }
                     break;
 
@@ -1480,12 +1477,12 @@ namespace SSPDevice
                     if (parameter == "Enabled")
                     {
                         newParamValue = "Disabled";
-                        op5[44] &= 0xFB;
+                        op5[44] |= 0x04;
                     }
                     else
                     {
                         newParamValue = "Enabled";
-                        op5[44] |= 0x04;
+                        op5[44] &= 0xFB;
                     }
                     break;
 
