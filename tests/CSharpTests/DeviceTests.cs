@@ -31,11 +31,41 @@ public class DeviceTests
         Assert.Equal(6u, address.OptionOffset);
         Assert.Equal(address.Name, address.ProdOption_Name);
         Assert.DoesNotContain(validator.Options, o => o.OptionCode == PRODUCT_OPTION_CODE.SH4_SSP_ADDRESS);
+        DLLDevice.ProductOption onOff = validator.Options.First(o => o.Type == PRODUCT_OPTION_TYPE.BOOLEAN && o.Value == o.OnValue);
+        onOff.SetOptionOFF();
+        Assert.Equal("On", onOff.GetDefaultValue());
 
         DLLDevice.ProductOptions coins = new DLLDevice.ProductOptions("SSP", DEVICE_CODE.SH4, REQUEST_CODE.SMART_COIN_SYSTEM);
         Assert.Contains(coins.Options, o => o.OptionCode == PRODUCT_OPTION_CODE.SH4_SSP_ADDRESS);
         Assert.DoesNotContain(coins.Options, o => o.OptionCode == PRODUCT_OPTION_CODE.SSP_ADDRESS);
         Assert.Equal(coins.Options.Length, coins.Options.Select(o => o.OptionCode).Distinct().Count());
+    }
+
+    [Fact]
+    public void EachOnOffOptionReadsBackAsItsToggleReturnsAndTheKeyAddsNoRow()
+    {
+        foreach (DEVICE_CODE code in Enum.GetValues(typeof(DEVICE_CODE)))
+            foreach (string iface in new[] { "SSP", "CCT", "SIO", "PAR", "PL1", "MDB", "SP4" })
+            {
+                byte[][] op = Enumerable.Range(0, 5).Select(_ => new byte[256]).ToArray();
+                SSPDevice.OptionInterface shown = new SSPDevice.OptionInterface(iface, code, op[0], op[1], op[2], op[3], op[4]);
+                foreach (string name in shown.Parameter.Where(p => p.Type == SSPDevice.OPTION_TYPE.BOOLEAN).Select(p => p.Name).Distinct())
+                {
+                    // Toggled twice, so that each option is turned both ways.
+                    byte[][] copy = op.Select(t => (byte[])t.Clone()).ToArray();
+                    SSPDevice.OptionInterface reread = shown;
+                    for (int turn = 0; turn < 2; turn++)
+                    {
+                        string result = reread.ChangeParameter(name, reread.Parameter.First(p => p.Name == name).Value, copy[0], copy[1], copy[2], copy[3], copy[4]);
+                        reread = new SSPDevice.OptionInterface(iface, code, copy[0], copy[1], copy[2], copy[3], copy[4]);
+                        // "" is the answer for an option that ChangeParameter has no case for.
+                        Assert.True(result == "" || result == reread.Parameter.First(p => p.Name == name).Value, code + " " + iface + " " + name);
+                    }
+                }
+                int rows = shown.Parameter.Length;
+                shown.ChangeParameter("BNV key", "0102030405060708", op[0], op[1], op[2], op[3], op[4]);
+                Assert.Equal(rows, shown.Parameter.Length);
+            }
     }
 
     [Fact]

@@ -246,13 +246,9 @@ namespace DLLDevice
                     return mDefaultValue;
 
                 case PRODUCT_OPTION_TYPE.BOOLEAN:
-                    // Decodes the current value relative to the default: when the default equals
-                    // the on value, a current value matching on gives "On" and anything else gives
-                    // "Off"; otherwise a current value matching off gives "Off" and anything else
-                    // gives "On". With on "1", off "0" and default "1", a current "1" yields "On"
-                    // and a current "5" yields "Off".
-                    return mDefaultValue == mOnValue ? (mOptionValue == mOnValue ? "On" : "Off") : 
-                            (mOptionValue == mOffValue ? "Off" : "On");
+                    // A default equal to the on value gives "On", any other gives "Off", whatever
+                    // the current value.
+                    return mDefaultValue == mOnValue ? "On" : "Off";
             }
 
             // Any type not listed above yields an empty string rather than the stored default.
