@@ -33,8 +33,8 @@ Public Class Bezels
 
     ''' <summary>
     ''' When bzs is Nothing a new Bezels is created and returned through ByRef. If the send fails or
-    ''' the reply is not CMD_OK, both bezels get default colours and mode 0, and True is still
-    ''' returned. Only an exception gives False, and that path skips restarting the alive timer.
+    ''' the reply is not CMD_OK, both bezels keep their colours and modes and False is returned. An
+    ''' exception also gives False, and that path skips restarting the alive timer.
     ''' </summary>
     Public Function GetBezelsFromDevice(ByRef bzs As Bezels) As Boolean
         Try
@@ -68,21 +68,22 @@ Public Class Bezels
             device.SspCommand.ParameterData(2) = &H1
             device.SspCommand.ParameterData(3) = &H1F
 
-            If gDeviceSystem.AttachedDevice.SendCommand(device.SspCommand) Then
-                If device.SspCommand.GenericResponse = SSP_COMMAND_RESPONSE.OK Then
-                    ''=== [ENABLED COLOUR]
-                    rcvEnabledBezelColour = New BezelColour(device.SspCommand.ResponseData(tempEnabledBezel.RedOffset), device.SspCommand.ResponseData(tempEnabledBezel.GreenOffset), device.SspCommand.ResponseData(tempEnabledBezel.BlueOffset))
-                    ''=== [ENABLED COLOUR]
+            If gDeviceSystem.AttachedDevice.SendCommand(device.SspCommand) AndAlso device.SspCommand.GenericResponse = SSP_COMMAND_RESPONSE.OK Then
+                ''=== [ENABLED COLOUR]
+                rcvEnabledBezelColour = New BezelColour(device.SspCommand.ResponseData(tempEnabledBezel.RedOffset), device.SspCommand.ResponseData(tempEnabledBezel.GreenOffset), device.SspCommand.ResponseData(tempEnabledBezel.BlueOffset))
+                ''=== [ENABLED COLOUR]
 
-                    ''=== [DISABLED COLOUR]
-                    rcvDisabledBezelColour = New BezelColour(device.SspCommand.ResponseData(tempDisabledBezel.RedOffset), device.SspCommand.ResponseData(tempDisabledBezel.GreenOffset), device.SspCommand.ResponseData(tempDisabledBezel.BlueOffset))
-                    ''=== [DISABLED COLOUR]
+                ''=== [DISABLED COLOUR]
+                rcvDisabledBezelColour = New BezelColour(device.SspCommand.ResponseData(tempDisabledBezel.RedOffset), device.SspCommand.ResponseData(tempDisabledBezel.GreenOffset), device.SspCommand.ResponseData(tempDisabledBezel.BlueOffset))
+                ''=== [DISABLED COLOUR]
 
-                    ''=== [BEZEL MODE]
-                    rcvEnabledBezelMode = device.SspCommand.ResponseData(tempEnabledBezel.ModeOffset)
-                    rcvDisabledBezelMode = device.SspCommand.ResponseData(tempDisabledBezel.ModeOffset)
-                    ''=== [BEZEL MODE]
-                End If
+                ''=== [BEZEL MODE]
+                rcvEnabledBezelMode = device.SspCommand.ResponseData(tempEnabledBezel.ModeOffset)
+                rcvDisabledBezelMode = device.SspCommand.ResponseData(tempDisabledBezel.ModeOffset)
+                ''=== [BEZEL MODE]
+            Else
+                gDeviceSystem.StartDeviceAliveTimer()
+                Return False
             End If
             device = Nothing
 
