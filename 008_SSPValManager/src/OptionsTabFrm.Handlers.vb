@@ -69,12 +69,16 @@ Partial Public Class OptionsTabFrm
 
 
     Private Sub SetCardPinButton_Click(sender As Object, e As EventArgs) Handles btnSetPin.Click
-        If (txtCardPin.Text.Length > 0) Then
+        ' Only numerals are sent, so the "<Enter Pin>" placeholder is refused as btnSetCardPin_Click
+        ' refuses it.
+        If Integer.TryParse(txtCardPin.Text, Nothing) Then
             ' The send is not made here; it is passed to AddNewSystemRequest under the name
             ' "CardPin".
             VMGlobals.gDeviceSystem.AddNewSystemRequest("CardPin", Sub()
                                                                        Me.optionsTabFunctions.SendCardPin(txtCardPin.Text)
                                                                    End Sub)
+        ElseIf txtCardPin.Text.Length > 0 Then
+            MessageBox.Show(Me, "Card pin is not valid. Please enter a 5 digit pin number, using numerals only.")
         Else
             MessageBox.Show(Me, "Card Pin is empty")
         End If

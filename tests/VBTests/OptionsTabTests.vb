@@ -158,6 +158,9 @@ Public Class OptionsTabTests
         tab.txtCardPin.Text = "12345"
         tab.btnSetPin.PerformClick()
         Assert.True(WaitForMessage("Success"))
+        tab.txtCardPin.Text = "<Enter Pin>"
+        tab.btnSetPin.PerformClick()
+        Assert.True(WaitForMessage(""))
         Threading.Thread.Sleep(500)
         Application.DoEvents()
         Assert.Single(messages, "Success")
