@@ -194,8 +194,8 @@ Public Class ScanDevicesFrm
                 Next
 
                 ' Exit For in the baud loop leaves only that loop, so this check carries a success
-                ' out of the address loop.
-                If connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS Or connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION Then
+                ' or a cancel out of the address loop.
+                If connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS Or connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION Or VMGlobals.gDeviceSystem.CancelAddDevice Then
                     Exit For
 
                 End If
@@ -203,7 +203,7 @@ Public Class ScanDevicesFrm
             Next
 
             ' Same check for the port loop; without it scanning would continue on the next port.
-            If connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS Or connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION Then
+            If connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS Or connectResult = SharedEnums.DEVICECONNECT_FAILREASON.SUCCESS_NOENCRYPTION Or VMGlobals.gDeviceSystem.CancelAddDevice Then
                 Exit For
 
             End If

@@ -105,4 +105,28 @@ Public Class ProgramDeviceTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A cancel during a connect attempt (closing the dialog sets it) ends the whole scan: no
+    ''' other address or port is tried.
+    ''' </summary>
+    <Fact>
+    Public Sub CancelEndsTheWholeScan()
+        Dim system = SSPValManager.ZALTARO_Interface.VMGlobals.gDeviceSystem
+        Dim attempts As Integer = 0
+        Dim cancel As SSPValManagerLogic.ZALTARO_BLL.SSPDeviceSystem.Inform_CouldNotOpenPortEventHandler = Sub(s, e)
+                                                                                                            attempts += 1
+                                                                                                            system.CancelAddDevice = True
+                                                                                                        End Sub
+        AddHandler system.Inform_CouldNotOpenPort, cancel
+        Try
+            Using scan As New ScanDevicesFrm
+                Dim missing = IO.Path.Combine(IO.Path.GetTempPath(), "ssp-none-")
+                scan.DoScan({missing & "1", missing & "2"}.ToList(), {"0", "1"}.ToList(), {"9600"}.ToList())
+            End Using
+        Finally
+            RemoveHandler system.Inform_CouldNotOpenPort, cancel
+        End Try
+        Assert.Equal(1, attempts)
+    End Sub
+
 End Class
