@@ -128,18 +128,10 @@ Public Class PayoutControlStandard
     ''' </summary>
     Private Sub OnButtonPressed(sender As Object, e As EventArgs) Handles btnPayout.Click
         ' ValidateValue runs first so UserAmount is already rounded when DoPayout2 reads it, and
-        ' AndAlso skips the payout when validation fails. The routing payout below runs only after
-        ' the recycler payout returned CMD_OK.
+        ' AndAlso skips the payout when validation fails. The tick shows only after the payout
+        ' returned CMD_OK; no second request follows it.
         If Not (ValidateValue() AndAlso DoPayout2(PAYOUT_MODE.PAYOUT)) Then Return
-        If (isNv4000) Then
-            If (chkRouteToTray.Checked) Then
-                DoPayout2(PAYOUT_MODE.TEST)
-            Else
-                DoPayout2(PAYOUT_MODE.TEST)
-            End If
-        Else
-            DoPayout2(PAYOUT_MODE.TEST)
-        End If
+        PayoutSuccess()
     End Sub
     ''' <summary>
     ''' changes payout amount options given by payout type selection.

@@ -126,6 +126,8 @@ Public Class RunTabTests
         payout.txtPayoutAmount.Text = "100"
         Assert.Contains("Not Enough Value Stored", MessageOf(Sub() payout.btnPayout.PerformClick()), StringComparison.OrdinalIgnoreCase)
         Assert.Equal(1, Levels(0))
+        ' A paid amount is asked of the device once: no payout test (option 19) follows it.
+        Assert.DoesNotMatch("\.\d{3} (enc )?(33|46) ([0-9A-F]{2} )*19 -> ", device.Log)
     End Sub
 
     <Fact>
