@@ -119,26 +119,13 @@ Public Class PayoutControlRC
 
         End If
 
-        ' The routed payout is raised only after the device answered the smart payout with CMD_OK;
-        ' a refusal has already warned the user.
+        ' A refusal has already warned the user. No second request follows a payout that the
+        ' device answered with CMD_OK.
         If Not DoPayout2(PAYOUT_MODE.PAYOUT) Then
             Exit Sub
         End If
 
-        ' PAYOUT_MODE has no route-to-store modes, so the follow-up request goes as a TEST payout,
-        ' which moves nothing. On NV4000 the tray checkbox picks the route; elsewhere the checkbox is
-        ' hidden and the first route is always used.
-        If isNv4000 Then
-
-            If chkRouteToTray.Checked Then
-                DoPayout2(PAYOUT_MODE.TEST)
-            Else
-                DoPayout2(PAYOUT_MODE.TEST)
-            End If
-
-        Else
-            DoPayout2(PAYOUT_MODE.TEST)
-        End If
+        PayoutSuccess()
     End Sub
 
 
@@ -349,10 +336,10 @@ Public Class PayoutControlRC
                             For Each cmb As KeyValuePair(Of SSP_COMMAND, List(Of String)) In comboValues
 
                                 If cmb.Key = (SSP_COMMAND.GET_DENOMINATION_LEVEL) Then
-                                    ' Return leaves the whole Sub, so the first list stored under
-                                    ' GET_DENOMINATION_LEVEL is kept while the combo above still
-                                    ' shows the latest module reading.
-                                    Return
+                                    ' The list stored before gives way to the latest module
+                                    ' reading, which the combo above shows.
+                                    comboValues.Remove(cmb.Key)
+                                    Exit For
                                 End If
 
                             Next
