@@ -524,7 +524,7 @@ Public Class frmSSPData
         If Not IsNothing(Me.dgvSSPChans.EditingControl) Then
             Dim tempCombo As DataGridViewComboBoxCell = Me.dgvSSPChans.Rows(p_RowIndex).Cells(0)
 
-            If tempCombo.OwningRow.Tag <> (Val(dgvSSPChans.EditingControl.Text) - 1) Then
+            If tempCombo.OwningRow.Tag <> (Val(dgvSSPChans.EditingControl.Text) - If(IsNothing(Me._updateFile) AndAlso Not IsNothing(Me._deviceDataset), 0, 1)) Then
 
                 If Not IsNothing(Me._updateFile) Then
                     Me.UpdateFile.SwapChannelPositions(tempCombo.OwningRow.Tag, Val(dgvSSPChans.EditingControl.Text) - 1)
