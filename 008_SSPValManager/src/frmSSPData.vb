@@ -439,7 +439,7 @@ Public Class frmSSPData
                 Dim chanNumberCell As New DataGridViewComboBoxCell()
 
 
-                For j = 1 To MaxChanNum + 1
+                For j = 1 To MaxChanNum
 
                     If Not channelsUsed.Contains(j - 1) Then
                         chanNumberCell.Items.Add(j.ToString)

@@ -98,6 +98,8 @@ Public Class FirmwareFileTests
         library.TabsFileData.SelectedTab = library.tabSSPData
         Application.DoEvents()
         Dim grid As DataGridView = Page(Of frmSSPData)().dgvSSPChans
+        ' The channel combo offers no number past the file's 24 slots.
+        Assert.DoesNotContain("25", CType(grid.Rows(0).Cells(0), DataGridViewComboBoxCell).Items.Cast(Of String)())
         ' Entering a cell starts its edit (CellEnter); leaving it hands the value to the file.
         grid.CurrentCell = grid.Rows(0).Cells(3)
         grid.EditingControl.Text = "50"
