@@ -602,7 +602,7 @@ Public Class frmSSPData
 
             If Not IsNothing(Me._deviceDataset) Then
 
-                For j = 1 To 16
+                For j = 1 To If(Me._deviceDataset.DatasetData.SSPMultiplier = 0, 24, 16)
                     If Not channelsUsed.Contains(j) Then
                         dropDownCell.Items.Add(CStr(j))
                     ElseIf j = Me.dgvSSPChans.Rows(i).Tag Then
