@@ -304,10 +304,8 @@ Public Class frmSSPData
         End If
         ' initialise list of channels used
         Dim channelsUsed As New List(Of Byte)
-        ' The channel count comes from the multiplier box text left by the previous load. It is 24
-        ' only when that text reads "extend", as RefreshTableWithDataset writes it, and 16
-        ' otherwise. The combo below lists only 1 to 16.
-        Dim maxchans As Integer = If(txtSSPDenomMulti.Text.ToLower = "extend", 24, 16)
+        ' The modify file holds 16 channels in either mode, and the combo below lists 1 to 16.
+        Dim maxchans As Integer = Me._modifyFile.ChannelSSPDenominations.Length
 
         ' Make list of used channels
         For i = 0 To maxchans - 1
