@@ -350,7 +350,7 @@ Public Class frmSSPData
                 tempCountryCell.Value = Me._modifyFile.ChannelCountryCodes(i)
                 tempRow.Cells.Add(tempCountryCell)
 
-                Dim tempDenominationValue As Integer = Me._modifyFile.ChannelSSPDenominations(i)
+                Dim tempDenominationValue As Long = Me._modifyFile.ChannelSSPDenominations(i)
 
                 If Me._modifyFile.SSPDenominationMulti > 0 Then
                     tempDenominationValue = tempDenominationValue * Me._modifyFile.SSPDenominationMulti
