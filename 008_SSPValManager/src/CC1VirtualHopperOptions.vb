@@ -284,17 +284,18 @@ Public Class CC1VirtualHopperOptions
 
    ''' <summary>
    ''' Writes one EEPROM page, as ReadEEData reads it: 0x30, 5, EEPROM, WRITE_DATA, the page, the data.
+   ''' True when the device answers CMD_OK.
    ''' </summary>
-   Private Sub WriteEEData(page As Byte, data As Byte())
+   Private Function WriteEEData(page As Byte, data As Byte()) As Boolean
       Dim response = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.SendEXPCommand_MULTDIM(SharedEnumsComs.SSP_EXP_COMMAND.EEPROM, SharedEnumsComs.SSP_EXP_COMMAND.WRITE_DATA, {page}.Concat(data).ToArray(), False)
       Dim result As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())
       result = If(response Is Nothing, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()), CType(response, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())))
-      Dim commandResult As SharedEnumsComs.SSP_COMMAND_RESPONSE = result.Key
-   End Sub
+      Return result.Key = SharedEnumsComs.SSP_COMMAND_RESPONSE.OK
+   End Function
    ''' <summary>
    ''' Writes the same offsets that GetNV11Data reads; 34 and 35 are written as fixed values.
    ''' </summary>
-   Private Sub UpdateNV9FTCC1Options()
+   Private Function UpdateNV9FTCC1Options() As Boolean
       Dim cc1NV9data = ReadEEData(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_NV9_STARTPAGE)
       Dim virtualHopper = _cc1options.VirtualHoppers(0)
       cc1NV9data(32) = &HFC
@@ -314,10 +315,11 @@ Public Class CC1VirtualHopperOptions
          ' Each pair of hex characters becomes one byte, so "1032..." gives &H10, &H32 and so on.
          cc1NV9data(44 + desIndex) = Convert.ToByte(desKeyString.Substring(desIndex * 2, 2), 16)
       Next
-      WriteEEData(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_NV9_STARTPAGE, cc1NV9data)
+      If Not WriteEEData(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_NV9_STARTPAGE, cc1NV9data) Then Return False
       SetRouteBySSP(0)
-   End Sub
-   Private Sub UpdateNV200CC1Options()
+      Return True
+   End Function
+   Private Function UpdateNV200CC1Options() As Boolean
       ' Page 14 holds hoppers 0-3 (chanId 0 to 3) and page 15 holds hoppers 4-6 (chanId 0 to 2),
       ' at 16 bytes each.
       For pageId As Integer = 0 To 1
@@ -339,18 +341,18 @@ Public Class CC1VirtualHopperOptions
          ' Byte 63 of the second page is offset &H7F of the combined block, the marker that
          ' GetSPOData checks.
          If pageId = 1 Then cc1NV200data(63) = &HD8
-         WriteEEData(CType(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_NV200_STARTPAGE + pageId, Byte), cc1NV200data)
+         If Not WriteEEData(CType(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_NV200_STARTPAGE + pageId, Byte), cc1NV200data) Then Return False
       Next
       'just set the routes by SSP command for now... avoids complication over hopper type
       For x As Integer = 0 To 6
          If x < ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.DeviceDataset.HighestChannel Then SetRouteBySSP(x)
       Next
-
-   End Sub
+      Return True
+   End Function
    ''' <summary>
    ''' Page 8 + p holds hoppers 2p and 2p+1, at 32 bytes each.
    ''' </summary>
-   Private Sub UpdateSH3CC1Options()
+   Private Function UpdateSH3CC1Options() As Boolean
       For pageId As Integer = 0 To 3
          Dim cc1SH3data = ReadEEData(CType(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_SH3_STARTPAGE + pageId, Byte))
          For chanId As Integer = 0 To 1
@@ -371,13 +373,14 @@ Public Class CC1VirtualHopperOptions
                cc1SH3data(chanId * 32 + 16 + pinIndex) = CByte(CStr(virtualHopper.Pin(pinIndex)))
             Next
          Next
-         WriteEEData(CType(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_SH3_STARTPAGE + pageId, Byte), cc1SH3data)
+         If Not WriteEEData(CType(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_SH3_STARTPAGE + pageId, Byte), cc1SH3data) Then Return False
       Next
       'just set the routes by SSP command for now... avoids complication over hopper type
       For x As Integer = 0 To 7
          If x < ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device.DeviceDataset.HighestChannel Then SetRouteBySSP(x)
       Next
-   End Sub
+      Return True
+   End Function
    Private Sub SetRouteBySSP(channelIndex As Integer)
       Dim device = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
       ' "Hopper" maps to PAYOUT; every other route maps to STORE.
@@ -677,16 +680,18 @@ Public Class CC1VirtualHopperOptions
          Threading.Thread.Sleep(500)
          lblStatus.Visible = True
          Dim deviceCode = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.DeviceCode
+         Dim saved As Boolean = True
          ' The first matching case wins, so the order matters if a device code satisfies more than
          ' one check.
          Select Case True
             Case CommonMethods.IsNV9FTree(deviceCode)
-               UpdateNV9FTCC1Options()
+               saved = UpdateNV9FTCC1Options()
             Case CommonMethods.IsNV200FTree(deviceCode)
-               UpdateNV200CC1Options()
+               saved = UpdateNV200CC1Options()
             Case CommonMethods.IsDevice(deviceCode, SharedEnums.ISDEVICE.SH3)
-               UpdateSH3CC1Options()
+               saved = UpdateSH3CC1Options()
          End Select
+         If Not saved Then MessageBox.Show("Failed to send CC1 EEPROM settings", "Failed to apply settings", MessageBoxButtons.OK, MessageBoxIcon.Error)
          Me.Close()
       Else
          ' Item2 is "BNV", "DES" or "BNV and DES"; a length of 3 means a single key, so singular
