@@ -177,6 +177,10 @@ Public Class CC1VirtualHopperOptions
          Me.Invoke(Sub() GetNV11Data())
       Else
          Dim cc1NV11data = ReadEEData(23)
+         If cc1NV11data.Length = 0 Then
+            Me.Close()
+            Return
+         End If
          Dim virtualHopper As New VirtualHopper(1, ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.DeviceCode)
          If cc1NV11data(32) = &HFC Then
             _cc1options.NoteChannelID = cc1NV11data(33)
@@ -211,6 +215,10 @@ Public Class CC1VirtualHopperOptions
          cc1SPOdata.AddRange(ReadEEData(14))
          cc1SPOdata.AddRange(ReadEEData(15))
          Dim spoDataBytes = cc1SPOdata.ToArray
+         If spoDataBytes.Length <> 128 Then
+            Me.Close()
+            Return
+         End If
          Dim virtualHopper As VirtualHopper
          If spoDataBytes(&H7F) = &HD8 Then
             Dim x As Integer = 0
@@ -297,6 +305,7 @@ Public Class CC1VirtualHopperOptions
    ''' </summary>
    Private Function UpdateNV9FTCC1Options() As Boolean
       Dim cc1NV9data = ReadEEData(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_NV9_STARTPAGE)
+      If cc1NV9data.Length = 0 Then Return False
       Dim virtualHopper = _cc1options.VirtualHoppers(0)
       cc1NV9data(32) = &HFC
       cc1NV9data(33) = CType(_cc1options.NoteChannelID, Byte)
@@ -324,6 +333,7 @@ Public Class CC1VirtualHopperOptions
       ' at 16 bytes each.
       For pageId As Integer = 0 To 1
          Dim cc1NV200data = ReadEEData(CType(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_NV200_STARTPAGE + pageId, Byte))
+         If cc1NV200data.Length = 0 Then Return False
          Dim numOfChannels = If(pageId = 0, 3, 2)
          For chanId As Integer = 0 To numOfChannels
             Dim virtualHopper = _cc1options.VirtualHoppers(pageId * 4 + chanId)
@@ -355,6 +365,7 @@ Public Class CC1VirtualHopperOptions
    Private Function UpdateSH3CC1Options() As Boolean
       For pageId As Integer = 0 To 3
          Dim cc1SH3data = ReadEEData(CType(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_SH3_STARTPAGE + pageId, Byte))
+         If cc1SH3data.Length = 0 Then Return False
          For chanId As Integer = 0 To 1
             Dim virtualHopper = _cc1options.VirtualHoppers(pageId * 2 + chanId)
             cc1SH3data(chanId * 32 + 0) = CType(virtualHopper.Address, Byte)
@@ -573,7 +584,7 @@ Public Class CC1VirtualHopperOptions
    Private Function ReadEEData(page As Byte) As Byte()
       Dim device = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.Device
       Dim data(-1) As Byte
-      ' A response other than CMD_OK returns an empty array, which callers index into directly.
+      ' A response other than CMD_OK returns an empty array, which callers check before indexing.
       Dim response = device.ReadDataEXP(SharedEnumsComs.SSP_EXP_COMMAND.EEPROM, page)
       Dim readCc1QR As KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())
       readCc1QR = If(response Is Nothing, New KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte()), CType(response, KeyValuePair(Of SharedEnumsComs.SSP_COMMAND_RESPONSE, Byte())))
@@ -620,7 +631,8 @@ Public Class CC1VirtualHopperOptions
                                                 Dim acceptor = ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.DeviceCode
                                                 If CommonMethods.IsNV11(acceptor) Then
                                                    GetNV11Data()
-                                                   SetupForNoteFloat()
+                                                   ' No hopper means the read failed and the dialog closed.
+                                                   If _cc1options.VirtualHoppers.Count > 0 Then SetupForNoteFloat()
                                                 ElseIf CommonMethods.IsPayout(acceptor) Then
                                                    GetSPOData()
                                                 ElseIf CommonMethods.IsDevice(acceptor, SharedEnums.ISDEVICE.SH3) Then

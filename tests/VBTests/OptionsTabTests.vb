@@ -270,4 +270,38 @@ Public Class OptionsTabTests
         Assert.Equal(9, CInt(readBack))
     End Sub
 
+    <Fact>
+    Public Sub CC1VirtualHopperOptionsReportAFailedEEPROMReadAndClose()
+        Connect("nv11", "--interface CC1")
+        tab.dgvInterfaces.CurrentCell = tab.dgvInterfaces.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "CC1").Cells(0)
+        Dim button = Row("Virtual Hopper Options")
+        Dim opened As New List(Of CC1VirtualHopperOptions)
+        Dim stayedOpen = False
+        Dim onTick = Sub()
+                         Dim dlg = Application.OpenForms.OfType(Of CC1VirtualHopperOptions).FirstOrDefault()
+                         If dlg Is Nothing Then Return
+                         If dlg.Tag Is Nothing Then dlg.Tag = DateTime.UtcNow
+                         If opened.Count = 0 AndAlso DateTime.UtcNow - CDate(dlg.Tag) > TimeSpan.FromSeconds(1.5) Then
+                             opened.Add(dlg)
+                             ' The device goes away once the dialog has read it: the save's page read gets no OK.
+                             device.Dispose()
+                             dlg.btnSaveOptions.PerformClick()
+                         ElseIf opened.Count = 1 AndAlso Not opened.Contains(dlg) AndAlso DateTime.UtcNow - CDate(dlg.Tag) > TimeSpan.FromSeconds(10) Then
+                             ' Opened without the device, the dialog should have closed itself.
+                             stayedOpen = True
+                             dlg.Close()
+                         End If
+                     End Sub
+        Using t As New Timer With {.Interval = 200}
+            AddHandler t.Tick, onTick
+            t.Start()
+            For i = 1 To 2
+                tab.dgvOptions.CurrentCell = button.Cells(0)
+                tab.dgvOptions.CurrentCell = button.Cells(1)
+            Next
+        End Using
+        Assert.Contains("Failed to apply settings", messages)
+        Assert.False(stayedOpen)
+    End Sub
+
 End Class
