@@ -272,7 +272,10 @@ Public Class CC1VirtualHopperOptions
             sh3Data.AddRange(ReadEEData(CType(page, Byte)))
          Next
          Dim sh3DataArray = sh3Data.ToArray
-         If sh3DataArray.Length <> 256 Then Me.Close()
+         If sh3DataArray.Length <> 256 Then
+            Me.Close()
+            Return
+         End If
          Dim idx As Integer = 0
          For chanId As Integer = 0 To 7
             Dim virtualHopper As New VirtualHopper(chanId + 1, ZALTARO_Interface.VMGlobals.gDeviceSystem.AttachedDevice.DeviceCode)
