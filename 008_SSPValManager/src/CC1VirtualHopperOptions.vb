@@ -598,16 +598,16 @@ Public Class CC1VirtualHopperOptions
       Return data
    End Function
    ''' <summary>
-   ''' Returns the first channel whose key is too short, or Nothing when all pass; only the lengths
-   ''' are checked here, and the characters are converted when written.
+   ''' Returns the first channel whose key does not start with 6 decimal digits (BNV) or 16 hex
+   ''' digits (DES), the characters the Update methods convert, or Nothing when all pass.
    ''' </summary>
    Private Function VerifyKeyLengths() As Tuple(Of Integer, String)
       For Each virtualHopper In _cc1options.VirtualHoppers
          Dim subStr = ""
-         If virtualHopper.BNVKey.Length < 6 Then
+         If Not System.Text.RegularExpressions.Regex.IsMatch(virtualHopper.BNVKey, "^[0-9]{6}") Then
             subStr &= "BNV"
          End If
-         If virtualHopper.DESKey.Length < 16 Then
+         If Not System.Text.RegularExpressions.Regex.IsMatch(virtualHopper.DESKey, "^[0-9A-Fa-f]{16}") Then
             subStr &= If(subStr = "", "DES", " and DES")
          End If
          If subStr <> "" Then
@@ -711,7 +711,7 @@ Public Class CC1VirtualHopperOptions
       Else
          ' Item2 is "BNV", "DES" or "BNV and DES"; a length of 3 means a single key, so singular
          ' wording is used.
-         MessageBox.Show(String.Format("The {0} key{1} set for Channel {2} {3} not the correct length. BNV Key must be 6 decimal digits (0-9) and DES Key must be 16 hex digits (0-F).",
+         MessageBox.Show(String.Format("The {0} key{1} set for Channel {2} {3} not valid. BNV Key must be 6 decimal digits (0-9) and DES Key must be 16 hex digits (0-F).",
                                        keyResult.Item2,
                                        If(keyResult.Item2.Length = 3, "", "s"),
                                        keyResult.Item1,

@@ -304,4 +304,34 @@ Public Class OptionsTabTests
         Assert.False(stayedOpen)
     End Sub
 
+    <Fact>
+    Public Sub CC1VirtualHopperKeyWithALetterIsRefused()
+        Connect("payout", "--interface CC1")
+        tab.dgvInterfaces.CurrentCell = tab.dgvInterfaces.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "CC1").Cells(0)
+        Dim button = Row("Virtual Hopper Options")
+        ' The key columns can be edited with internal access.
+        Dim internal = SSPValManager.My.MySettings.Default.canAccessInternal
+        SSPValManager.My.MySettings.Default.canAccessInternal = True
+        Try
+            StandInDevice.WithDialog(Of CC1VirtualHopperOptions)(
+                Sub()
+                    tab.dgvOptions.CurrentCell = button.Cells(0)
+                    tab.dgvOptions.CurrentCell = button.Cells(1)
+                End Sub,
+                Sub(dlg)
+                    dlg.dgvVirtualHopper.CurrentCell = dlg.dgvVirtualHopper.Rows(0).Cells("BNV Key")
+                    dlg.dgvVirtualHopper.BeginEdit(True)
+                    dlg.dgvVirtualHopper.EditingControl.Text = "12345A"
+                    dlg.dgvVirtualHopper.EndEdit()
+                    dlg.btnSaveOptions.PerformClick()
+                    dlg.btnCancel.PerformClick()
+                End Sub,
+                Function(dlg) dlg.dgvVirtualHopper.Rows.Count > 0)
+        Finally
+            SSPValManager.My.MySettings.Default.canAccessInternal = internal
+        End Try
+        Assert.Contains("Invalid Key(s)", messages)
+        Assert.DoesNotContain("wrote 06:0E", device.Log)
+    End Sub
+
 End Class
