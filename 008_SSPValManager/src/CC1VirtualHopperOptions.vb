@@ -48,7 +48,7 @@ Public Class CC1VirtualHopperOptions
          _EncryptionMode = "No Encryption, 8 Bit Checksum"
          _bnvKey = "123456"
          _desKey = "1032547698BADCFE"
-         _pin = "0000"
+         _pin = "00000000"
       End Sub
       Private _hostDevice As SharedEnums.DEVICE_CODE
       ReadOnly Property Channel As Integer
@@ -382,9 +382,8 @@ Public Class CC1VirtualHopperOptions
                cc1SH3data(chanId * 32 + 8 + desIndex) = Convert.ToByte(desKeyString.Substring(desIndex * 2, 2), 16)
             Next
             For pinIndex As Integer = 0 To 3
-               ' PIN characters must be decimal digits, because GetPin shows each byte as unpadded
-               ' hex and this line parses each character back.
-               cc1SH3data(chanId * 32 + 16 + pinIndex) = CByte(CStr(virtualHopper.Pin(pinIndex)))
+               ' Each pair of hex characters that GetPin made becomes one byte again.
+               cc1SH3data(chanId * 32 + 16 + pinIndex) = Convert.ToByte(virtualHopper.Pin.Substring(pinIndex * 2, 2), 16)
             Next
          Next
          If Not WriteEEData(CType(VMShared.VM_Shared.VMConstants.E2_CC1OPTION_SH3_STARTPAGE + pageId, Byte), cc1SH3data) Then Return False
@@ -518,7 +517,9 @@ Public Class CC1VirtualHopperOptions
          pinBytes.Add(data(startIndex + x))
       Next
       For Each pin In pinBytes
-         pinStr &= Hex(pin)
+         ' Two hex characters per byte, as for the DES key, so an unset &HFF byte is written back
+         ' unchanged.
+         pinStr &= Hex(pin).PadLeft(2, "0"c)
       Next
       Return pinStr
    End Function
