@@ -232,11 +232,33 @@ Public Class OptionsTabTests
         Assert.Equal({0, 255, 0}, ShownColour())
     End Sub
 
+    ''' <summary>Shows the CC1 interface's options and returns their Virtual Hopper Options row.</summary>
+    Private Function CC1HopperOptionsRow() As DataGridViewRow
+        tab.dgvInterfaces.CurrentCell = tab.dgvInterfaces.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "CC1").Cells(0)
+        Return Row("Virtual Hopper Options")
+    End Function
+
+    ''' <summary>Entering the row's value cell opens its dialog.</summary>
+    Private Sub OpenFrom(button As DataGridViewRow)
+        tab.dgvOptions.CurrentCell = button.Cells(0)
+        tab.dgvOptions.CurrentCell = button.Cells(1)
+    End Sub
+
+    ''' <summary>Opens the row's dialog twice while onTick works the open dialogs every 200 ms.</summary>
+    Private Sub OpenTwice(button As DataGridViewRow, onTick As Action)
+        Using t As New Timer With {.Interval = 200}
+            AddHandler t.Tick, Sub() onTick()
+            t.Start()
+            For i = 1 To 2
+                OpenFrom(button)
+            Next
+        End Using
+    End Sub
+
     <Fact>
     Public Sub CC1VirtualHopperOptionsAreSavedAndReadBack()
         Connect("payout", "--interface CC1")
-        tab.dgvInterfaces.CurrentCell = tab.dgvInterfaces.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "CC1").Cells(0)
-        Dim button = Row("Virtual Hopper Options")
+        Dim button = CC1HopperOptionsRow()
         Dim opened As New List(Of CC1VirtualHopperOptions)
         Dim readBack As Object = Nothing
         Dim onTick = Sub()
@@ -257,14 +279,7 @@ Public Class OptionsTabTests
                              dlg.btnCancel.PerformClick()
                          End If
                      End Sub
-        Using t As New Timer With {.Interval = 200}
-            AddHandler t.Tick, onTick
-            t.Start()
-            For i = 1 To 2
-                tab.dgvOptions.CurrentCell = button.Cells(0)
-                tab.dgvOptions.CurrentCell = button.Cells(1)
-            Next
-        End Using
+        OpenTwice(button, onTick)
         Assert.Equal(2, opened.Count)
         Assert.Contains("wrote 06:0F", device.Log)
         Assert.Equal(9, CInt(readBack))
@@ -273,8 +288,7 @@ Public Class OptionsTabTests
     <Fact>
     Public Sub CC1VirtualHopperOptionsReportAFailedEEPROMReadAndClose()
         Connect("nv11", "--interface CC1")
-        tab.dgvInterfaces.CurrentCell = tab.dgvInterfaces.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "CC1").Cells(0)
-        Dim button = Row("Virtual Hopper Options")
+        Dim button = CC1HopperOptionsRow()
         Dim opened As New List(Of CC1VirtualHopperOptions)
         Dim stayedOpen = False
         Dim onTick = Sub()
@@ -292,14 +306,7 @@ Public Class OptionsTabTests
                              dlg.Close()
                          End If
                      End Sub
-        Using t As New Timer With {.Interval = 200}
-            AddHandler t.Tick, onTick
-            t.Start()
-            For i = 1 To 2
-                tab.dgvOptions.CurrentCell = button.Cells(0)
-                tab.dgvOptions.CurrentCell = button.Cells(1)
-            Next
-        End Using
+        OpenTwice(button, onTick)
         Assert.Contains("Failed to apply settings", messages)
         Assert.False(stayedOpen)
     End Sub
@@ -307,17 +314,13 @@ Public Class OptionsTabTests
     <Fact>
     Public Sub CC1VirtualHopperKeyWithALetterIsRefused()
         Connect("payout", "--interface CC1")
-        tab.dgvInterfaces.CurrentCell = tab.dgvInterfaces.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "CC1").Cells(0)
-        Dim button = Row("Virtual Hopper Options")
+        Dim button = CC1HopperOptionsRow()
         ' The key columns can be edited with internal access.
         Dim internal = SSPValManager.My.MySettings.Default.canAccessInternal
         SSPValManager.My.MySettings.Default.canAccessInternal = True
         Try
             StandInDevice.WithDialog(Of CC1VirtualHopperOptions)(
-                Sub()
-                    tab.dgvOptions.CurrentCell = button.Cells(0)
-                    tab.dgvOptions.CurrentCell = button.Cells(1)
-                End Sub,
+                Sub() OpenFrom(button),
                 Sub(dlg)
                     dlg.dgvVirtualHopper.CurrentCell = dlg.dgvVirtualHopper.Rows(0).Cells("BNV Key")
                     dlg.dgvVirtualHopper.BeginEdit(True)
